@@ -1,0 +1,61 @@
+Partial Class frmPickOrder
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnConnect As System.Windows.Forms.Button
+    Friend WithEvents btnSend As System.Windows.Forms.Button
+    Friend WithEvents btnSendUpdate As System.Windows.Forms.Button
+    Friend WithEvents tmrMain As System.Windows.Forms.Timer
+    Friend WithEvents tmrSchedule As System.Windows.Forms.Timer
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents dtpEndDate As DateTimePicker
+    Friend WithEvents dtpStartDate As DateTimePicker
+    Friend WithEvents btnRefresh As Button
+    Friend WithEvents cmbSubGroup As ComboBox
+    Friend WithEvents lblSubGroup As Label
+    Friend WithEvents lblOrdersCount As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents cmbLocation As ComboBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents cmbRun As ComboBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents dgPendingOrders As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents dgPendingOrderDetails As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents btnSearch As Button
+    Friend WithEvents btnAdjustWGT As Button
+    Friend WithEvents btnAdjustQty As Button
+    Friend WithEvents btnResetLinePick As Button
+    Friend WithEvents dgProducts As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents btnPrintPartialCarton As Button
+    Friend WithEvents btnClearProductItems As Button
+    Friend WithEvents btnReprintProductCarton As Button
+    Friend WithEvents btnBypassFirstPrinter As Button
+    Friend WithEvents lblCutomerDescription As Label
+    Friend WithEvents txtCustomerOEM As TextBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents lblPackPerCartonLabel As Label
+    Friend WithEvents txtPacksPerCarton As TextBox
+    Friend WithEvents btnFreshFrozen As Button
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label16 As Label
+    Friend WithEvents txtPackageOffset As TextBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents txtPackage As TextBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents txtPackTare As TextBox
+    Friend WithEvents lblItemPerPackLabel As Label
+    Friend WithEvents txtItemsPerPack As TextBox
+    Friend WithEvents btnLabelFormat As Button
+    Friend WithEvents grbCartonDetails As GroupBox
+    Friend WithEvents lblPrompt As Label
+    Friend WithEvents gbxMain As GroupBox
+    Friend WithEvents btnRetailReady As Button
+    Friend WithEvents Label2 As Label
+    Friend WithEvents txtProductCode As TextBox
+    Friend WithEvents lblPID As Label
+    Friend WithEvents lblOrderNote As Label
+    Friend WithEvents lblPrice As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label8 As Label
+
+End Class

@@ -1,0 +1,59 @@
+Partial Class frmPickOrderByProduct_V1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnConnect As System.Windows.Forms.Button
+    Friend WithEvents btnDisconnect As System.Windows.Forms.Button
+    Friend WithEvents btnSend As System.Windows.Forms.Button
+    Friend WithEvents btnExit As System.Windows.Forms.Button
+    Friend WithEvents btnSendUpdate As System.Windows.Forms.Button
+    Friend WithEvents tmrMain As System.Windows.Forms.Timer
+    Friend WithEvents tmrSchedule As System.Windows.Forms.Timer
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents dtpEndDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtpStartDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents btnRefresh As System.Windows.Forms.Button
+    Friend WithEvents cmbSubGroup As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSubGroup As System.Windows.Forms.Label
+    Friend WithEvents lblProductCount As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents cmbLocation As System.Windows.Forms.ComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cmbRun As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents grdPendingProductOrders As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents grdPendingOrderDetails As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents btnSearchOrder As System.Windows.Forms.Button
+    Friend WithEvents btnAdjustWGT As System.Windows.Forms.Button
+    Friend WithEvents btnAdjustQty As System.Windows.Forms.Button
+    Friend WithEvents btnResetLinePick As System.Windows.Forms.Button
+    Friend WithEvents dgvProducts As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents btnUseCurrent As System.Windows.Forms.Button
+    Friend WithEvents btnChangeProductItemsWeight As System.Windows.Forms.Button
+    Friend WithEvents btnPrintPartialCarton As System.Windows.Forms.Button
+    Friend WithEvents btnClearProductItems As System.Windows.Forms.Button
+    Friend WithEvents btnReprintProductCarton As System.Windows.Forms.Button
+    Friend WithEvents btnChangeProductItems As System.Windows.Forms.Button
+    Friend WithEvents btnBypassFirstPrinter As System.Windows.Forms.Button
+    Friend WithEvents lblCutomerDescription As System.Windows.Forms.Label
+    Friend WithEvents txtCustomerCode As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents txtPacksPerCarton As System.Windows.Forms.TextBox
+    Friend WithEvents btnFreshFrozen As System.Windows.Forms.Button
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents txtPackageOffset As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents txtPackage As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents txtPackTare As System.Windows.Forms.TextBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents txtItemsPerPack As System.Windows.Forms.TextBox
+    Friend WithEvents btnLabelFormat As System.Windows.Forms.Button
+    Friend WithEvents gbxProductItems As System.Windows.Forms.GroupBox
+    Friend WithEvents lblPrompt As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnRetailReady As System.Windows.Forms.Button
+
+End Class
