@@ -664,10 +664,10 @@ Public Class ExLabelPrinting
                     objWindowsPrintJob.PrintOrientation = objLabelContainer.Orientation
 
                     Dim lstNewThermalLabel As New List(Of ThermalLabel)
-                    ' Prompt uses the container's copies. RecordSelection and Database take
+                    ' PrintDialog uses the container's copies. RecordSelection and Database take
                     ' per-row counts, so the job copy count is 1. Any other source leaves the
                     ' list empty, and nothing is printed or exported.
-                    If objLabelContainer.PrintQuantityOptions.FromSource = PrintQuantitySource.Prompt Then
+                    If objLabelContainer.PrintQuantityOptions.FromSource = PrintQuantitySource.PrintDialog Then
                         lstNewThermalLabel = QtyPrintFromPrintDialogThermalLabels(objLabelContainer)
                         If objLabelContainer.ContainPageNumberVariable Then
                             objWindowsPrintJob.Copies = 1

@@ -465,7 +465,7 @@ Public Class LabelCustomFunction
     ''' </summary>
     Public Function CF_GetRetail13DigitPriceEmbeddedBarcodeFull() As Func(Of String, Object, Object, Object, String)
 
-        Return Function(strGS1ItemIDWithPrefix, objPricePerKg, objNetWeightKg, intNumberOfPriceDigits As Integer)
+        Return Function(strGS1ItemIDWithPrefix As String, objPricePerKg As Object, objNetWeightKg As Object, intNumberOfPriceDigits As Integer)
 
                    Dim result As String = ""
                    Dim pricePerKg, netWeight, totalPrice As Decimal
@@ -538,7 +538,7 @@ Public Class LabelCustomFunction
     Public Function CF_GetCoOLLogoPath() As Func(Of Object, String, String, String, String)
         ' Maps a percentage to a logo file beside the label file and throws if that file is
         ' missing. Example: 31 with the defaults gives Cool_Logo_Ruler_30.png.
-        Return Function(strPercentage As String, strPrefix, strSufFix, strImageFolderPath)
+        Return Function(strPercentage As String, strPrefix As String, strSufFix As String, strImageFolderPath As String)
 
                    Dim strResultImage = "Cool_Logo_Ruler_"
                    Dim strExt = ".png"

@@ -64,7 +64,7 @@ Public Class LabelPrinting
     End Sub
 
     Public Shared Function GetPrinterDPI(strPrinterName As String) As Integer
-        Dim objPrinterSettings As New PrinterSettings()
+        Dim objPrinterSettings As New System.Drawing.Printing.PrinterSettings()
         objPrinterSettings.PrinterName = strPrinterName
         ' This picks the highest X resolution, ties broken by Y, and returns -1 when the printer
         ' reports no resolutions.

@@ -1,0 +1,33 @@
+' Device stand-ins: plain programs that let the project's code run without the real machines.
+' Each subcommand listens on 127.0.0.1 and acts only on what it is sent or told on its command line.
+'   printer --port N --out FILE     network label printer: appends every job it receives to FILE
+Module Program
+
+    Function Main(args As String()) As Integer
+        If args.Length = 0 Then
+            Console.Error.WriteLine("usage: Devices printer --port N --out FILE")
+            Return 2
+        End If
+        Dim opts = Options(args)
+        Select Case args(0)
+            Case "printer" : NetworkPrinter.Run(CInt(Opt(opts, "port", "9100")), Opt(opts, "out", "printer.out"))
+            Case Else
+                Console.Error.WriteLine("unknown device '" & args(0) & "'")
+                Return 2
+        End Select
+        Return 0
+    End Function
+
+    Function Options(args As String()) As Dictionary(Of String, String)
+        Dim dic As New Dictionary(Of String, String)
+        For i = 1 To args.Length - 1
+            If args(i).StartsWith("--") Then dic(args(i).Substring(2)) = If(i + 1 < args.Length, args(i + 1), "")
+        Next
+        Return dic
+    End Function
+
+    Function Opt(dic As Dictionary(Of String, String), strName As String, strDefault As String) As String
+        Return If(dic.ContainsKey(strName), dic(strName), strDefault)
+    End Function
+
+End Module
