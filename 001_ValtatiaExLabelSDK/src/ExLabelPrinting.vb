@@ -217,7 +217,7 @@ Public Class ExLabelPrinting
         ' lower intDpi through its ByRef parameter, and that lowered value is what the
         ' document below receives.
         Dim lstByteArray As List(Of Byte()) = GetLabelBitmapBytes(Nothing, intDpi, objWindowsPrintJob.PrintOrientation, objThermalLabel, objThermalLabel.DataSource, objWindowsPrintJob.Copies, blnContainPageNumberVariable, False, "", "")
-        Using objPDocument As New LabelPrintDocument(objThermalLabel, intDpi, objWindowsPrintJob.PrintOrientation, strPrinterName = strPrinterName, strDocumentName, False)
+        Using objPDocument As New LabelPrintDocument(objThermalLabel, intDpi, objWindowsPrintJob.PrintOrientation, strPrinterName:=strPrinterName, strDocumentName:=strDocumentName, False)
             objPDocument.PrinterSettings.PrinterName = strPrinterName
             ' Copies are forced to 1 when the rendered pages already hold every copy. That is
             ' the case for counter labels without data, page-number labels (rows were

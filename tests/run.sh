@@ -1,0 +1,20 @@
+#!/usr/bin/env bash
+# Builds everything and runs the tests under Mono, with the services they need:
+# CUPS with the PDF printer "PDF" (writes each job as a PDF file into run/pdf).
+set -euo pipefail
+cd "$(dirname "$0")/.."
+root=$(pwd)
+mkdir -p run/pdf
+
+dotnet build Valtatia.sln -nologo -v q
+
+# CUPS and its PDF printer for the system-printer tests.
+pgrep -x cupsd >/dev/null || cupsd
+for i in $(seq 1 20); do lpstat -r >/dev/null 2>&1 && break; sleep 0.5; done
+sed -i "s|^#\?Out .*|Out $root/run/pdf|" /etc/cups/cups-pdf.conf
+lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
+lpadmin -d PDF
+export PRINTER_PDF_FOLDER="$root/run/pdf"
+
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+MONO_IOMAP=all mono "$runner" tests/Valtatia.Tests/bin/Debug/net48/Valtatia.Tests.dll -noshadow
