@@ -1,0 +1,132 @@
+' Stand-in for BCSLib.BCSCommunicationClass (Bizerba BCS communication): records of header and data
+' exchanged with the scale over TCP. A message is a 4-byte big-endian length, then UTF-8 text
+' "header" TAB "data". Error numbers as the callers read them: Send 1 = buffered, SendCheck 1 = sent,
+' Receive 2 = a record was read, 3 = none within the timeout, 8000000 = connection dropped.
+Imports System.Net.Sockets
+
+Namespace BCSLib
+
+    Public Class BCSCommunicationClass
+        Public Const ERR_BUFFERED As Integer = 1
+        Public Const ERR_RECEIVED As Integer = 2
+        Public Const ERR_NO_DATA As Integer = 3
+        Public Const ERR_DROPPED As Integer = 8000000
+
+        Private m_tcpClient As TcpClient
+        Private ReadOnly m_queReceived As New Queue(Of String())
+        Private ReadOnly m_objLock As New Object()
+        Private m_intHandle As Integer
+
+        ''' <summary>Raised with the handle of a record the scale sent by itself.</summary>
+        Public Event DataArrival(strHandle As String)
+
+        Public Sub Open(strHost As String, intPort As Integer, ByRef lErrno As Integer)
+            Try
+                m_tcpClient = New TcpClient(strHost, intPort)
+                Dim t As New Threading.Thread(AddressOf ReadLoop) With {.IsBackground = True}
+                t.Start(m_tcpClient)
+                lErrno = 0
+            Catch ex As SocketException
+                lErrno = ERR_DROPPED
+            End Try
+        End Sub
+
+        Public Sub Close()
+            If m_tcpClient IsNot Nothing Then m_tcpClient.Close()
+            m_tcpClient = Nothing
+        End Sub
+
+        Public Sub Send(strHeader As String, strData As String, ByRef strHandle As String, lTimeout As Integer, ByRef lErrno As Integer)
+            Try
+                Dim bytText = Text.Encoding.UTF8.GetBytes(strHeader & vbTab & strData)
+                Dim bytLen = BitConverter.GetBytes(Net.IPAddress.HostToNetworkOrder(bytText.Length))
+                Dim s = m_tcpClient.GetStream()
+                s.Write(bytLen, 0, 4)
+                s.Write(bytText, 0, bytText.Length)
+                m_intHandle += 1
+                strHandle = m_intHandle.ToString()
+                lErrno = ERR_BUFFERED
+            Catch ex As Exception
+                lErrno = ERR_DROPPED
+            End Try
+        End Sub
+
+        Public Sub SendCheck(strHandle As String, lTimeout As Integer, ByRef lErrno As Integer)
+            lErrno = If(m_tcpClient IsNot Nothing AndAlso m_tcpClient.Connected, ERR_BUFFERED, ERR_DROPPED)
+        End Sub
+
+        ''' <summary>Drops records received before the reply to the last send.</summary>
+        Public Sub Reset(strHandle As String)
+        End Sub
+
+        Public Sub Receive(ByRef strHeader As String, ByRef strData As String, strHandle As String, lTimeout As Integer, ByRef lErrno As Integer)
+            Dim datEnd = DateTime.Now.AddMilliseconds(lTimeout)
+            Do
+                SyncLock m_objLock
+                    If m_queReceived.Count > 0 Then
+                        Dim arr = m_queReceived.Dequeue()
+                        strHeader = arr(0) : strData = arr(1)
+                        lErrno = ERR_RECEIVED
+                        Return
+                    End If
+                End SyncLock
+                If m_tcpClient Is Nothing Then
+                    lErrno = ERR_DROPPED
+                    Return
+                End If
+                If DateTime.Now >= datEnd Then Exit Do
+                Threading.Thread.Sleep(10)
+            Loop
+            lErrno = ERR_NO_DATA
+        End Sub
+
+        Private Sub ReadLoop(objClient As Object)
+            Try
+                Dim s = CType(objClient, TcpClient).GetStream()
+                Do
+                    Dim bytLen = ReadExactly(s, 4)
+                    Dim strText = Text.Encoding.UTF8.GetString(ReadExactly(s, Net.IPAddress.NetworkToHostOrder(BitConverter.ToInt32(bytLen, 0))))
+                    Dim intTab = strText.IndexOf(vbTab)
+                    SyncLock m_objLock
+                        m_queReceived.Enqueue({strText.Substring(0, Math.Max(0, intTab)), If(intTab < 0, strText, strText.Substring(intTab + 1))})
+                    End SyncLock
+                    RaiseEvent DataArrival(m_intHandle.ToString())
+                Loop
+            Catch ex As Exception
+                m_tcpClient = Nothing
+            End Try
+        End Sub
+
+        Private Shared Function ReadExactly(s As IO.Stream, intCount As Integer) As Byte()
+            Dim arr(intCount - 1) As Byte
+            Dim intRead = 0
+            While intRead < intCount
+                Dim n = s.Read(arr, intRead, intCount - intRead)
+                If n = 0 Then Throw New IO.EndOfStreamException()
+                intRead += n
+            End While
+            Return arr
+        End Function
+    End Class
+
+End Namespace
+
+Namespace BCTFUNCTIONSLib
+
+    Public Interface Tools
+        Sub ConvertWeightToBxNet(strWeight As String, strDecimalSeparator As String, strUnit As String, ByRef strResult As String)
+    End Interface
+
+    ''' <summary>Stand-in for BCTFUNCTIONSLib.ToolsClass (Bizerba conversion functions).</summary>
+    Public Class ToolsClass
+        Implements Tools
+
+        ''' <summary>A weight in the given unit to the scale's form: whole grams, e.g. "1.250" kg gives "1250".</summary>
+        Public Sub ConvertWeightToBxNet(strWeight As String, strDecimalSeparator As String, strUnit As String, ByRef strResult As String) Implements Tools.ConvertWeightToBxNet
+            Dim decWeight = Decimal.Parse(strWeight.Replace(strDecimalSeparator, "."), Globalization.CultureInfo.InvariantCulture)
+            Dim decGrams = If(strUnit.ToLower() = "kg", decWeight * 1000D, decWeight)
+            strResult = Math.Round(decGrams).ToString("0")
+        End Sub
+    End Class
+
+End Namespace
