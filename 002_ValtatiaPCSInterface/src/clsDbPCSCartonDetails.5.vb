@@ -18,7 +18,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] = @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataRowLike(
+    Friend Shared Function GetDataRowLike(
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
                     As clsDbPCSCartonDetails.clsDrPCSCartonDetails
@@ -128,7 +128,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' <param name="guidCartonDetailsID">Primary key value(s)</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Friend Overloads Shared Function GetDataRow(
+    Friend Shared Function GetDataRow(
             ByVal scConnection As SqlConnection,
             ByVal guidCartonDetailsID As System.Guid) _
                     As clsDbPCSCartonDetails.clsDrPCSCartonDetails
@@ -191,7 +191,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Friend Overloads Shared Function GetDataTable(
+    Friend Shared Function GetDataTable(
                     ByVal scConnection As SqlConnection) As clsDbPCSCartonDetails.clsDtPCSCartonDetails
 
         ' dtTable is assigned only inside the Try, and every failure path throws. The Return
@@ -240,7 +240,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' <param name="strOrderBy">Field name(s) to sort by</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Friend Overloads Shared Function GetDataTableSort(
+    Friend Shared Function GetDataTableSort(
         ByVal strOrderBy As String,
         ByVal scConnection As SqlConnection) As clsDbPCSCartonDetails.clsDtPCSCartonDetails
 
@@ -296,7 +296,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] = @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTable(
+    Friend Shared Function GetDataTable(
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
                     As clsDbPCSCartonDetails.clsDtPCSCartonDetails
@@ -374,7 +374,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] = @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTableSort(
+    Friend Shared Function GetDataTableSort(
             ByVal strOrderBy As String,
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
@@ -452,7 +452,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] LIKE @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTableLike(
+    Friend Shared Function GetDataTableLike(
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
                     As clsDbPCSCartonDetails.clsDtPCSCartonDetails
@@ -535,7 +535,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] LIKE @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTableLikeSort(
+    Friend Shared Function GetDataTableLikeSort(
             ByVal strOrderBy As String,
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
@@ -618,7 +618,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' <param name="guidCartonDetailsID">Primary key value(s)</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Friend Overloads Shared Function GetDataTable(
+    Friend Shared Function GetDataTable(
         ByVal scConnection As SqlConnection,
         ByVal guidCartonDetailsID As System.Guid) _
                 As clsDbPCSCartonDetails.clsDtPCSCartonDetails
@@ -671,7 +671,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' <param name="guidCartonDetailsID">Primary key value(s)</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Friend Overloads Shared Function GetDataTableSort(
+    Friend Shared Function GetDataTableSort(
         ByVal strOrderBy As String,
         ByVal scConnection As SqlConnection,
         ByVal guidCartonDetailsID As System.Guid) _
@@ -722,7 +722,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Friend Overloads Shared Function GetDataSet(
+    Friend Shared Function GetDataSet(
                     ByVal scConnection As SqlConnection) As clsDsPCSCartonDetails
 
         ' dsData is assigned only inside the Try, so a failure never returns a partly built
@@ -771,7 +771,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' <param name="strOrderBy">Field name(s) to sort by</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Friend Overloads Shared Function GetDataSetSort(
+    Friend Shared Function GetDataSetSort(
         ByVal strOrderBy As String,
         ByVal scConnection As SqlConnection) As clsDsPCSCartonDetails
 
@@ -824,7 +824,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] = @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataSet(
+    Friend Shared Function GetDataSet(
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
                     As clsDsPCSCartonDetails
@@ -900,7 +900,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] = @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataSetSort(
+    Friend Shared Function GetDataSetSort(
             ByVal strOrderBy As String,
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
@@ -976,7 +976,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
     ''' Parameter tags (e.g. ...WHERE [Tag1]=@Param1 AND [Tag2] LIKE @Param2...) 
     ''' created from names of passed parameters following @ symbol 
     ''' </remarks>
-    Friend Overloads Shared Function GetDataSetLike(
+    Friend Shared Function GetDataSetLike(
             ByVal scConnection As SqlConnection,
             ParamArray aspParams() As SqlParameter) _
                     As clsDsPCSCartonDetails

@@ -7,20 +7,6 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 	'Allowed sort expressions: column names, optionally bracketed, each with an optional ASC/DESC
 	Private Shared ReadOnly s_reOrderBy As New Regex("^\s*\[?\w+\]?(\s+(ASC|DESC))?(\s*,\s*\[?\w+\]?(\s+(ASC|DESC))?)*\s*$", RegexOptions.IgnoreCase)
 
-	''' <summary>
-	''' Returns the sort text unchanged once it matches. It is spliced into the SQL as text because
-	''' SQL Server will not accept a parameter as a column name in ORDER BY.
-	''' </summary>
-	Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-		' Nothing and the empty string are both rejected, because the pattern needs at least one
-		' word character. Every Sort overload therefore needs a real sort expression. The pattern
-		' must match the whole string: "[KPIPercentage] desc, KPIPercentageID" passes, but any
-		' text containing a semicolon, quote or parenthesis does not.
-		If strOrderBy Is Nothing OrElse Not s_reOrderBy.IsMatch(strOrderBy) Then
-			Throw New ApplicationException("Invalid sort order: " & strOrderBy)
-		End If
-		Return strOrderBy
-	End Function
 
 #Region "Query Functions Returning DataTable"
 

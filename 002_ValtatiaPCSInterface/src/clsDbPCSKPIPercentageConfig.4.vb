@@ -84,7 +84,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves single DataRow (passing already open connection)
     ' @returns Single DataRow, or null if no records found
-    Friend Overloads Shared Function GetDataRow( _
+    Friend Shared Function GetDataRow( _
             ByVal scConnection As SqlConnection _
         ) As DataRow
 
@@ -127,7 +127,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves DataRow (passing already open connection)
     ' @returns Single DataRow, or null if no records found
-    Friend Overloads Shared Function GetDataRow( _
+    Friend Shared Function GetDataRow( _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _
         ) As DataRow
@@ -188,7 +188,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves single DataRow (passing already open connection)
     ' @returns Single DataRow, or null if no records found
-    Friend Overloads Shared Function GetDataRowLike( _
+    Friend Shared Function GetDataRowLike( _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _
         ) As DataRow
@@ -251,7 +251,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves single DataRow
     ' @returns Single DataRow, or null if no records found
-    Friend Overloads Shared Function GetDataRow( _
+    Friend Shared Function GetDataRow( _
             ByVal scConnection As SqlConnection, _
             ByVal intKPIPercentageID As Int32 _
         ) As DataRow
@@ -297,7 +297,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTable( _
+    Friend Shared Function GetDataTable( _
             ByVal scConnection As SqlConnection _
         ) As DataTable
 
@@ -331,7 +331,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table, sorted (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTableSort( _
+    Friend Shared Function GetDataTableSort( _
             ByVal strOrderBy As String, _
             ByVal scConnection As SqlConnection _
         ) As DataTable
@@ -367,7 +367,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTable( _
+    Friend Shared Function GetDataTable( _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _
         ) As DataTable
@@ -420,7 +420,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table, sorted (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTableSort( _
+    Friend Shared Function GetDataTableSort( _
             ByVal strOrderBy As String, _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _
@@ -474,7 +474,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTableLike( _
+    Friend Shared Function GetDataTableLike( _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _
         ) As DataTable
@@ -530,7 +530,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table, sorted (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTableLikeSort( _
+    Friend Shared Function GetDataTableLikeSort( _
             ByVal strOrderBy As String, _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _
@@ -590,7 +590,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves qualifying columns for any one row (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTable( _
+    Friend Shared Function GetDataTable( _
             ByVal scConnection As SqlConnection, _
             ByVal intKPIPercentageID As Int32 _
         ) As DataTable
@@ -626,7 +626,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves qualifying columns for any one row, sorted (passing already open connection)
     ' @returns Single DataTable
-    Friend Overloads Shared Function GetDataTableSort( _
+    Friend Shared Function GetDataTableSort( _
             ByVal strOrderBy As String, _
             ByVal scConnection As SqlConnection, _
             ByVal intKPIPercentageID As Int32 _
@@ -667,7 +667,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table (passing already open connection)
     ' @returns DataSet
-    Friend Overloads Shared Function GetDataSet( _
+    Friend Shared Function GetDataSet( _
             ByVal scConnection As SqlConnection _
         ) As DataSet
 
@@ -699,7 +699,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table, sorted (passing already open connection)
     ' @returns DataSet
-    Friend Overloads Shared Function GetDataSetSort( _
+    Friend Shared Function GetDataSetSort( _
             ByVal strOrderBy As String, _
             ByVal scConnection As SqlConnection _
         ) As DataSet
@@ -733,7 +733,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table (passing already open connection)
     ' @returns DataSet
-    Friend Overloads Shared Function GetDataSet( _
+    Friend Shared Function GetDataSet( _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _
         ) As DataSet
@@ -786,7 +786,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 
     ' @function Retrieves entire table, sorted (passing already open connection)
     ' @returns DataSet
-    Friend Overloads Shared Function GetDataSetSort( _
+    Friend Shared Function GetDataSetSort( _
             ByVal strOrderBy As String, _
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter _

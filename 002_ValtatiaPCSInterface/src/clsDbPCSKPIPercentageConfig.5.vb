@@ -1009,28 +1009,6 @@ Partial Friend NotInheritable Class clsDbPCSKPIPercentageConfig
 #Region " Private methods "
 
     ' Accept only column names, optionally qualified, with ASC or DESC, separated by commas.
-    Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        ' The sort text is put into the SQL as plain text, not as a parameter, so it must
-        ' match this pattern before it is used. The pattern allows a name with optional
-        ' brackets, one optional dotted qualifier, and an optional ASC or DESC. For example
-        ' "[KPIPercentage] DESC, KPIPercentageID" passes, while "KPIPercentage DESC; SELECT 1"
-        ' and "Colour Code" are rejected.
-        Const strColumn As String = "\[?\w+\]?(\.\[?\w+\]?)?(\s+(ASC|DESC))?"
-        ' Nothing is rejected here, so callers never get a bare "ORDER BY " with nothing after
-        ' it. The ^ and $ anchors mean the whole string must match, not just its start.
-        ' IgnoreCase lets "asc" and "Desc" through, and spaces around the commas are allowed.
-        If strOrderBy Is Nothing OrElse _
-                Not Regex.IsMatch(strOrderBy, "^\s*" & strColumn & "(\s*,\s*" & strColumn & ")*\s*$", RegexOptions.IgnoreCase) Then
-            ' Every caller runs this inside its own Try, so this exception reaches callers
-            ' wrapped in that caller's ApplicationException, with this one as InnerException.
-            ' An empty string fails the same way as Nothing, because each name needs at least
-            ' one word character.
-            Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
-        End If
-        ' The text is returned exactly as given, surrounding whitespace included; the check
-        ' only accepts or rejects it and never rewrites it.
-        Return strOrderBy
-    End Function
 
 #End Region     ' End of Private Methods
 

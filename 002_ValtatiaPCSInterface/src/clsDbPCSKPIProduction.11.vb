@@ -13,20 +13,6 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
         "^\s*(\[[^\[\]]+\]|\w+)(\.(\[[^\[\]]+\]|\w+))?(\s+(ASC|DESC))?(\s*,\s*(\[[^\[\]]+\]|\w+)(\.(\[[^\[\]]+\]|\w+))?(\s+(ASC|DESC))?)*\s*$", _
         RegexOptions.IgnoreCase)
 
-    ''' <summary>
-    ''' Returns the ORDER BY list if it only holds column names with an optional ASC or DESC.
-    ''' </summary>
-    Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        ' The Nothing test comes first because Regex.IsMatch throws ArgumentNullException on
-        ' Nothing, so both cases raise ArgumentException here. Inside the Fill methods that
-        ' exception is then wrapped in ApplicationException.
-        If strOrderBy Is Nothing OrElse Not rxOrderBy.IsMatch(strOrderBy) Then
-            Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-        End If
-        ' The text is returned unchanged, with its outer spaces, and is pasted straight into the
-        ' statement.
-        Return strOrderBy
-    End Function
 
     ''' <summary>
     ''' Populates a DataSet with table data.

@@ -16,7 +16,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <param name="scConnection">A connection to the database.</param>
     ''' <param name="lngProductionID">The unique key to match against for the row to update in the table.</param>
     ''' <param name="aspParams">The columns to update.</param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal lngProductionID As Long, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal lngProductionID As Long, ByVal ParamArray aspParams() As SqlParameter)
         ' Runs on the caller's connection, which must already be open; this method never opens or
         ' closes it. No transaction is set on the command, so this overload cannot run while the
         ' connection has a pending local transaction; the overload taking stTransaction covers
@@ -99,7 +99,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <param name="strDailyUpTimeActual">The value to set for the column "DailyUpTimeActual".</param>
     ''' <param name="guidProductSelectionGUID">The value to set for the column "ProductSelectionGUID".</param>
     ''' <param name="dtCreatedDate">The value to set for the column "CreatedDate".</param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, _
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, _
                                        ByVal stTransaction As SqlTransaction, _
                                        ByVal lngProductionID As Long, _
                                        ByVal strTransactionPC As String, _
@@ -259,7 +259,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <param name="scConnection">A connection to the database.</param>
     ''' <param name="stTransaction">A transaction object you are involved in.</param>
     ''' <param name="drRow">The data row containing the original data and the values to update.</param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, _
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, _
                                        ByVal stTransaction As SqlTransaction, _
                                        ByVal drRow As DataRow)
         ' Every value, including the key, is read from drRow by column name. The row must
@@ -325,7 +325,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <param name="stTransaction">A transaction object you are involved in.</param>
     ''' <param name="lngProductionID">The unique key to match against for the row to update in the table.</param>
     ''' <param name="aspParams">The columns to update.</param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, _
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, _
                                        ByVal stTransaction As SqlTransaction, _
                                        ByVal lngProductionID As Long, _
                                        ByVal ParamArray aspParams() As SqlParameter)
@@ -374,7 +374,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <summary>
     ''' Returns the first row of table "KPIProduction", or Nothing if the table is empty.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow() As DataRow
+    Friend Shared Function GetDataRow() As DataRow
         ' No ORDER BY is given, so the server returns rows in no fixed order and which row comes
         ' first is not guaranteed. The whole table is read just to take one row.
         Dim drRow As DataRow = Nothing
@@ -412,7 +412,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' Returns the first row of table "KPIProduction" matching all given column parameters exactly.
     ''' </summary>
     ''' <param name="aspParams">The columns to match.</param>
-    Friend Overloads Shared Function GetDataRow(ByVal ParamArray aspParams() As SqlParameter) As DataRow
+    Friend Shared Function GetDataRow(ByVal ParamArray aspParams() As SqlParameter) As DataRow
         Dim drRow As DataRow = Nothing
         Try
             ' Build select SQL statement.
@@ -522,7 +522,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' Returns the row of table "KPIProduction" with the given ProductionID, or Nothing if not found.
     ''' </summary>
     ''' <param name="lngProductionID">The unique key of the row.</param>
-    Friend Overloads Shared Function GetDataRow(ByVal lngProductionID As Long) As DataRow
+    Friend Shared Function GetDataRow(ByVal lngProductionID As Long) As DataRow
         Dim drRow As DataRow = Nothing
         Try
             ' Build select SQL statement.

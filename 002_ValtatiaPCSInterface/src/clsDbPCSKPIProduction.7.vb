@@ -4,26 +4,6 @@ Imports System.Text.RegularExpressions
 Partial Friend NotInheritable Class clsDbPCSKPIProduction
 
 #Region "Order by check"
-    ''' <summary>
-    ''' Check that the "order by" clause only holds column names, optionally followed by ASC or DESC, separated by commas
-    ''' </summary>
-    ''' <param name="strOrderBy">The "order by" clause</param>
-    ''' <returns>The unchanged "order by" clause</returns>
-    Private Shared Function CheckKPIProductionOrderBy(strOrderBy As String) As String
-        ' One sort item is a bracketed name (any characters except "]") or a run of letters,
-        ' digits and underscores. It may be dotted into parts such as [dbo].[KPIProduction] and
-        ' may end in ASC or DESC. Because \w also matches digits, a column ordinal such as "2
-        ' DESC" passes as well.
-        Const strIdent As String = "(?:\[[^\]]+\]|\w+)(?:\.(?:\[[^\]]+\]|\w+))*(?:\s+(?:ASC|DESC))?"
-        ' The anchors force the whole string to match. "[CreatedDate] DESC, ProductCode" passes,
-        ' while "ProductCode DESC, LEN(ProductCode)" or an empty or blank string fails. A Nothing
-        ' argument is rejected before the regex runs. IgnoreCase lets "asc" and "desc" pass in
-        ' lower case.
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*" & strIdent & "(?:\s*,\s*" & strIdent & ")*\s*$", RegexOptions.IgnoreCase) Then
-            Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-        End If
-        Return strOrderBy
-    End Function
 #End Region
 
 #Region "GetDataSet"

@@ -30,7 +30,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' This method returns a data row from the table, instead of a data 
     ''' table, since the search criteria should be selecting only one row.
     ''' </remarks>
-    Friend Shared Overloads Function GetDataRowLike _
+    Friend Shared Function GetDataRowLike _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
              ByVal ParamArray aspParams As SqlParameter() _
@@ -125,7 +125,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' This method returns a data row from the table, instead of a data 
     ''' table, since the search criteria should be selecting only one row.
     ''' </remarks>
-    Friend Shared Overloads Function GetDataRow _
+    Friend Shared Function GetDataRow _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
              ByVal lngProductionID As Long _
@@ -189,7 +189,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' lead to a possible Out Of Memory Exception if the table contains thousands 
     ''' of records.
     ''' </remarks>
-    Friend Shared Overloads Function GetDataTable _
+    Friend Shared Function GetDataTable _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction _
              ) As DataTable
@@ -239,7 +239,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' lead to a possible Out Of Memory Exception if the table contains thousands 
     ''' of records.
     ''' </remarks>
-    Friend Shared Overloads Function GetDataTableSort _
+    Friend Shared Function GetDataTableSort _
             (ByVal strOrderBy As String, _
              ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction _
@@ -293,7 +293,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <returns>Returns a DataTable object from the resultant records 
     ''' only containing the records that match the parameters 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataTable _
+    Friend Shared Function GetDataTable _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
              ByVal ParamArray aspParams As SqlParameter() _
@@ -369,7 +369,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <returns>Returns a DataTable object from the resultant records 
     ''' only containing the records that match the parameters 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataTableSort _
+    Friend Shared Function GetDataTableSort _
             (ByVal strOrderBy As String, _
              ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
@@ -450,7 +450,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <returns>Returns a DataTable object from the resultant records 
     ''' only containing the records that match the parameters 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataTableLike _
+    Friend Shared Function GetDataTableLike _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
              ByVal ParamArray aspParams As SqlParameter() _
@@ -535,7 +535,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <returns>Returns a DataTable object from the resultant records 
     ''' only containing the records that match the parameters 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataTableLikeSort _
+    Friend Shared Function GetDataTableLikeSort _
             (ByVal strOrderBy As String, _
              ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
@@ -612,7 +612,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <returns>Returns a DataTable object from the resultant records 
     ''' only containing the records that match the key 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataTable _
+    Friend Shared Function GetDataTable _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
              ByVal lngProductionID As Long _
@@ -663,7 +663,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <returns>Returns a DataTable object from the resultant records 
     ''' only containing the records that match the key 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataTableSort _
+    Friend Shared Function GetDataTableSort _
             (ByVal strOrderBy As String, _
              ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
@@ -708,7 +708,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <param name="stTransaction">Sql transaction class.</param>
     ''' <returns>Returns a DataSet object from the resultant records 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataSet _
+    Friend Shared Function GetDataSet _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction _
              ) As DataSet
@@ -749,7 +749,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' <param name="stTransaction">Sql transaction class.</param>
     ''' <returns>Returns a DataSet object from the resultant records 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataSetSort _
+    Friend Shared Function GetDataSetSort _
             (ByVal strOrderBy As String, _
              ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction _
@@ -798,7 +798,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' </param>
     ''' <returns>Returns a DataSet object from the resultant records 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataSet _
+    Friend Shared Function GetDataSet _
             (ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _
              ByVal ParamArray aspParams As SqlParameter() _
@@ -867,7 +867,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' </param>
     ''' <returns>Returns a DataSet object from the resultant records 
     ''' using a SqlDataAdapter's Fill function.</returns>
-    Friend Shared Overloads Function GetDataSetSort _
+    Friend Shared Function GetDataSetSort _
             (ByVal strOrderBy As String, _
              ByVal scConnection As SqlConnection, _
              ByVal stTransaction As SqlTransaction, _

@@ -14,7 +14,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' that should be updated. Make sure that the variable names start with the @ prefix (e.g. @X); the column names are 
     ''' enclosed by brackets (e.g. [X] = @X). E.g.: Call clsDbPCSKPIReasonList.Update(scConnection, intMasterID, New SqlParameter("@X", strX), New SqlParameter("@Y", strY)). 
     ''' </param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal intReasonID As Integer, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal intReasonID As Integer, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Each parameter name becomes both the column name and the placeholder, so "@X" yields
         ' "[X] = @X". Names must match columns of KPIReasonList.
@@ -81,7 +81,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' <param name="intReasonID">Specifies the value of the key column of the record to update.</param>
     ''' <param name="strReasonDescription">Specifies the value of the ReasonDescription column.</param>
     ''' <param name="blnReasonActive">Specifies the value of the ReasonActive column.</param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intReasonID As Integer, ByVal strReasonDescription As String, ByVal blnReasonActive As Nullable(Of Boolean))
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intReasonID As Integer, ByVal strReasonDescription As String, ByVal blnReasonActive As Nullable(Of Boolean))
 
         ' All columns are overwritten, so callers must pass current values for fields they do not
         ' mean to change.
@@ -131,7 +131,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' <param name="stTransaction">An existing transaction.</param>
     ''' <param name="drRow">A <see cref="System.Data.DataRow">data row</see> containing the values of a <see cref="clsDbPCSKPIReasonList"></see> object
     ''' that should be updated in the database.</param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal drRow As DataRow)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal drRow As DataRow)
 
         ' The row must contain columns named ReasonID, ReasonDescription and ReasonActive. A
         ' missing column makes the DataRow indexer throw, and that is wrapped below.
@@ -172,7 +172,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' that should be updated. Make sure that the variable names start with the @ prefix (e.g. @X); the column names are 
     ''' enclosed by brackets (e.g. [X] = @X). E.g.: Call clsDbPCSKPIReasonList.Update(scConnection, stTransaction, intMasterID, New SqlParameter("@X", strX), New SqlParameter("@Y", strY)). 
     ''' </param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intReasonID As Integer, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intReasonID As Integer, ByVal ParamArray aspParams() As SqlParameter)
 
         ' This behaves the same as the overload without a transaction, except the command is
         ' enlisted in stTransaction.
@@ -217,7 +217,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' Retrieves the first row of a table into a data row.
     ''' </summary>
     ''' <returns>First row of the <see cref="clsDbPCSKPIReasonList"></see> table, or Nothing if table is empty.</returns>
-    Friend Overloads Shared Function GetDataRow() As DataRow
+    Friend Shared Function GetDataRow() As DataRow
 
         ' This opens and closes its own connection from g_strConnectionString and ignores any
         ' caller transaction.
@@ -267,7 +267,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' <param name="aspParams">Specifies the filter expression that restricts the rows returned by the SQL statement. 
     ''' Only columns should be specified as parameters names, and the parameter names should start with the @ prefix (e.g. @MyCol for [MyCol] = @MyCol).</param>
     ''' <returns>First row of the <see cref="clsDbPCSKPIReasonList"></see> table, or Nothing if table is empty.</returns>
-    Friend Overloads Shared Function GetDataRow(ByVal ParamArray aspParams() As SqlParameter) As DataRow
+    Friend Shared Function GetDataRow(ByVal ParamArray aspParams() As SqlParameter) As DataRow
 
         ' Each parameter adds an equality test, and the tests are joined with AND. For example,
         ' @ReasonActive and @ReasonID give "WHERE [ReasonActive] = @ReasonActive AND [ReasonID] =
@@ -340,7 +340,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' Only columns should be specified as parameters names, and the parameter names should start with the @ prefix (e.g. @MyCol for [MyCol] LIKE @MyCol).</param>
     ''' <returns>First row of the <see cref="clsDbPCSKPIReasonList"></see> table, or Nothing if table is empty.</returns>
     ''' <remarks>Values provided for String parameters must include wildcard characters.</remarks>
-    Friend Overloads Shared Function GetDataRowLike(ByVal ParamArray aspParams() As SqlParameter) As DataRow
+    Friend Shared Function GetDataRowLike(ByVal ParamArray aspParams() As SqlParameter) As DataRow
 
         ' The comparison operator depends on the runtime type of each parameter's Value, not on
         ' its SqlDbType.
@@ -410,7 +410,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' </summary>
     ''' <param name="intReasonID">Specifies the value of the key column of the record to retrieve.</param>
     ''' <returns>Row of the <see cref="clsDbPCSKPIReasonList"></see> table that has the specified value as key, or Nothing if the record does not exist.</returns>
-    Friend Overloads Shared Function GetDataRow(ByVal intReasonID As Integer) As DataRow
+    Friend Shared Function GetDataRow(ByVal intReasonID As Integer) As DataRow
 
         Dim strSQL As String
         Dim drRow As DataRow = Nothing
@@ -458,7 +458,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     '''  Retrieves a <see cref="clsDbPCSKPIReasonList"></see> table into a data table.
     ''' </summary>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table.</returns>
-    Friend Overloads Shared Function GetDataTable() As DataTable
+    Friend Shared Function GetDataTable() As DataTable
 
         ' The table is named "KPIReasonList" and has the columns ReasonID, ReasonDescription and
         ' ReasonActive. It is empty, not Nothing, when the table has no records.
@@ -500,7 +500,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' </summary>
     ''' <param name="strOrderBy">Specifies the expression and direction—ascending or descending—used to sort rows.</param>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table.</returns>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String) As DataTable
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As DataTable
 
         Dim strSQL As String
         Dim dtTable As DataTable
@@ -542,7 +542,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' <param name="aspParams">Specifies the filter expression that restricts the rows returned by the SQL statement. 
     ''' Only columns should be specified as parameters names, and the parameter names should start with the @ prefix (e.g. @MyCol for [MyCol] = @MyCol).</param>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table.</returns>
-    Friend Overloads Shared Function GetDataTable(ByVal ParamArray aspParams() As SqlParameter) As DataTable
+    Friend Shared Function GetDataTable(ByVal ParamArray aspParams() As SqlParameter) As DataTable
 
         ' Each parameter adds "[Column] = @Column", joined with AND. With no parameters every row
         ' is returned.
@@ -602,7 +602,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' <param name="aspParams">Specifies the filter expression that restricts the rows returned by the SQL statement. 
     ''' Only columns should be specified as parameters names, and the parameter names should start with the @ prefix (e.g. @MyCol for [MyCol] = @MyCol).</param>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table.</returns>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As DataTable
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As DataTable
 
         ' The WHERE clause is built from aspParams first, and ORDER BY is appended after it. That
         ' order is required by the SQL grammar.
@@ -663,7 +663,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' Only columns should be specified as parameters names, and the parameter names should start with the @ prefix (e.g. @MyCol for [MyCol] LIKE @MyCol).</param>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table.</returns>
     ''' <remarks>Values provided for String parameters must include wildcard characters.</remarks>
-    Friend Overloads Shared Function GetDataTableLike(ByVal ParamArray aspParams() As SqlParameter) As DataTable
+    Friend Shared Function GetDataTableLike(ByVal ParamArray aspParams() As SqlParameter) As DataTable
 
         ' A string Value uses LIKE with caller-supplied wildcards. Any other type uses "=". All
         ' tests are joined with AND.
@@ -727,7 +727,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' Only columns should be specified as parameters names, and the parameter names should start with the @ prefix (e.g. @MyCol for [MyCol] LIKE @MyCol).</param>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table.</returns>
     ''' <remarks>Values provided for String parameters must include wildcard characters.</remarks>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As DataTable
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As DataTable
 
         ' This is the same as GetDataTableLike with strOrderBy appended after the WHERE clause.
         ' strOrderBy must be a valid ORDER BY list.
@@ -792,7 +792,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' </summary>
     ''' <param name="intReasonID">Specifies the value of the key column of the record to retrieve.</param>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table with the record that has the specified value as key.</returns>
-    Friend Overloads Shared Function GetDataTable(ByVal intReasonID As Integer) As DataTable
+    Friend Shared Function GetDataTable(ByVal intReasonID As Integer) As DataTable
 
         ' The result is an empty table, not Nothing, when no record has this ID.
         Dim strSQL As String
@@ -836,7 +836,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' <param name="strOrderBy">Specifies the expression and direction—ascending or descending—used to sort rows.</param>
     ''' <param name="intReasonID">Specifies the value of the key column of the record to retrieve.</param>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table with the record that has the specified value as key.</returns>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal intReasonID As Integer) As DataTable
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal intReasonID As Integer) As DataTable
 
         ' The WHERE filter on ReasonID comes before the appended ORDER BY text, which must still
         ' be a valid ORDER BY list.
@@ -877,7 +877,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' Retrieves a <see cref="clsDbPCSKPIReasonList"></see> table.
     ''' </summary>
     ''' <returns>A <see cref="clsDbPCSKPIReasonList"></see> table.</returns>
-    Friend Overloads Shared Function GetDataSet() As DataSet
+    Friend Shared Function GetDataSet() As DataSet
 
         ' The data set holds a single table named "KPIReasonList", filled with all rows and no
         ' filter or sort.

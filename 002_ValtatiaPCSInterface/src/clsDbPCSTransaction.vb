@@ -197,7 +197,7 @@ Public Class clsDbPCSTransaction
             ' days, formatted without a time, so the stored expiry date falls at midnight. An
             ' offset of 5 gives five days after packing.
             objProduct.CurrentPackedOnDate = Date.Now
-            objProduct.CurrentExpiryDate = Format(objProduct.CurrentPackedOnDate.AddDays(CDouble(objProduct.CurrentOffset)), "dd-MMM-yyyy")
+            objProduct.CurrentExpiryDate = Format(objProduct.CurrentPackedOnDate.AddDays(CDbl(objProduct.CurrentOffset)), "dd-MMM-yyyy")
 
             'change the currentpackedondate so that it can be updated to database
 

@@ -140,12 +140,12 @@ Public Class clsEsperaListener
                         ' This loop repeats so that several packets arriving in one read are
                         ' each posted. An incomplete packet stays in m_sbBuffer for the next
                         ' read.
-                        lngStartPos = strBuffer.IndexOf(ControlChars.Stx)
+                        lngStartPos = strBuffer.IndexOf(ChrW(2))
                         If lngStartPos < 0 Then Exit While
 
                         ' Etx is searched from the Stx position, so an Etx that comes before
                         ' the first Stx does not end a packet.
-                        lngEndPos = strBuffer.IndexOf(ControlChars.Etx, lngStartPos)
+                        lngEndPos = strBuffer.IndexOf(ChrW(3), lngStartPos)
                         If lngEndPos < 0 Then Exit While
 
                         ' Enough data for a packet

@@ -7,7 +7,6 @@ Imports System.Configuration.ConfigurationSettings
 Imports Microsoft.ApplicationBlocks.Data
 Imports System.Data.SqlClient
 Imports System.Drawing.Printing
-Imports System.IO.File
 Imports System.Windows.Forms
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 

@@ -178,7 +178,7 @@ Partial Public Class frmMain
                 'Here we can decide if we want to use the Ean code for the ESPERA code
                 If UCase(ConfigurationManager.AppSettings("EsperaCodeFromEAN")) = "TRUE" Then
                     'We want the code to be EAN code last 5 digits and customercode no need to add leading zero
-                    g_lngCurrentEsperaCode = CLng(Right(g_lngCurrentEAN.ToString, 5) & g_lngCurrentCustomerOEMID.ToString)
+                    g_lngCurrentEsperaCode = CLng(Microsoft.VisualBasic.Right(g_lngCurrentEAN.ToString, 5) & g_lngCurrentCustomerOEMID.ToString)
                 Else
                     g_lngCurrentEsperaCode = CLng(g_lngCurrentEAN.ToString)
                 End If
@@ -502,7 +502,7 @@ Partial Public Class frmMain
 
             If UCase(ConfigurationManager.AppSettings("EsperaCodeFromEAN")) = "TRUE" Then
                 'We want the code to be EAN code last 5 digits and customercode no need to add leading zero
-                g_lngCurrentEsperaCode = CLng(Right(g_lngCurrentEAN.ToString, 5) & g_lngCurrentCustomerOEMID.ToString)
+                g_lngCurrentEsperaCode = CLng(Microsoft.VisualBasic.Right(g_lngCurrentEAN.ToString, 5) & g_lngCurrentCustomerOEMID.ToString)
             Else
                 g_lngCurrentEsperaCode = CLng(g_lngCurrentEAN.ToString)
             End If

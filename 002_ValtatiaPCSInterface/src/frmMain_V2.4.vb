@@ -358,7 +358,7 @@ Partial Public Class frmMain_V2
     Private Sub PrepareProductData()
         ' Prepare current product Ean or Pid from Product EAN
         If g_blnLabllerPIDFromEAN Then
-            m_ProductEntity.CurrentEsperaPrePID = clsMethods.ParseInteger(Right(m_ProductEntity.ProductEANBarcode.ToString(), g_intEsperaCodeFromEANLength), 0).ToString
+            m_ProductEntity.CurrentEsperaPrePID = clsMethods.ParseInteger(Microsoft.VisualBasic.Right(m_ProductEntity.ProductEANBarcode.ToString(), g_intEsperaCodeFromEANLength), 0).ToString
             m_ProductEntity.CurrentEsperaPID = CStr(CLng(m_ProductEntity.CurrentEsperaPrePID & g_lngCurrentCustomerOEMID.ToString()))
         Else
             m_ProductEntity.CurrentEsperaPrePID = m_ProductEntity.ProductCode

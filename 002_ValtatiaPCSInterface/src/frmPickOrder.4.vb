@@ -10,7 +10,6 @@ Imports UnifiedAutomation.UaBase
 Partial Public Class frmPickOrder
     Inherits Form
 
-    Delegate Sub LoadOrderDetailsPickByProductDelegate(ByVal lngProductID As Long, ByVal strOrderItemType As String, ByVal lngSelectedSMSOrderID As Long)
     ''' <summary>
     ''' Runs on the UI thread and fills the detail grid for one product. The line whose OrderID
     ''' matches lngSelectedSMSOrderID is selected; if none matches, the first line is used. Passing
@@ -121,7 +120,6 @@ Partial Public Class frmPickOrder
 
     End Sub
 
-    Delegate Sub UpdateOrderPickByProductDelegate()
     ''' <summary>
     ''' Refreshes the counters on the active product row from a fresh query. PROD is ORD minus
     ''' PICKED, so 12 ordered and 5 picked gives 7. Errors are silently ignored.
@@ -153,7 +151,6 @@ Partial Public Class frmPickOrder
         End Try
     End Sub
 
-    Delegate Sub RemainingTraysAlertDelegate()
     ''' <summary>
     ''' Runs on the UI thread and colours the active line by remaining trays. With an alert
     ''' threshold of 3, ORD 10 and PICK 8 leave 2, so the alert colour is used. A count of 0 or

@@ -3,10 +3,6 @@ Imports Valtatia.Logging
 Partial Public Class frmPickOrder
     Inherits System.Windows.Forms.Form
 
-    Private Const m_constSENDING_DATA_LABELLER_MACHINE As String = "Sending data to Labeller Machine. Please wait..."
-	Private Const m_constUPDATING_LABELLER_MACHINE As String = "Updating data at Labeller Machine. Please wait..."
-	Private Const m_constSTARTING_CONVEYOR_LABELLER_MACHINE As String = "Starting Labeller Machine's Conveyor. Please wait..."
-    Private Const m_constSTOPPING_CONVEYOR_LABELLER_MACHINE As String = "Stopping Labeller Machine's Conveyor. Please wait..."
 
 	Private Sub SelectProductCode(ByVal strProductCode As String, Optional blnCheckEnableRetailReady As Boolean = True)
 		Try

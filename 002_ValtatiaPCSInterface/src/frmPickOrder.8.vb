@@ -12,8 +12,6 @@ Partial Public Class frmPickOrder
     Inherits System.Windows.Forms.Form
 
 #Region "Constants"
-    Const m_constPRINT_CUSTOMER_LABEL As String = "Printing Customer Label. Please wait..."
-    Const m_constPRINT_FROZEN_LABEL As String = "Printing Frozen Label. Please wait..."
 #End Region
 
 #Region "Fields"
@@ -507,7 +505,7 @@ Partial Public Class frmPickOrder
             'Disconnect from Conveyor Controller
             DoDisconnect()
             'Save configuration and restart the application
-            g_AppSettings.AppMode = AppMode.PackingMode
+            g_AppSettings.AppMode = ApplicationMode.DefaultMode
             ' Settings are saved before Application.Restart so the new process starts in
             ' PackingMode.
             g_AppSettings.SaveSettings()

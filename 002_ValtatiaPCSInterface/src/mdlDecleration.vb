@@ -375,4 +375,39 @@ Module mdlDecleration
     '
     Public g_clsDisplayManager As clsDisplayManager
     '
+    ' MELTENEX: SMS company IDs whose orders use the code configuration and label format below.
+    Public g_lstMELTENEXCompanyIDs As New List(Of String)
+    Public g_strMELTENEXCodeConfigID As String = ""
+    Public g_strMELTENEXLabelFormatID As String = ""
+    '
+    ''' <summary>
+    ''' Customer OEM IDs (CustomerOEM table) that get their own label rows and printers.
+    ''' </summary>
+    Public Enum enumCustomer_OEM
+        KFL = 1
+        Luckins = 2
+        Heinemann = 3
+        Musgrave = 4
+        Meadows_Seafoods = 5
+        MELTENEX = 6
+        Woolworths = 7
+        Sainsbury = 8
+        Vinces_Foodservice = 9
+        Morrisons = 10
+        Waitrose = 11
+        FOL = 12
+    End Enum
+    '
+    ''' <summary>
+    ''' Product code configurations (fldCodeConfigID): which labeller layouts a product uses.
+    ''' </summary>
+    Public Enum ProductCodeConfig
+        ImageOnly = 1
+        NutrifactPanelOnly = 2
+        NutrifactPanelAndImage = 3
+        PrePackImageOnly = 4
+        PrePackNutrifactPanelOnly = 5
+        PrePackNutrifactPanelAndImage = 6
+    End Enum
+    '
 End Module

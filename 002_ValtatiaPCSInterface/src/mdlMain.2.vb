@@ -527,7 +527,7 @@ Partial Module mdlMain
 
             ' "hh" is a 12-hour clock without AM/PM, so morning and afternoon entries show the
             ' same times.
-            Logging.clsWriteLog2.strLogDetails = strLogString & "[" & Format(Now, "hh:mm:ss.ff") & "] Finished coyping CSV File to Espera machine..." & vbCrLf
+            clsWriteLog2.strLogDetails = strLogString & "[" & Format(Now, "hh:mm:ss.ff") & "] Finished coyping CSV File to Espera machine..." & vbCrLf
             m_myLog.WriteLog()
 
 

@@ -1,7 +1,7 @@
 Imports UnifiedAutomation.UaClient
 Imports UnifiedAutomation.UaBase
 Imports UnifiedAutomation.UaClient.MasterServer
-Imports Interop.BCSLib
+Imports BCSLib
 Imports System.Configuration
 Imports System.Threading
 Imports UnifiedAutomation.UaBase.Windows
