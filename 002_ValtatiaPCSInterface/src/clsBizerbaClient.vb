@@ -68,6 +68,23 @@ Public Class clsBizerbaClient
     '----------------------------------------------------------------------------------------------------'
     '   Disconnect                                                                                       '
     '----------------------------------------------------------------------------------------------------'
+    ''' <summary>
+    ''' Opens the BCS connection to the scale BizerbaDeviceName as BizerbaUserName; records the
+    ''' scale sends by itself arrive through OnDataArrival.
+    ''' </summary>
+    Public Sub Connect()
+        Dim lErrno As Integer = 0
+        Try
+            m_BCSCommunication = New BCSLib.BCSCommunicationClass
+            AddHandler m_BCSCommunication.DataArrival, AddressOf OnDataArrival
+            m_BCSCommunication.Open(BizerbaUserName, BizerbaDeviceName, lErrno)
+            If lErrno <> 0 Then m_BCSCommunication = Nothing
+            RaiseEvent ClientConnected(lErrno = 0)
+        Catch ex As Exception
+            RaiseEvent GotException(ex)
+        End Try
+    End Sub
+
     Public Sub Disconnect()
 
         Try

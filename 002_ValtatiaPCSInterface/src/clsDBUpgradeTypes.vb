@@ -85,7 +85,7 @@ Public Class UpgradeField
     Public ReadOnly Property DefaultValue As Object
     Public ReadOnly Property IsIdentity As Boolean
 
-    Public Sub New(strFieldName As String, objFieldType As SqlDbType, objSize As Object, intScale As Integer,
+    Public Sub New(strFieldName As String, objFieldType As SqlDbType, objSize As Object, Optional intScale As Integer = -1,
                    Optional blnIsPrimaryKey As Boolean = False, Optional blnAllowNull As Boolean = True,
                    Optional objDefaultValue As Object = Nothing, Optional blnIsIdentity As Boolean = False)
         FieldName = strFieldName

@@ -20,6 +20,14 @@ Public Class clsDatamaxPlusSDKHelper
     Private Const charLen = 256
 
     ''' <summary>
+    ''' Codes of the connection calls, as the SDK_RET_E values they are returned as: isConnected
+    ''' answers RET_OK for a device that is already connected.
+    ''' </summary>
+    Public Enum SDKReturnCode
+        Rc_SDK_Device_Already_Connected = SDK_RET_E.RET_OK
+    End Enum
+
+    ''' <summary>
     ''' Nothing is set up here. Every import is Shared and the DLL is loaded once per process, so
     ''' all instances of this class drive the same native library state.
     ''' </summary>

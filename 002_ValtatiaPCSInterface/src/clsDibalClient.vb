@@ -325,6 +325,22 @@ Public Class clsDibalClient
     End Sub
 
     ''' <summary>
+    ''' Procedure of the receiving thread, started with the scale to read: reads its registers and
+    ''' raises GotWeight for each weighed ticket until CancelMonitoringRegister is set.
+    ''' </summary>
+    Public Sub ThreadProc_Dibal(ByVal objScale As Object)
+        If TypeOf objScale Is DibalScale Then m_objDibalScale = CType(objScale, DibalScale)
+        ReceiveRegisters()
+    End Sub
+
+    ''' <summary>
+    ''' Same as ThreadProc_Dibal.
+    ''' </summary>
+    Public Sub ReadDibalSegment(ByVal objScale As Object)
+        ThreadProc_Dibal(objScale)
+    End Sub
+
+    ''' <summary>
     ''' Sends one register with sendCompleted 0 to this client's scale and returns the library's
     ''' reply, trimmed and upper-cased.
     ''' </summary>

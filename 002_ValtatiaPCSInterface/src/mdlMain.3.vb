@@ -15,6 +15,22 @@ Imports Valtatia.Logging
 Partial Module mdlMain
 
     ''' <summary>
+    ''' One call-up row of a PRODUCT table row, in the 31 columns of CreateEsperaProductHeaderCSVLine.
+    ''' lngProductCode is the call-up number and also the ingredient and nutrition text number, as
+    ''' in the rows of CreateEsperaIngredientsValueCSVLines and CreateEsperaNutritionValueCSVLines.
+    ''' </summary>
+    Public Function CreateEsperaProductValueCSVLines(lngProductCode As Long, dr As DataRow) As String
+        Dim strDescription As String() = SplitStringToRowsArray((dr("fldProductDescription") & "").Replace(vbCrLf, "").Replace(vbLf, ""), g_intLabelItemDescMaxLineLength)
+        Dim strPackage As String = dr("fldProductPackage") & ""
+        Dim strCode As String = lngProductCode.ToString()
+
+        CreateEsperaProductValueCSVLines = strCode & ",0,1,'" & strDescription(0) & "','" & strDescription(1) & "','" & strDescription(2) & "','" & strPackage & "',25,'0','" &
+            Format(clsMethods.ParseDecimal(dr("fldProductPrice"), 0D, -1), "0.00") & "','" & Format(clsMethods.ParseDecimal(dr("fldProductTareWeight"), 0D, -1), "0.000") & "',1," &
+            strCode & "," & strCode & ",'" & clsDbPCSProductExpiry.CheckBBD(dr("fldProductCode") & "", True, strPackage) & "',0,'Standard','1','0','0','0','0','0',10,1,'','',100,'" &
+            strCode & "','AR_KundenNr;','U/I'" & vbNewLine
+    End Function
+
+    ''' <summary>
     ''' The column order and count here must stay in step with CreateEsperaIngredientsValueCSVLines.
     ''' </summary>
     Public Function CreateEsperaIngredientsHeaderCSVLine()

@@ -20,9 +20,11 @@ Namespace BCSLib
         ''' <summary>Raised with the handle of a record the scale sent by itself.</summary>
         Public Event DataArrival(strHandle As String)
 
-        Public Sub Open(strHost As String, intPort As Integer, ByRef lErrno As Integer)
+        ''' <summary>Connects as strUser to the scale strDevice, named by its address "host:port".</summary>
+        Public Sub Open(strUser As String, strDevice As String, ByRef lErrno As Integer)
             Try
-                m_tcpClient = New TcpClient(strHost, intPort)
+                Dim arr = strDevice.Split(":"c)
+                m_tcpClient = New TcpClient(arr(0), CInt(arr(1)))
                 Dim t As New Threading.Thread(AddressOf ReadLoop) With {.IsBackground = True}
                 t.Start(m_tcpClient)
                 lErrno = 0

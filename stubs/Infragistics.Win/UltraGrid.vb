@@ -123,7 +123,20 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Property MinWidth As Integer
         Public Property MaxWidth As Integer
         Public Property Style As ColumnStyle
-        Public Property CellActivation As Activation = Activation.AllowEdit
+        Public Property DataType As Type = GetType(String)
+        Private m_objActivation As Activation = Activation.AllowEdit
+        Private m_blnActivationSet As Boolean
+
+        Public Property CellActivation As Activation
+            Get
+                Return m_objActivation
+            End Get
+            Set(value As Activation)
+                m_objActivation = value
+                m_blnActivationSet = True
+                Apply()
+            End Set
+        End Property
         Public Property SortIndicator As SortIndicator
         Public Property HeaderCheckBoxVisibility As HeaderCheckBoxVisibility
         Public Property CellAppearance As New Appearance()
@@ -185,7 +198,9 @@ Namespace Infragistics.Win.UltraWinGrid
             c.DefaultCellStyle.Format = m_strFormat
             If m_blnMultiLine = DefaultableBoolean.True Then c.DefaultCellStyle.WrapMode = DataGridViewTriState.True
             If Header.Caption <> "" Then c.HeaderText = Header.Caption
-            c.ReadOnly = CellActivation <> Activation.AllowEdit
+            ' Cells are edited where the column allows it and the layout does not forbid updates.
+            c.ReadOnly = Not (m_objActivation = Activation.AllowEdit AndAlso (m_blnActivationSet OrElse Band.Grid.DisplayLayout.Override.AllowUpdate <> DefaultableBoolean.False))
+            If Header.VisiblePosition > 0 OrElse TypeOf c Is DataGridViewCheckBoxColumn Then c.DisplayIndex = Math.Min(Header.VisiblePosition, Band.Grid.Inner.Columns.Count - 1)
             CellAppearance.ApplyTo(c.DefaultCellStyle)
         End Sub
     End Class
@@ -193,6 +208,7 @@ Namespace Infragistics.Win.UltraWinGrid
     Public Class ColumnHeader
         Public Property Caption As String = ""
         Public Property VisiblePosition As Integer
+        Public Property CheckBoxVisibility As HeaderCheckBoxVisibility
     End Class
 
     Public Class ColumnEnumerator
@@ -256,6 +272,19 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return m_objBand.Grid.Inner.Columns.Count
             End Get
         End Property
+
+        ''' <summary>Adds an unbound check box column and returns it.</summary>
+        Public Function Add(strKey As String) As UltraGridColumn
+            Dim dgv = m_objBand.Grid.Inner
+            Dim c As New DataGridViewCheckBoxColumn() With {.Name = strKey, .HeaderText = "", .ValueType = GetType(Boolean), .FalseValue = False, .TrueValue = True}
+            dgv.Columns.Add(c)
+            For Each r As DataGridViewRow In dgv.Rows
+                r.Cells(c.Index).Value = False
+            Next
+            Dim objColumn = Item(strKey)
+            objColumn.DataType = GetType(Boolean)
+            Return objColumn
+        End Function
 
         Public Function Exists(strKey As String) As Boolean
             Return m_objBand.Grid.Inner.Columns.Contains(strKey)
@@ -429,6 +458,15 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Sub Activate()
             Grid.ActiveRow = Me
         End Sub
+        Public Property Activated As Boolean
+            Get
+                Dim objActive = Grid.ActiveRow
+                Return objActive IsNot Nothing AndAlso objActive.Index = Index
+            End Get
+            Set(value As Boolean)
+                If value Then Activate()
+            End Set
+        End Property
         Public Sub Delete(blnDisplayPrompt As Boolean)
             Grid.Inner.Rows.Remove(GridRow)
         End Sub
@@ -462,7 +500,7 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class RowsCollection
-        Implements IEnumerable
+        Implements IEnumerable(Of UltraGridRow)
         Private ReadOnly m_objGrid As UltraGrid
         Friend Sub New(objGrid As UltraGrid)
             m_objGrid = objGrid
@@ -482,8 +520,11 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return m_objGrid.Inner.Rows.GetRowCount(DataGridViewElementStates.Visible)
             End Get
         End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Public Function GetEnumerator() As IEnumerator(Of UltraGridRow) Implements IEnumerable(Of UltraGridRow).GetEnumerator
             Return Enumerable.Range(0, Count).Select(Function(i) Item(i)).GetEnumerator()
+        End Function
+        Private Function GetEnumeratorObject() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return GetEnumerator()
         End Function
     End Class
 
@@ -567,6 +608,8 @@ Namespace Infragistics.Win.UltraWinGrid
         Public ReadOnly Property Rows As RowsCollection
         Public ReadOnly Property Selected As Selected
         Public Property CreationFilter As IUIElementCreationFilter
+        Public Property UseOsThemes As DefaultableBoolean
+        Public Property SyncWithCurrencyManager As Boolean = True
         Public Property UpdateMode As Integer
 
         Public Event InitializeLayout As InitializeLayoutEventHandler
@@ -587,7 +630,8 @@ Namespace Infragistics.Win.UltraWinGrid
                 .RowHeadersVisible = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = False
-                .ReadOnly = True
+                .ReadOnly = False
+                .EditMode = DataGridViewEditMode.EditOnEnter
                 .AutoGenerateColumns = True
             End With
             Controls.Add(Inner)
@@ -677,6 +721,11 @@ Namespace Infragistics.Win.UltraWinGrid
                 RaiseEvent AfterRowActivate(Me, EventArgs.Empty)
             End Set
         End Property
+
+        ''' <summary>Binds the data source again, so the layout and row events run anew.</summary>
+        Public Sub DataBind()
+            DataSource = m_objDataSource
+        End Sub
 
         Public Sub UpdateData()
             Inner.EndEdit()

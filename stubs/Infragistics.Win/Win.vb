@@ -77,6 +77,17 @@ Namespace Infragistics.Win
     ''' <summary>An element drawn by a control; the grid here draws its own cells, so it reports none.</summary>
     Public Class UIElement
         Public ReadOnly Property ChildElements As New List(Of UIElement)
+        Public Property Rect As Rectangle
+
+        ''' <summary>The first element below this one of the given type, or Nothing.</summary>
+        Public Function GetDescendant(objType As Type) As UIElement
+            For Each e In ChildElements
+                If objType.IsInstanceOfType(e) Then Return e
+                Dim d = e.GetDescendant(objType)
+                If d IsNot Nothing Then Return d
+            Next
+            Return Nothing
+        End Function
     End Class
 
     Public Class CheckIndicatorUIElement
