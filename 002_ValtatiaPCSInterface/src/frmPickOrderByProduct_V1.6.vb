@@ -359,10 +359,10 @@ Partial Public Class frmPickOrderByProduct_V1
 
                 If g_strClientName = "MELTENEX" Then
                     ' The company list holds IDs as text, hence the CStr.
-                    If g_lstMELTENEXCompanyIDs.Contains(CStr(g_lngCurrentCustomerSMSID)) Then
-                        g_lngCurrentCustomerOEMID = g_strMELTENEXCodeConfigID
+                    If g_lstAVBCompanyIDs.Contains(CStr(g_lngCurrentCustomerSMSID)) Then
+                        g_lngCurrentCustomerOEMID = g_strAVBCodeConfigID
                         Call GetCustomerCodeConfig(g_lngCurrentCustomerOEMID)
-                        Call clsDbPCSLabelFormat.GetLabelFormatValueByID(g_strMELTENEXLabelFormatID)
+                        Call clsDbPCSLabelFormat.GetLabelFormatValueByID(g_strAVBLabelFormatID)
                         m_blnPreviousMELTENEXCompany = True
                     Else
                         Call GetEsperaCompanyProduction(GetDomainComputer(), g_strCurrentProductCode, CInt(g_lngCurrentCustomerSMSID))

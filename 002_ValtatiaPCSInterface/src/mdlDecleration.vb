@@ -375,11 +375,6 @@ Module mdlDecleration
     '
     Public g_clsDisplayManager As clsDisplayManager
     '
-    ' MELTENEX: SMS company IDs whose orders use the code configuration and label format below.
-    Public g_lstMELTENEXCompanyIDs As New List(Of String)
-    Public g_strMELTENEXCodeConfigID As String = ""
-    Public g_strMELTENEXLabelFormatID As String = ""
-    '
     ''' <summary>
     ''' Customer OEM IDs (CustomerOEM table) that get their own label rows and printers.
     ''' </summary>

@@ -293,7 +293,7 @@ Partial Module mdlMain
 
 
             'BEGIN <BAND619>
-            If g_strClientName.Trim().ToUpper() = "MELTENEX" Then strWorkGroup = g_strMELTENEXBatchNoPrefix & Date.Now.ToString("yy") & Date.Now.DayOfYear.ToString.PadLeft(3, "0")
+            If g_strClientName.Trim().ToUpper() = "MELTENEX" Then strWorkGroup = g_strAVBBatchNoPrefix & Date.Now.ToString("yy") & Date.Now.DayOfYear.ToString.PadLeft(3, "0")
             'END <BAND619>
 
             strCommand = ""

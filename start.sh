@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Starts the program on this machine under Mono (in a virtual display when there is none).
+# Extra arguments are passed to the program.
+set -euo pipefail
+cd "$(dirname "$0")"
+root=$(pwd)
+app="$root/002_ValtatiaPCSInterface/src/bin/Debug/net48"
+[ -f "$app/ValtatiaPCSInterface.exe" ] || dotnet build Valtatia.sln -nologo -v q
+
+# Folders the settings name: logs and label data beside the program, the labelling machine's
+# import share (\\127.0.0.1\Espera\Import\Slave\ under MONO_IOMAP), and C:\ paths of the V1 code.
+mkdir -p "$app/logs" "$app/LabelData" "$app/C:" /127.0.0.1/Espera/Import/Slave
+
+cd "$app"
+export MONO_IOMAP=all
+if [ -z "${DISPLAY:-}" ]; then
+  exec xvfb-run -a -s "-screen 0 1280x1024x24" mono ValtatiaPCSInterface.exe "$@"
+fi
+exec mono ValtatiaPCSInterface.exe "$@"
