@@ -7,6 +7,9 @@ root=$(pwd)
 app="$root/002_ValtatiaPCSInterface/src/bin/Debug/net48"
 [ -f "$app/ValtatiaPCSInterface.exe" ] || dotnet build Valtatia.sln -nologo -v q
 
+# The database: MariaDB and the SQL Server stand-in on 127.0.0.1:1433, PCS and SMS made when missing.
+bash stubs/SqlServer/db.sh
+
 # Folders the settings name: logs and label data beside the program, the labelling machine's
 # import share (\\127.0.0.1\Espera\Import\Slave\ under MONO_IOMAP), and C:\ paths of the V1 code.
 mkdir -p "$app/logs" "$app/LabelData" "$app/C:" /127.0.0.1/Espera/Import/Slave

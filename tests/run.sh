@@ -8,6 +8,9 @@ mkdir -p run/pdf
 
 dotnet build Valtatia.sln -nologo -v q
 
+# The database the tests use: MariaDB and the SQL Server stand-in, PCS and SMS made when missing.
+bash stubs/SqlServer/db.sh
+
 # CUPS and its PDF printer for the system-printer tests.
 pgrep -x cupsd >/dev/null || cupsd
 for i in $(seq 1 20); do lpstat -r >/dev/null 2>&1 && break; sleep 0.5; done

@@ -46,6 +46,10 @@ Module Program
                     End Using
                 Catch ex As MySqlException
                     Console.Error.WriteLine(opts("file") & ": " & ex.Message & vbLf & "  " & st.Sql)
+                    ' A half-made database would not be made again: drop it.
+                    Using cmdDrop As New MySqlCommand("DROP DATABASE `" & strDatabase.Replace("`", "") & "`", cn)
+                        cmdDrop.ExecuteNonQuery()
+                    End Using
                     Return 1
                 End Try
             Next

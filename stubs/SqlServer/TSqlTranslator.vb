@@ -228,10 +228,12 @@ Public NotInheritable Class TSqlTranslator
     Private Shared Function StartsNewStatement(cur As List(Of Tok), t As Tok) As Boolean
         If IsProcedure(cur) Then Return False
         Dim first = cur(0)
+        ' CREATE / ALTER / DROP statements run to their ";" (ALTER TABLE ... ALTER COLUMN is one).
+        If first.IsWord("CREATE", "ALTER", "DROP") Then Return False
         If t.IsWord(m_arrStatementStarts) Then
             If t.IsWord("UPDATE") AndAlso cur(cur.Count - 1).IsWord("FOR", "ON") Then Return False
             If t.IsWord("DELETE") AndAlso cur(cur.Count - 1).IsWord("ON") Then Return False
-            Return Not (first.IsWord("CREATE", "ALTER") AndAlso t.IsWord("TABLE"))
+            Return True
         End If
         If t.IsWord("SET") Then
             Return Not first.IsWord("UPDATE") AndAlso Not cur(cur.Count - 1).IsWord("ON", "NULL", "DEFAULT")
