@@ -20,4 +20,4 @@ lpadmin -d PDF
 export PRINTER_PDF_FOLDER="$root/run/pdf"
 
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-MONO_IOMAP=all mono "$runner" tests/Valtatia.Tests/bin/Debug/net48/Valtatia.Tests.dll -noshadow
+MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/Valtatia.Tests/bin/Debug/net48/Valtatia.Tests.dll -noshadow

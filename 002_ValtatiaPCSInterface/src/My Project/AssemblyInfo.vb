@@ -7,6 +7,7 @@ Imports System.Runtime.InteropServices
 <Assembly: AssemblyProduct("Valtatia PCS Interface")>
 <Assembly: AssemblyCopyright("Copyright © Valtatia")>
 <Assembly: ComVisible(False)>
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Valtatia.Tests")>
 <Assembly: AssemblyVersion("2.0.0.0")>
 <Assembly: AssemblyFileVersion("2.0.0.0")>
 
