@@ -73,6 +73,7 @@ Partial Module mdlMain
 					If (g_blnPickByProductEnable) Then
 						Application.Run(frmPickOrderByProduct_V1)
 					ElseIf g_blnPickByCustomerEnable Then
+						g_ApplicationMode = ApplicationMode.PickOrderByCustomer
 						Application.Run(frmPickOrder)
 					Else
 						Application.Run(frmMain)
@@ -85,6 +86,7 @@ Partial Module mdlMain
 				If (g_blnPickByProductEnable) Then
 					Application.Run(frmPickOrderByProduct_V1)
 				ElseIf g_blnPickByCustomerEnable Then
+					g_ApplicationMode = ApplicationMode.PickOrderByCustomer
 					Application.Run(frmPickOrder)
 				Else
 					Application.Run(frmMain)

@@ -599,6 +599,7 @@ Namespace Infragistics.Win.UltraWinGrid
     ''' </summary>
     Public Class UltraGrid
         Inherits UserControl
+        Implements ComponentModel.ISupportInitialize
 
         Friend ReadOnly Inner As New DataGridView()
         Private m_objDataSource As Object
@@ -725,6 +726,13 @@ Namespace Infragistics.Win.UltraWinGrid
         ''' <summary>Binds the data source again, so the layout and row events run anew.</summary>
         Public Sub DataBind()
             DataSource = m_objDataSource
+        End Sub
+
+        ''' <summary>Designer initialisation brackets; the grid needs nothing done in them.</summary>
+        Public Sub BeginInit() Implements ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ComponentModel.ISupportInitialize.EndInit
         End Sub
 
         Public Sub UpdateData()
