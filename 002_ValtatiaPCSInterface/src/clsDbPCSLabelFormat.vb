@@ -258,7 +258,7 @@ Public Class clsDbPCSLabelFormat
 
         Try
             Dim strSQL As String
-            strSQL = "SELECT ID, LabelName, LabelFilePath, LabelDescription " &
+            strSQL = "SELECT ID, LabelName, LabelFilePath, LabelPalletFilePath, LabelDescription " &
                     " FROM xITFLabelCartonFormat WHERE ID=@ID"
 
             Dim dt As DataTable
@@ -282,6 +282,7 @@ Public Class clsDbPCSLabelFormat
                 g_intLabelFormatIDCarton = dr("ID")
                 g_strLabelFormatNameCarton = "" & dr("LabelName")
                 g_strLabelFormatFilePathCarton = "" & dr("LabelFilePath")
+                g_strLabelFormatFilePathPallet = "" & dr("LabelPalletFilePath")
             End If
 
         Catch ex As Exception

@@ -83,19 +83,22 @@ Public NotInheritable Class clsLabels
         Return WriteLabelData(strFilePath, lstFields)
     End Function
 
-    ''' <summary>Pallet label: the pallet's number (also as SSCC), product, quantity, weight and use-by date.</summary>
+    ''' <summary>
+    ''' Pallet label: the pallet's number (also as SSCC), product, quantity, weight and use-by date,
+    ''' under the field names of the carton label, so that a pallet template also prints from carton data.
+    ''' </summary>
     Public Shared Function ExportPalletLabelData(strFilePath As String, objPallet As clsPalletEntity) As String
         Dim strPalletNo As String = objPallet.PalletID.ToString("00000000")
         Return WriteLabelData(strFilePath, New List(Of KeyValuePair(Of String, String)) From {
             Field("fldLabelBarcode", "00" & objPallet.PalletID.ToString().PadLeft(18, "0"c) & "02" & objPallet.PalletProductEANBarcode.PadLeft(14, "0"c) & "37" & objPallet.PalletQuantity.ToString("0")),
             Field("fldPalletID", strPalletNo),
-            Field("fldPalletDateTime", objPallet.PalletDateTime.ToString("dd-MMM-yyyy HH:mm:ss")),
-            Field("fldPalletProductEANBarcode", objPallet.PalletProductEANBarcode),
-            Field("fldPalletProductCode", objPallet.PalletProductCode),
-            Field("fldPalletProductDescription", objPallet.PalletProductDescription),
-            Field("fldPalletQuantity", objPallet.PalletQuantity.ToString("0")),
-            Field("fldPalletWeight", objPallet.PalletWeight.ToString("0.000")),
-            Field("fldPalletUsedBy", objPallet.PalletUsedBy.ToString("dd-MMM-yyyy"))})
+            Field("fldLabelDateTime", objPallet.PalletDateTime.ToString("dd-MMM-yyyy HH:mm:ss")),
+            Field("fldLabelEANBarcode", objPallet.PalletProductEANBarcode),
+            Field("fldLabelProductCode", objPallet.PalletProductCode),
+            Field("fldLabelProductDescription", objPallet.PalletProductDescription),
+            Field("fldLabelPieces", objPallet.PalletQuantity.ToString("0")),
+            Field("fldLabelNetWeightKg", objPallet.PalletWeight.ToString("0.000")),
+            Field("fldLabelExpiryDate", objPallet.PalletUsedBy.ToString("dd-MMM-yyyy"))})
     End Function
 
     ''' <summary>Customer (or frozen) label of an order; intQty is the number of labels of the order.</summary>

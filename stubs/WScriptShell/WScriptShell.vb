@@ -20,6 +20,10 @@ Public Class WScriptShell
             strProgram = If(intSpace < 0, strCommand, strCommand.Substring(0, intSpace))
             strArguments = If(intSpace < 0, "", strCommand.Substring(intSpace + 1).Trim())
         End If
+        ' Windows paths name the same files here, with the other separator.
+        strProgram = strProgram.Replace("\"c, IO.Path.DirectorySeparatorChar)
+        ' A path relative to the current folder is taken from there, as Windows does.
+        If IO.File.Exists(strProgram) Then strProgram = IO.Path.GetFullPath(strProgram)
         Using p = Process.Start(New ProcessStartInfo(strProgram, strArguments) With {.UseShellExecute = False})
             If blnWaitOnReturn Then
                 p.WaitForExit()

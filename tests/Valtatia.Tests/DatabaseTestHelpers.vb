@@ -52,6 +52,11 @@ Public Class MessageCatcher
             Messages.Add(f.Controls("lblMessage").Text)
             f.DialogResult = DialogResult.OK
         Next
+        ' The framework's own message box (MessageBox.Show) is a form too: caption and text are kept.
+        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+            Messages.Add(f.Text & ": " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+            f.Close()
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
