@@ -54,7 +54,7 @@ Public NotInheritable Class clsLabels
             Field("fldLabelPrice", objProduct.CurrentPrice.ToString("0.00")),
             Field("fldLabelTotalPrice", (objProduct.CurrentPrice * decWeight).ToString("0.00")),
             Field("fldLabelStorage", If(objProduct.CurrentProductFresh, g_strKeepChilledDegText, "KEEP FROZEN")),
-            Field("fldLabelBatchNo", objProduct.CurrentBatchNo),
+            Field("fldBatchID", objProduct.CurrentBatchNo),
             Field("fldCustomerName", objProduct.CurrentCustomerName),
             Field("CoOLPercentage", objProduct.ProductCoOLPercentage),
             Field("CoOLDescription", objProduct.ProductCoOLDescription),
