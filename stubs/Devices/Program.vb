@@ -1,16 +1,19 @@
 ' Device stand-ins: plain programs that let the project's code run without the real machines.
 ' Each subcommand listens on 127.0.0.1 and acts only on what it is sent or told on its command line.
 '   printer --port N --out FILE     network label printer: appends every job it receives to FILE
+'   espera [--port 8102] [--import FOLDER] [--out FILE] [--packs W1,W2,...]
+'                                   labelling machine: frames, import CSV files, packs reported (kg)
 Module Program
 
     Function Main(args As String()) As Integer
         If args.Length = 0 Then
-            Console.Error.WriteLine("usage: Devices printer --port N --out FILE")
+            Console.Error.WriteLine("usage: Devices printer|espera [options]")
             Return 2
         End If
         Dim opts = Options(args)
         Select Case args(0)
             Case "printer" : NetworkPrinter.Run(CInt(Opt(opts, "port", "9100")), Opt(opts, "out", "printer.out"))
+            Case "espera" : Espera.Run(CInt(Opt(opts, "port", "8102")), Opt(opts, "import", "/127.0.0.1/Espera/Import/Slave"), Opt(opts, "out", "espera.out"), Opt(opts, "packs", ""))
             Case Else
                 Console.Error.WriteLine("unknown device '" & args(0) & "'")
                 Return 2
