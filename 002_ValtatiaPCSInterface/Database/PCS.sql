@@ -125,12 +125,14 @@ CREATE TABLE [xBizerbaProductLabel] (
 
 CREATE TABLE [PRODUCTTYPE] (
     [fldProductTypeID] INT NOT NULL PRIMARY KEY,
-    [fldProductTypeDescription] NVARCHAR(100) NULL
+    [fldProductTypeDescription] NVARCHAR(100) NULL,
+    [fldProductTypeActive] BIT NULL
 );
 
 CREATE TABLE [SPECIE] (
     [fldSpecieCode] SMALLINT NOT NULL PRIMARY KEY,
-    [fldSpecieDescription] NVARCHAR(100) NULL
+    [fldSpecieDescription] NVARCHAR(100) NULL,
+    [fldSpecieActive] BIT NULL
 );
 
 CREATE TABLE [MSAGRADE] (
