@@ -16,6 +16,8 @@ CREATE TABLE [PRODUCT] (
     [fldProductCode] VARCHAR(25) NOT NULL PRIMARY KEY,
     [fldProductDescription] NVARCHAR(250) NULL,
     [fldProductRetailReadyDescription] NVARCHAR(250) NULL,
+    [fldProductRetailReadyPackage] VARCHAR(25) NULL,
+    [fldProductRetailReadyFixWeight] DECIMAL(18,4) NULL,
     [fldProductGeneralStatement] NVARCHAR(250) NULL,
     [fldProductEANBarcode] VARCHAR(20) NULL,
     [fldProductCustCode] VARCHAR(25) NULL,
@@ -56,12 +58,12 @@ CREATE TABLE [PRODUCT] (
     [fldProductNutritionSugars] DECIMAL(18,4) NULL,
     [fldProductNutritionSodium] DECIMAL(18,4) NULL,
     [fldProductNutritionPotassium] DECIMAL(18,4) NULL,
-    [fldMSAGrillGradeID] INT NULL,
-    [fldMSARoastGradeID] INT NULL,
-    [fldMSASlowCookGradeID] INT NULL,
-    [fldMSAStirFryGradeID] INT NULL,
-    [fldMSAThinSliceGradeID] INT NULL,
-    [fldMSACornGradeID] INT NULL,
+    [fldMSAGrillGradeID] INT NOT NULL DEFAULT 0,
+    [fldMSARoastGradeID] INT NOT NULL DEFAULT 0,
+    [fldMSASlowCookGradeID] INT NOT NULL DEFAULT 0,
+    [fldMSAStirFryGradeID] INT NOT NULL DEFAULT 0,
+    [fldMSAThinSliceGradeID] INT NOT NULL DEFAULT 0,
+    [fldMSACornGradeID] INT NOT NULL DEFAULT 0,
     [fldSpecieCode] SMALLINT NULL,
     [fldProductTypeID] INT NULL
 );
@@ -114,7 +116,9 @@ CREATE TABLE [ProductRetailSpecial] (
     [fldProductRetailSpecialPrice] MONEY NULL,
     [fldProductRetailSpecialDateDependent] BIT NULL,
     [fldProductRetailSpecialStartDate] DATETIME NULL,
-    [fldProductRetailSpecialEndDate] DATETIME NULL
+    [fldProductRetailSpecialEndDate] DATETIME NULL,
+    [fldProductRetailSpecialActive] BIT NULL,
+    [fldProductRetailSpecialCost] MONEY NULL
 );
 
 CREATE TABLE [xBizerbaProductLabel] (
@@ -161,7 +165,8 @@ CREATE TABLE [LabelKeyWords] (
 
 CREATE TABLE [TRANSACTIONSTATE] (
     [fldTransactionStateID] BIGINT NOT NULL PRIMARY KEY,
-    [fldTransactionStateDescription] NVARCHAR(100) NULL
+    [fldTransactionStateDescription] NVARCHAR(100) NULL,
+    [fldTransactionStateActive] BIT NULL
 );
 
 CREATE TABLE [TRANSACTION] (

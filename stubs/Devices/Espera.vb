@@ -104,15 +104,22 @@ Public Class Espera
         Return lst
     End Function
 
+    ''' <summary>Connects to the PC's listener, trying for half a minute while the PC starts it.</summary>
     Private Shared Sub ConnectToPC(strAddress As String, intPort As Integer)
-        Try
+        For intTry = 1 To 60
             Dim client As New TcpClient()
-            client.Connect(strAddress, intPort)
+            Try
+                client.Connect(strAddress, intPort)
+            Catch ex As SocketException
+                client.Close()
+                If intTry = 60 Then Write("ERROR connecting to " & strAddress & ":" & intPort & ": " & ex.Message)
+                Thread.Sleep(500)
+                Continue For
+            End Try
             Write("CONNECTED " & strAddress & ":" & intPort)
             Serve(client, True)
-        Catch ex As Exception
-            Write("ERROR connecting to " & strAddress & ":" & intPort & ": " & ex.Message)
-        End Try
+            Exit For
+        Next
     End Sub
 
     ''' <summary>One pack frame a weight: pack number, product and config number, weight, then the fields the machine reports with no value here.</summary>

@@ -45,6 +45,7 @@ Namespace Microsoft.ApplicationBlocks.Data
         ''' <summary>
         ''' Runs the stored procedure with the values given by position (a SqlParameter gives its value
         ''' and type; its name is not used) and returns the first column of the first row.
+        ''' The connection may be closed: it is then opened for the call only.
         ''' </summary>
         Public Shared Function ExecuteScalar(cn As SqlConnection, strProcedure As String, ParamArray arrValues As Object()) As Object
             Dim lstNames As New List(Of String)
@@ -60,7 +61,14 @@ Namespace Microsoft.ApplicationBlocks.Data
                     End If
                 Next
                 cmd.CommandText = "EXEC " & strProcedure & " " & String.Join(", ", lstNames)
-                Return cmd.ExecuteScalar()
+                ' A closed connection is opened for the call and closed again after it.
+                Dim blnOpened As Boolean = cn.State <> ConnectionState.Open
+                If blnOpened Then cn.Open()
+                Try
+                    Return cmd.ExecuteScalar()
+                Finally
+                    If blnOpened Then cn.Close()
+                End Try
             End Using
         End Function
 
