@@ -19,5 +19,9 @@ lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/p
 lpadmin -d PDF
 export PRINTER_PDF_FOLDER="$root/run/pdf"
 
+# The tests run in their folder as the program runs in its own, with the folders its settings name
+# (see start.sh).
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/Valtatia.Tests/bin/Debug/net48/Valtatia.Tests.dll -noshadow
+cd tests/Valtatia.Tests/bin/Debug/net48
+mkdir -p logs LabelData C: /127.0.0.1/Espera/Import/Slave
+MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Valtatia.Tests.dll -noshadow

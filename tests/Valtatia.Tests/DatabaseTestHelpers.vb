@@ -63,3 +63,30 @@ Public Class MessageCatcher
         m_tmr.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' Answers each dialog the program opens while a test's action runs, once, with the given action.
+''' </summary>
+Public Class DialogDriver
+    Implements IDisposable
+
+    Private ReadOnly m_actAnswer As Action(Of Form)
+    Private ReadOnly m_lstAnswered As New List(Of Form)
+    Private WithEvents m_tmr As New Timer With {.Interval = 200}
+
+    Public Sub New(actAnswer As Action(Of Form))
+        m_actAnswer = actAnswer
+        m_tmr.Start()
+    End Sub
+
+    Private Sub m_tmr_Tick(sender As Object, e As EventArgs) Handles m_tmr.Tick
+        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not m_lstAnswered.Contains(x)).ToList()
+            m_lstAnswered.Add(f)
+            m_actAnswer(f)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tmr.Dispose()
+    End Sub
+End Class

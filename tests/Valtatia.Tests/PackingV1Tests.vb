@@ -1,0 +1,96 @@
+Imports System.Reflection
+Imports Valtatia.PCSInterface
+
+''' <summary>
+''' The V1 packing screen (frmMain) with the labelling-machine stand-in: settings as Sub Main loads
+''' them for V1, the operator's choices made in the screen's own dialogs.
+''' </summary>
+Public Class PackingV1Tests
+
+    Private Shared ReadOnly m_strRoot As String = Path.GetFullPath(Path.Combine(LabelFiles.Folder, "..", "..", "..", "..", ".."))
+
+    Private Shared Function StartLabellingMachine(strOut As String, strPacks As String) As Process
+        Return Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
+            "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --out """ & strOut & """ --packs " & strPacks) With {.UseShellExecute = False})
+    End Function
+
+    ''' <summary>Sub Main's V1 settings, then a test database with one product (two packs a carton) and one configuration.</summary>
+    Private Shared Sub LoadV1(strDatabase As String)
+        GetType(frmMain).Assembly.GetType("Valtatia.PCSInterface.mdlMain").GetMethod("LoadConfiguration", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        g_strConnectionString = TestDatabase.Create(strDatabase, "PCS")
+        clsDBUpgrade.CheckDatabaseVersion()
+        TestDatabase.Execute(strDatabase, "INSERT INTO PRODUCTTYPE VALUES (1, 'Beef', 1); INSERT INTO SPECIE VALUES (1, 'BEEF', 1); INSERT INTO CustomerOEM VALUES (1, 'Generic', 1); " &
+            "INSERT INTO PRODUCT (fldProductCode, fldProductDescription, fldProductEANBarcode, fldProductGrade, fldProductPackage, fldProductActive, fldProductWeightBase, fldProductFrozen, " &
+            "fldProductTareWeight, fldProductPrice, fldProductPackets, fldProductPacked, fldProductPackedWeight, fldProductLevel, fldProductLevelWeight, fldSpecieCode, fldProductTypeID, fldProductPieces, fldProductShelfSize) " &
+            "VALUES ('1234', 'Beef Rump Steak', '9312345678907', 'A', 'TRAY', 1, 1, 0, 0.010, 19.99, 2, 0, 0, 0, 0, 1, 1, 1, 7)")
+    End Sub
+
+    ''' <summary>Answers the product, packs-per-carton and configuration dialogs as an operator does.</summary>
+    Private Shared Sub Choose(frm As Form)
+        If TypeOf frm Is frmSelectProduct Then
+            Dim frmProduct = CType(frm, frmSelectProduct)
+            frmProduct.cmbSpecie.SelectedIndex = 0
+            g_strCurrentSpecie = frmProduct.cmbSpecie.Text
+            frmProduct.rbtProductType2.Checked = True
+            frmProduct.rbtProductType1.Checked = True
+            frmProduct.grdData.CurrentRowIndex = 0
+            frmProduct.btnSelect.PerformClick()
+        ElseIf TypeOf frm Is frmKeyboardNumeric Then
+            CType(frm, frmKeyboardNumeric).txtValue.Text = "2"
+            CType(frm, frmKeyboardNumeric).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmSelectCustomerOEM Then
+            CType(frm, frmSelectCustomerOEM).grdData.CurrentRowIndex = 0
+            CType(frm, frmSelectCustomerOEM).btnSelect.PerformClick()
+        End If
+    End Sub
+
+    Private Shared Function WaitFor(fnDone As Func(Of Boolean), intSeconds As Integer) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        Do Until fnDone() OrElse sw.Elapsed.TotalSeconds > intSeconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(100)
+        Loop
+        Return fnDone()
+    End Function
+
+    <Fact>
+    Public Sub SendProduct_PacksFromTheMachineFillACartonThatIsBookedAndLabelled()
+        LoadV1("t_v1_packing")
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Directory.CreateDirectory(strOut)
+        Dim strMachineLog = Path.Combine(strOut, "espera.out")
+        Using prcMachine = StartLabellingMachine(strMachineLog, "0.512,0.498"), dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher()
+            Try
+                Threading.Thread.Sleep(1500)
+                Using frm As New frmMain()
+                    frm.Show()
+                    frm.btnSelectProduct.PerformClick()
+                    GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.txtCustomerCode, {EventArgs.Empty})
+                    Assert.Equal("1234", frm.txtProductCode.Text)
+                    Assert.Equal("1", frm.txtCustomerCode.Text)
+
+                    frm.btnConnect.PerformClick()
+                    frm.btnSend.PerformClick()
+                    Assert.True(WaitFor(Function() CLng(TestDatabase.Scalar("t_v1_packing", "SELECT COUNT(*) FROM [TRANSACTION]")) = 1 AndAlso
+                                                   Directory.Exists(Path.Combine(strOut, "printed")) AndAlso Directory.GetFiles(Path.Combine(strOut, "printed"), "*.pdf").Any(), 60), "no carton booked and labelled")
+                    frm.btnDisconnect.PerformClick()
+                    Assert.Empty(msg.Messages)
+                End Using
+            Finally
+                prcMachine.Kill()
+            End Try
+        End Using
+
+        Dim strMachine = File.ReadAllText(strMachineLog)
+        Assert.Contains("RX 111[0]0|", strMachine)
+        Assert.Contains("RX 824[0]1|\1[1]0|", strMachine)
+        Assert.Contains("FILE SD_AufrufDaten.CSV", strMachine)
+        Assert.Contains("""Beef Rump Steak""", strMachine)
+        Assert.Equal("2|1.0100", CStr(TestDatabase.Scalar("t_v1_packing", "SELECT CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight) FROM [TRANSACTION] WHERE fldTransactionCarton = 1")))
+        Dim strLabel = File.ReadAllText(Directory.GetFiles(Path.Combine(strOut, "printed"), "*.txt").Single())
+        Assert.Contains("fldLabelNetWeightKg=1.010", strLabel)
+        Assert.Contains("fldLabelProductCode=1234", strLabel)
+    End Sub
+
+End Class
