@@ -53,14 +53,16 @@ Public Class PackingV1Tests
         Return fnDone()
     End Function
 
-    <Fact>
-    Public Sub SendProduct_PacksFromTheMachineFillACartonThatIsBookedAndLabelled()
-        LoadV1("t_v1_packing")
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+    ''' <summary>
+    ''' Runs actTest on frmMain with the product and configuration chosen, connected to a labelling-machine
+    ''' stand-in that reports strPacks; returns what the machine took. Labels go to strOut\printed.
+    ''' </summary>
+    Private Shared Function WithPackingScreen(strDatabase As String, strPacks As String, strOut As String, actTest As Action(Of frmMain, MessageCatcher)) As String
+        LoadV1(strDatabase)
         Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
         Directory.CreateDirectory(strOut)
         Dim strMachineLog = Path.Combine(strOut, "espera.out")
-        Using prcMachine = StartLabellingMachine(strMachineLog, "0.512,0.498"), dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher()
+        Using prcMachine = StartLabellingMachine(strMachineLog, strPacks), dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher()
             Try
                 Threading.Thread.Sleep(1500)
                 Using frm As New frmMain()
@@ -69,11 +71,9 @@ Public Class PackingV1Tests
                     GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.txtCustomerCode, {EventArgs.Empty})
                     Assert.Equal("1234", frm.txtProductCode.Text)
                     Assert.Equal("1", frm.txtCustomerCode.Text)
-
                     frm.btnConnect.PerformClick()
                     frm.btnSend.PerformClick()
-                    Assert.True(WaitFor(Function() CLng(TestDatabase.Scalar("t_v1_packing", "SELECT COUNT(*) FROM [TRANSACTION]")) = 1 AndAlso
-                                                   Directory.Exists(Path.Combine(strOut, "printed")) AndAlso Directory.GetFiles(Path.Combine(strOut, "printed"), "*.pdf").Any(), 60), "no carton booked and labelled")
+                    actTest(frm, msg)
                     frm.btnDisconnect.PerformClick()
                     Assert.Empty(msg.Messages)
                 End Using
@@ -81,16 +81,43 @@ Public Class PackingV1Tests
                 prcMachine.Kill()
             End Try
         End Using
+        Return File.ReadAllText(strMachineLog)
+    End Function
 
-        Dim strMachine = File.ReadAllText(strMachineLog)
+    Private Shared Function Labels(strOut As String) As String()
+        Dim strFolder = Path.Combine(strOut, "printed")
+        Return If(Directory.Exists(strFolder), Directory.GetFiles(strFolder, "*.txt").OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToArray(), {})
+    End Function
+
+    Private Shared Function Scalar(strDatabase As String, strSql As String) As String
+        Return CStr(TestDatabase.Scalar(strDatabase, strSql))
+    End Function
+
+    ' The screen's listener for the machine stays bound until the program ends, so one test connects.
+    <Fact>
+    Public Sub SendProduct_PacksFromTheMachineFillACarton_PartialCartonAndReprint()
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Dim strMachine = WithPackingScreen("t_v1_packing", "0.512,0.498,0.505", strOut,
+            Sub(frm, msg)
+                Assert.True(WaitFor(Function() Labels(strOut).Length = 1 AndAlso frm.dgvProducts.Rows.Count = 1, 60), "no carton booked and labelled, or the third pack not shown")
+                frm.dgvProducts.Rows(0).Activate()
+                frm.btnPrintPartialCarton.PerformClick()
+                Assert.True(WaitFor(Function() Labels(strOut).Length = 2, 30), "no partial carton label")
+                frm.btnReprintProductCarton.PerformClick()
+                Assert.True(WaitFor(Function() Labels(strOut).Length = 3, 30), "no reprint")
+            End Sub)
+
         Assert.Contains("RX 111[0]0|", strMachine)
         Assert.Contains("RX 824[0]1|\1[1]0|", strMachine)
         Assert.Contains("FILE SD_AufrufDaten.CSV", strMachine)
         Assert.Contains("""Beef Rump Steak""", strMachine)
-        Assert.Equal("2|1.0100", CStr(TestDatabase.Scalar("t_v1_packing", "SELECT CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight) FROM [TRANSACTION] WHERE fldTransactionCarton = 1")))
-        Dim strLabel = File.ReadAllText(Directory.GetFiles(Path.Combine(strOut, "printed"), "*.txt").Single())
-        Assert.Contains("fldLabelNetWeightKg=1.010", strLabel)
-        Assert.Contains("fldLabelProductCode=1234", strLabel)
+        Assert.Equal("2|1.0100 1|0.5050", Scalar("t_v1_packing", "SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight) ORDER BY fldTransactionID SEPARATOR ' ') FROM [TRANSACTION]"))
+        Assert.Equal("0", Scalar("t_v1_packing", "SELECT CAST(fldProductProductionPackedQTY AS INT) FROM ProductProduction"))
+        Dim arrLabels = Labels(strOut)
+        Assert.Contains("fldLabelNetWeightKg=1.010", arrLabels(0))
+        Assert.Contains("fldLabelProductCode=1234", arrLabels(0))
+        Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(1))
+        Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(2))
     End Sub
 
 End Class
