@@ -25,6 +25,9 @@ Public Class PackingV1Tests
             "VALUES ('1234', 'Beef Rump Steak', '9312345678907', 'A', 'TRAY', 1, 1, 0, 0.010, 19.99, 2, 0, 0, 0, 0, 1, 1, 1, 7)")
     End Sub
 
+    ''' <summary>What the operator types on the next keypads (2, the packs a carton, when none is left).</summary>
+    Private Shared ReadOnly m_qKeypad As New Queue(Of String)
+
     ''' <summary>Answers the product, packs-per-carton and configuration dialogs as an operator does.</summary>
     Private Shared Sub Choose(frm As Form)
         If TypeOf frm Is frmSelectProduct Then
@@ -36,7 +39,7 @@ Public Class PackingV1Tests
             frmProduct.grdData.CurrentRowIndex = 0
             frmProduct.btnSelect.PerformClick()
         ElseIf TypeOf frm Is frmKeyboardNumeric Then
-            CType(frm, frmKeyboardNumeric).txtValue.Text = "2"
+            CType(frm, frmKeyboardNumeric).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "2")
             CType(frm, frmKeyboardNumeric).btnOK.PerformClick()
         ElseIf TypeOf frm Is frmSelectCustomerOEM Then
             CType(frm, frmSelectCustomerOEM).grdData.CurrentRowIndex = 0
@@ -118,6 +121,40 @@ Public Class PackingV1Tests
         Assert.Contains("fldLabelProductCode=1234", arrLabels(0))
         Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(1))
         Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(2))
+    End Sub
+
+    <Fact>
+    Public Sub CartonItems_ChangeCountAndWeight_ProductionCount_Clear()
+        LoadV1("t_v1_items")
+        TestDatabase.Execute("t_v1_items", "INSERT INTO ProductProduction (fldProductCode, fldProductProductionMachine, fldProductProductionPackedQTY, fldProductProductionPackedWeight, fldProductProductionPackets, " &
+            "fldProductProductionPicked, fldProductProductionTargetQTY, fldProductProductionTargetWGT) VALUES ('1234', '" & GetDomainComputer() & "', 3, 1.5, 2, 0, 0, 0)")
+        Dim fnProduction = Function() Scalar("t_v1_items", "SELECT CONCAT(CAST(fldProductProductionPackedQTY AS DECIMAL(9,2)), '|', CAST(fldProductProductionPackedWeight AS DECIMAL(9,2)), '|', CAST(fldProductProductionTargetQTY AS DECIMAL(9,2))) FROM ProductProduction")
+        Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain()
+            frm.Show()
+            frm.btnSelectProduct.PerformClick()
+            Assert.Equal(1, frm.dgvProducts.Rows.Count)
+            frm.dgvProducts.Rows(0).Activate()
+            m_qKeypad.Enqueue("5")
+            frm.btnChangeProductItems.PerformClick()
+            m_qKeypad.Enqueue("2.25")
+            frm.btnChangeProductItemsWeight.PerformClick()
+            Assert.Equal("5.00|2.25|0.00", fnProduction())
+
+            frm.dgvProducts.Rows(0).Activate()
+            m_qKeypad.Enqueue("10")
+            frm.btnSetProductionCount.PerformClick()
+            Assert.Equal("5.00|2.25|10.00", fnProduction())
+            frm.dgvProductionTarget.Rows(0).Activate()
+            frm.btnClearProductionCount.PerformClick()
+            Assert.Equal("0.00|0.00|0.00", fnProduction())
+
+            TestDatabase.Execute("t_v1_items", "UPDATE ProductProduction SET fldProductProductionPackedQTY = 4, fldProductProductionPackedWeight = 2")
+            frm.btnSelectProduct.PerformClick()
+            frm.dgvProducts.Rows(0).Activate()
+            frm.btnClearProductItems.PerformClick()
+            Assert.Equal("0.00|0.00|0.00", fnProduction())
+            Assert.Empty(msg.Messages)
+        End Using
     End Sub
 
 End Class
