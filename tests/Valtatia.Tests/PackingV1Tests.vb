@@ -157,4 +157,27 @@ Public Class PackingV1Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FreshFrozen_AndRetailReady_SetOffsetPackageAndSending()
+        LoadV1("t_v1_modes")
+        TestDatabase.Execute("t_v1_modes", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 0, 'TRAY', 180); UPDATE PRODUCT SET fldProductRetailReadyPackage = 'RRTRAY' WHERE fldProductCode = '1234'")
+        Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain()
+            frm.Show()
+            frm.btnSelectProduct.PerformClick()
+            Assert.Equal("5", frm.txtPackageOffset.Text)
+            frm.btnFreshFrozen.PerformClick()
+            Assert.Equal({"FROZEN", "180"}, {frm.btnFreshFrozen.Text, frm.txtPackageOffset.Text})
+            frm.btnFreshFrozen.PerformClick()
+            Assert.Equal({"FRESH", "5"}, {frm.btnFreshFrozen.Text, frm.txtPackageOffset.Text})
+
+            frm.btnRetailReady.PerformClick()
+            Assert.Equal({"ENABLED", "RRTRAY"}, {frm.btnRetailReady.Text, frm.txtPackage.Text})
+            Assert.False(frm.btnSend.Enabled)
+            frm.btnRetailReady.PerformClick()
+            Assert.Equal({"DISABLED", "TRAY"}, {frm.btnRetailReady.Text, frm.txtPackage.Text})
+            Assert.True(frm.btnSend.Enabled)
+            Assert.Empty(msg.Messages)
+        End Using
+    End Sub
+
 End Class
