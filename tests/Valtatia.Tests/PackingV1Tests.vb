@@ -41,6 +41,12 @@ Public Class PackingV1Tests
         ElseIf TypeOf frm Is frmKeyboardNumeric Then
             CType(frm, frmKeyboardNumeric).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "2")
             CType(frm, frmKeyboardNumeric).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmSelectData_V2 Then
+            CType(frm, frmSelectData_V2).dgvData.CurrentCell = CType(frm, frmSelectData_V2).dgvData.Rows.Cast(Of DataGridViewRow).Last().Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+            CType(frm, frmSelectData_V2).btnSelect.PerformClick()
+        ElseIf TypeOf frm Is frmSelectTareWeight Then
+            CType(frm, frmSelectTareWeight).grdData.CurrentRowIndex = 0
+            CType(frm, frmSelectTareWeight).btnSelect.PerformClick()
         ElseIf TypeOf frm Is frmSelectCustomerOEM Then
             CType(frm, frmSelectCustomerOEM).grdData.CurrentRowIndex = 0
             CType(frm, frmSelectCustomerOEM).btnSelect.PerformClick()
@@ -71,7 +77,7 @@ Public Class PackingV1Tests
                 Using frm As New frmMain()
                     frm.Show()
                     frm.btnSelectProduct.PerformClick()
-                    GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.txtCustomerCode, {EventArgs.Empty})
+                    ClickOn(frm.txtCustomerCode)
                     Assert.Equal("1234", frm.txtProductCode.Text)
                     Assert.Equal("1", frm.txtCustomerCode.Text)
                     frm.btnConnect.PerformClick()
@@ -176,6 +182,40 @@ Public Class PackingV1Tests
             frm.btnRetailReady.PerformClick()
             Assert.Equal({"DISABLED", "TRAY"}, {frm.btnRetailReady.Text, frm.txtPackage.Text})
             Assert.True(frm.btnSend.Enabled)
+            Assert.Empty(msg.Messages)
+        End Using
+    End Sub
+
+    Private Shared Sub ClickOn(ctl As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub PackDetails_FromKeypadsAndLists_LabelFormatAndBypass()
+        LoadV1("t_v1_details")
+        TestDatabase.Execute("t_v1_details", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 1, 'VAC', 9); " &
+            "INSERT INTO CONFIG VALUES ('BoningRoomTareEspera Tray', '0.025', NULL); INSERT INTO LabelFormat (fldLabelFormatID, fldLabelFormatName, GroupID) VALUES (1, 'Export Label', 0)")
+        Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain()
+            frm.Show()
+            frm.btnSelectProduct.PerformClick()
+            For Each strValue In {"3", "4", "7", "2"}
+                m_qKeypad.Enqueue(strValue)
+            Next
+            ClickOn(frm.txtItemsPerPack)
+            ClickOn(frm.txtPacksPerCarton)
+            ClickOn(frm.txtPackage)
+            Assert.Equal({"VAC", "9"}, {frm.txtPackage.Text, frm.txtPackageOffset.Text})
+            ClickOn(frm.txtPackageOffset)
+            ClickOn(frm.txtPackOnDateOffSet)
+            ClickOn(frm.txtPackTare)
+            Assert.Equal({"3", "4", "7", "2", "0.025"}, {frm.txtItemsPerPack.Text, frm.txtPacksPerCarton.Text, frm.txtPackageOffset.Text, frm.txtPackOnDateOffSet.Text, frm.txtPackTare.Text})
+            Assert.Equal("4", Scalar("t_v1_details", "SELECT CAST(fldProductProductionPackets AS INT) FROM ProductProduction"))
+
+            frm.btnLabelFormat.PerformClick()
+            Assert.Equal({"Export Label", "Export Label"}, {g_strLabelFormatName, frm.btnLabelFormat.Text})
+            frm.btnBypassFirstPrinter.PerformClick()
+            Assert.Equal("BYPASS PRINTER ON", frm.btnBypassFirstPrinter.Text)
+            Assert.True(g_blnBypass1stPrinter)
             Assert.Empty(msg.Messages)
         End Using
     End Sub
