@@ -16,6 +16,8 @@ mkdir -p "$app/logs" "$app/LabelData" "$app/C:" /127.0.0.1/Espera/Import/Slave
 
 cd "$app"
 export MONO_IOMAP=all
+# The sites' regional settings: the code writes and reads dates day first (dd/MM/yyyy).
+export LANG=en_AU.UTF-8
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a -s "-screen 0 1280x1024x24" mono ValtatiaPCSInterface.exe "$@"
 fi

@@ -24,4 +24,4 @@ export PRINTER_PDF_FOLDER="$root/run/pdf"
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 cd tests/Valtatia.Tests/bin/Debug/net48
 mkdir -p logs LabelData C: /127.0.0.1/Espera/Import/Slave
-MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Valtatia.Tests.dll -noshadow
+LANG=en_AU.UTF-8 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Valtatia.Tests.dll -noshadow

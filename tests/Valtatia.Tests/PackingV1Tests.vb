@@ -47,6 +47,8 @@ Public Class PackingV1Tests
         ElseIf TypeOf frm Is frmSelectTareWeight Then
             CType(frm, frmSelectTareWeight).grdData.CurrentRowIndex = 0
             CType(frm, frmSelectTareWeight).btnSelect.PerformClick()
+        ElseIf frm.GetType().Name = "MessageBoxForm" Then
+            frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
         ElseIf TypeOf frm Is frmSelectCustomerOEM Then
             CType(frm, frmSelectCustomerOEM).grdData.CurrentRowIndex = 0
             CType(frm, frmSelectCustomerOEM).btnSelect.PerformClick()
@@ -114,12 +116,15 @@ Public Class PackingV1Tests
                 Assert.True(WaitFor(Function() Labels(strOut).Length = 2, 30), "no partial carton label")
                 frm.btnReprintProductCarton.PerformClick()
                 Assert.True(WaitFor(Function() Labels(strOut).Length = 3, 30), "no reprint")
+                frm.btnSendUpdate.PerformClick()
             End Sub)
 
         Assert.Contains("RX 111[0]0|", strMachine)
         Assert.Contains("RX 824[0]1|\1[1]0|", strMachine)
         Assert.Contains("FILE SD_AufrufDaten.CSV", strMachine)
         Assert.Contains("""Beef Rump Steak""", strMachine)
+        Assert.Contains("FILE SD_Zutatentext.CSV", strMachine)
+        Assert.Equal(4, System.Text.RegularExpressions.Regex.Matches(strMachine, "RX 824\[0\]1\|").Count)
         Assert.Equal("2|1.0100 1|0.5050", Scalar("t_v1_packing", "SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight) ORDER BY fldTransactionID SEPARATOR ' ') FROM [TRANSACTION]"))
         Assert.Equal("0", Scalar("t_v1_packing", "SELECT CAST(fldProductProductionPackedQTY AS INT) FROM ProductProduction"))
         Dim arrLabels = Labels(strOut)
@@ -145,6 +150,8 @@ Public Class PackingV1Tests
             m_qKeypad.Enqueue("2.25")
             frm.btnChangeProductItemsWeight.PerformClick()
             Assert.Equal("5.00|2.25|0.00", fnProduction())
+            frm.btnUseCurrent.PerformClick()
+            Assert.Equal({"1234", "2"}, {frm.txtProductCode.Text, frm.txtPacksPerCarton.Text})
 
             frm.dgvProducts.Rows(0).Activate()
             m_qKeypad.Enqueue("10")
@@ -194,7 +201,8 @@ Public Class PackingV1Tests
     Public Sub PackDetails_FromKeypadsAndLists_LabelFormatAndBypass()
         LoadV1("t_v1_details")
         TestDatabase.Execute("t_v1_details", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 1, 'VAC', 9); " &
-            "INSERT INTO CONFIG VALUES ('BoningRoomTareEspera Tray', '0.025', NULL); INSERT INTO LabelFormat (fldLabelFormatID, fldLabelFormatName, GroupID) VALUES (1, 'Export Label', 0)")
+            "INSERT INTO CONFIG VALUES ('BoningRoomTareEspera Tray', '0.025', NULL); " &
+            "CREATE TEMPORARY TABLE tmpLabel AS SELECT * FROM LabelFormat; UPDATE tmpLabel SET fldLabelFormatID = 1, fldLabelFormatName = 'Export Label'; INSERT INTO LabelFormat SELECT * FROM tmpLabel")
         Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain()
             frm.Show()
             frm.btnSelectProduct.PerformClick()
@@ -217,6 +225,54 @@ Public Class PackingV1Tests
             Assert.Equal("BYPASS PRINTER ON", frm.btnBypassFirstPrinter.Text)
             Assert.True(g_blnBypass1stPrinter)
             Assert.Empty(msg.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadProducts_AfterConfirmingWritesEveryActiveProductToTheMachine()
+        LoadV1("t_v1_download")
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(strOut)
+        Dim strMachineLog = Path.Combine(strOut, "espera.out")
+        Using prcMachine = StartLabellingMachine(strMachineLog, ""), dlg As New DialogDriver(AddressOf Choose), frm As New frmMain()
+            Try
+                frm.Show()
+                frm.btnDownloadProducts.PerformClick()
+                Assert.True(WaitFor(Function() File.Exists(strMachineLog) AndAlso File.ReadAllText(strMachineLog).Contains("FILE SD_AufrufDaten.CSV"), 30), "nothing downloaded")
+            Finally
+                prcMachine.Kill()
+            End Try
+        End Using
+        Dim strMachine = File.ReadAllText(strMachineLog)
+        Assert.Contains("FILE SD_Zutatentext.CSV", strMachine)
+        Assert.Contains("FILE SD_Werbetext.CSV", strMachine)
+        Assert.Contains("'Beef Rump Steak'", strMachine)
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleTimer_DownloadsTheProductsOnceADayAtTheScheduledTime()
+        LoadV1("t_v1_schedule")
+        ' The settings SyncSchedule TRUE and ScheduleTime this minute.
+        g_blnSyncSchedule = True
+        g_strScheduleTime = DateTime.Now.ToString("hh:mm tt")
+        g_AppSettings.LastSynced = DateTime.Now.AddDays(-1).ToString("dd/MM/yyyy hh:mm:ss tt")
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(strOut)
+        Dim strMachineLog = Path.Combine(strOut, "espera.out")
+        Using prcMachine = StartLabellingMachine(strMachineLog, ""), msg As New MessageCatcher(), frm As New frmMain()
+            Try
+                frm.Show()
+                Assert.True(WaitFor(Function() File.Exists(strMachineLog) AndAlso File.ReadAllText(strMachineLog).Contains("FILE SD_AufrufDaten.CSV"), 40), "nothing downloaded")
+                Assert.True(WaitFor(Function() frm.Text.Contains("Last Synced: " & DateTime.Now.ToString("dd/MM/yyyy")), 10), "not marked as synced today")
+                Dim strSynced = g_AppSettings.LastSynced
+                File.Delete(strMachineLog)
+                WaitFor(Function() False, 3)
+                Assert.False(File.Exists(strMachineLog), "downloaded twice in one day")
+                Assert.Equal(strSynced, g_AppSettings.LastSynced)
+                Assert.Empty(msg.Messages)
+            Finally
+                prcMachine.Kill()
+            End Try
         End Using
     End Sub
 
