@@ -31,8 +31,10 @@ Module Program
             File.WriteAllLines(strName & ".txt", {"template=" & strTemplate, "data=" & strData, "copies=" & intCopies}.Concat(
                 dt.Rows.Cast(Of DataRow).SelectMany(Function(r) dt.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName & "=" & r(c).ToString()))))
             Using objPrinting As New ExLabelPrinting With {.ExLabelFilePath = strTemplate, .NumberOfCopies = intCopies}
-                objPrinting.ExportLabelToPDF(strName & ".pdf", dt)
+                objPrinting.ExportLabelToPDF(strName & ".tmp", dt)
             End Using
+            ' The label appears whole, under its name, once it is written.
+            File.Move(strName & ".tmp", strName & ".pdf")
             Console.WriteLine("printed " & strName & ".pdf")
             Return 0
         Catch ex As Exception

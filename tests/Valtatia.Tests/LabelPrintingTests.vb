@@ -32,7 +32,7 @@ Public Class LabelPrintingTests
     End Function
 
     Private Shared ReadOnly m_arrExpected As String()() = {
-        ({"Beef Rump Steak", "Code: 1234", "Net weight (kg): 0.750", "Use by: 20-Dec-2026"}),
+        ({"Beef Rump Steak", "Code: 1234", "Net weight (kg): 0.750", "Use by: " & New Date(2026, 12, 20).ToString("dd-MMM-yyyy")}),
         ({"Beef Rump Steak", "Carton: 00000042", "Net weight (kg): 12.345", "Packs: 6", "Batch: B77", "01093123456789073103012345132612012100000042"}),
         ({"Pallet 00000009", "Quantity: 48", "Net weight (kg): 321.500", "000000000000000000090209312345678907" & "3748"})}
 
