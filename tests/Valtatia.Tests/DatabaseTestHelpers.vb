@@ -80,10 +80,11 @@ Public Class DialogDriver
     End Sub
 
     Private Sub m_tmr_Tick(sender As Object, e As EventArgs) Handles m_tmr.Tick
-        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not m_lstAnswered.Contains(x)).ToList()
-            m_lstAnswered.Add(f)
-            m_actAnswer(f)
-        Next
+        ' Only the topmost dialog takes input: one that opens another while loading is answered after it.
+        Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+        If f Is Nothing OrElse m_lstAnswered.Contains(f) Then Return
+        m_lstAnswered.Add(f)
+        m_actAnswer(f)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

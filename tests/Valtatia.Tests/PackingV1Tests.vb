@@ -18,6 +18,7 @@ Public Class PackingV1Tests
     Private Shared Sub LoadV1(strDatabase As String)
         GetType(frmMain).Assembly.GetType("Valtatia.PCSInterface.mdlMain").GetMethod("LoadConfiguration", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
         g_strConnectionString = TestDatabase.Create(strDatabase, "PCS")
+        g_strDatabaseNamePCS = strDatabase
         clsDBUpgrade.CheckDatabaseVersion()
         TestDatabase.Execute(strDatabase, "INSERT INTO PRODUCTTYPE VALUES (1, 'Beef', 1); INSERT INTO SPECIE VALUES (1, 'BEEF', 1); INSERT INTO CustomerOEM VALUES (1, 'Generic', 1); " &
             "INSERT INTO PRODUCT (fldProductCode, fldProductDescription, fldProductEANBarcode, fldProductGrade, fldProductPackage, fldProductActive, fldProductWeightBase, fldProductFrozen, " &
@@ -49,6 +50,11 @@ Public Class PackingV1Tests
             CType(frm, frmSelectTareWeight).btnSelect.PerformClick()
         ElseIf frm.GetType().Name = "MessageBoxForm" Then
             frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+        ElseIf TypeOf frm Is frmKeyboard Then
+            CType(frm, frmKeyboard).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmSelectCustomerSMSRetail Then
+            CType(frm, frmSelectCustomerSMSRetail).grdData.CurrentRowIndex = 0
+            CType(frm, frmSelectCustomerSMSRetail).btnSelect.PerformClick()
         ElseIf TypeOf frm Is frmSelectCustomerOEM Then
             CType(frm, frmSelectCustomerOEM).grdData.CurrentRowIndex = 0
             CType(frm, frmSelectCustomerOEM).btnSelect.PerformClick()
@@ -173,7 +179,11 @@ Public Class PackingV1Tests
     <Fact>
     Public Sub FreshFrozen_AndRetailReady_SetOffsetPackageAndSending()
         LoadV1("t_v1_modes")
-        TestDatabase.Execute("t_v1_modes", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 0, 'TRAY', 180); UPDATE PRODUCT SET fldProductRetailReadyPackage = 'RRTRAY' WHERE fldProductCode = '1234'")
+        TestDatabase.Execute("t_v1_modes", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 0, 'TRAY', 180); UPDATE PRODUCT SET fldProductRetailReadyPackage = 'RRTRAY', fldPriceRetailPrice2 = 7.5 WHERE fldProductCode = '1234'; " &
+            "INSERT INTO ProductRetail VALUES ('1234', 1, 2)")
+        g_strConnectionStringSMS = TestDatabase.Create("t_v1_modes_sms", "SMS")
+        g_strDatabaseNameSMS = "t_v1_modes_sms"
+        TestDatabase.Execute("t_v1_modes_sms", "INSERT INTO Company (CompanyName) VALUES ('Corner Butcher')")
         Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain()
             frm.Show()
             frm.btnSelectProduct.PerformClick()
@@ -186,6 +196,8 @@ Public Class PackingV1Tests
             frm.btnRetailReady.PerformClick()
             Assert.Equal({"ENABLED", "RRTRAY"}, {frm.btnRetailReady.Text, frm.txtPackage.Text})
             Assert.False(frm.btnSend.Enabled)
+            frm.btnSelectCustomer.PerformClick()
+            Assert.Equal({"Corner Butcher", "2", "$7.50"}, {frm.lblCustomer.Text, frm.lblPriceLevel.Text, frm.lblPrice.Text})
             frm.btnRetailReady.PerformClick()
             Assert.Equal({"DISABLED", "TRAY"}, {frm.btnRetailReady.Text, frm.txtPackage.Text})
             Assert.True(frm.btnSend.Enabled)
