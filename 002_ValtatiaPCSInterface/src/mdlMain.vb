@@ -56,7 +56,7 @@ Partial Module mdlMain
 
 
 #Region "Private Variables"
-    Private m_myLog As clsWriteLog2
+    Private m_myLog As New clsWriteLog2()
 #End Region
 
 #Region "Login API"
