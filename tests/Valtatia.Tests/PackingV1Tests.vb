@@ -130,6 +130,7 @@ Public Class PackingV1Tests
         Assert.Contains("FILE SD_AufrufDaten.CSV", strMachine)
         Assert.Contains("""Beef Rump Steak""", strMachine)
         Assert.Contains("FILE SD_Zutatentext.CSV", strMachine)
+        Assert.Contains("RX 820[1]1|", strMachine)
         Assert.Equal(4, System.Text.RegularExpressions.Regex.Matches(strMachine, "RX 824\[0\]1\|").Count)
         Assert.Equal("2|1.0100 1|0.5050", Scalar("t_v1_packing", "SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight) ORDER BY fldTransactionID SEPARATOR ' ') FROM [TRANSACTION]"))
         Assert.Equal("0", Scalar("t_v1_packing", "SELECT CAST(fldProductProductionPackedQTY AS INT) FROM ProductProduction"))
