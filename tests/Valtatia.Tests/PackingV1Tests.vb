@@ -9,9 +9,22 @@ Public Class PackingV1Tests
 
     Private Shared ReadOnly m_strRoot As String = Path.GetFullPath(Path.Combine(LabelFiles.Folder, "..", "..", "..", "..", ".."))
 
-    Private Shared Function StartLabellingMachine(strOut As String, strPacks As String) As Process
-        Return Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
-            "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --out """ & strOut & """ --packs " & strPacks) With {.UseShellExecute = False})
+    ''' <summary>Runs act with a labelling-machine stand-in that reports strPacks and logs what it takes to the file given to act.</summary>
+    Private Shared Sub WithLabellingMachine(strOut As String, strPacks As String, act As Action(Of String))
+        Directory.CreateDirectory(strOut)
+        Dim strMachineLog = Path.Combine(strOut, "espera.out")
+        Using prcMachine = Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
+            "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --out """ & strMachineLog & """ --packs " & strPacks) With {.UseShellExecute = False})
+            Try
+                act(strMachineLog)
+            Finally
+                prcMachine.Kill()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function MachineTook(strMachineLog As String, strText As String) As Boolean
+        Return File.Exists(strMachineLog) AndAlso File.ReadAllText(strMachineLog).Contains(strText)
     End Function
 
     ''' <summary>Sub Main's V1 settings, then a test database with one product (two packs a carton) and one configuration.</summary>
@@ -45,19 +58,14 @@ Public Class PackingV1Tests
         ElseIf TypeOf frm Is frmSelectData_V2 Then
             CType(frm, frmSelectData_V2).dgvData.CurrentCell = CType(frm, frmSelectData_V2).dgvData.Rows.Cast(Of DataGridViewRow).Last().Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
             CType(frm, frmSelectData_V2).btnSelect.PerformClick()
-        ElseIf TypeOf frm Is frmSelectTareWeight Then
-            CType(frm, frmSelectTareWeight).grdData.CurrentRowIndex = 0
-            CType(frm, frmSelectTareWeight).btnSelect.PerformClick()
         ElseIf frm.GetType().Name = "MessageBoxForm" Then
             frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
         ElseIf TypeOf frm Is frmKeyboard Then
             CType(frm, frmKeyboard).btnOK.PerformClick()
-        ElseIf TypeOf frm Is frmSelectCustomerSMSRetail Then
-            CType(frm, frmSelectCustomerSMSRetail).grdData.CurrentRowIndex = 0
-            CType(frm, frmSelectCustomerSMSRetail).btnSelect.PerformClick()
-        ElseIf TypeOf frm Is frmSelectCustomerOEM Then
-            CType(frm, frmSelectCustomerOEM).grdData.CurrentRowIndex = 0
-            CType(frm, frmSelectCustomerOEM).btnSelect.PerformClick()
+        ElseIf TypeOf frm Is frmSelectTareWeight OrElse TypeOf frm Is frmSelectCustomerSMSRetail OrElse TypeOf frm Is frmSelectCustomerOEM Then
+            ' The V1 lists: the first row of grdData, then SELECT.
+            CType(frm.Controls.Find("grdData", True).Single(), DataGrid).CurrentRowIndex = 0
+            CType(frm.Controls.Find("btnSelect", True).Single(), Button).PerformClick()
         End If
     End Sub
 
@@ -77,12 +85,11 @@ Public Class PackingV1Tests
     Private Shared Function WithPackingScreen(strDatabase As String, strPacks As String, strOut As String, actTest As Action(Of frmMain, MessageCatcher)) As String
         LoadV1(strDatabase)
         Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
-        Directory.CreateDirectory(strOut)
-        Dim strMachineLog = Path.Combine(strOut, "espera.out")
-        Using prcMachine = StartLabellingMachine(strMachineLog, strPacks), dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher()
-            Try
+        Dim strMachine As String = ""
+        WithLabellingMachine(strOut, strPacks,
+            Sub(strMachineLog)
                 Threading.Thread.Sleep(1500)
-                Using frm As New frmMain()
+                Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain()
                     frm.Show()
                     frm.btnSelectProduct.PerformClick()
                     ClickOn(frm.txtCustomerCode)
@@ -94,11 +101,9 @@ Public Class PackingV1Tests
                     frm.btnDisconnect.PerformClick()
                     Assert.Empty(msg.Messages)
                 End Using
-            Finally
-                prcMachine.Kill()
-            End Try
-        End Using
-        Return File.ReadAllText(strMachineLog)
+                strMachine = File.ReadAllText(strMachineLog)
+            End Sub)
+        Return strMachine
     End Function
 
     Private Shared Function Labels(strOut As String) As String()
@@ -244,19 +249,16 @@ Public Class PackingV1Tests
     <Fact>
     Public Sub DownloadProducts_AfterConfirmingWritesEveryActiveProductToTheMachine()
         LoadV1("t_v1_download")
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Directory.CreateDirectory(strOut)
-        Dim strMachineLog = Path.Combine(strOut, "espera.out")
-        Using prcMachine = StartLabellingMachine(strMachineLog, ""), dlg As New DialogDriver(AddressOf Choose), frm As New frmMain()
-            Try
-                frm.Show()
-                frm.btnDownloadProducts.PerformClick()
-                Assert.True(WaitFor(Function() File.Exists(strMachineLog) AndAlso File.ReadAllText(strMachineLog).Contains("FILE SD_AufrufDaten.CSV"), 30), "nothing downloaded")
-            Finally
-                prcMachine.Kill()
-            End Try
-        End Using
-        Dim strMachine = File.ReadAllText(strMachineLog)
+        Dim strMachine As String = ""
+        WithLabellingMachine(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()), "",
+            Sub(strMachineLog)
+                Using dlg As New DialogDriver(AddressOf Choose), frm As New frmMain()
+                    frm.Show()
+                    frm.btnDownloadProducts.PerformClick()
+                    Assert.True(WaitFor(Function() MachineTook(strMachineLog, "FILE SD_AufrufDaten.CSV"), 30), "nothing downloaded")
+                End Using
+                strMachine = File.ReadAllText(strMachineLog)
+            End Sub)
         Assert.Contains("FILE SD_Zutatentext.CSV", strMachine)
         Assert.Contains("FILE SD_Werbetext.CSV", strMachine)
         Assert.Contains("'Beef Rump Steak'", strMachine)
@@ -269,24 +271,20 @@ Public Class PackingV1Tests
         g_blnSyncSchedule = True
         g_strScheduleTime = DateTime.Now.ToString("hh:mm tt")
         g_AppSettings.LastSynced = DateTime.Now.AddDays(-1).ToString("dd/MM/yyyy hh:mm:ss tt")
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Directory.CreateDirectory(strOut)
-        Dim strMachineLog = Path.Combine(strOut, "espera.out")
-        Using prcMachine = StartLabellingMachine(strMachineLog, ""), msg As New MessageCatcher(), frm As New frmMain()
-            Try
-                frm.Show()
-                Assert.True(WaitFor(Function() File.Exists(strMachineLog) AndAlso File.ReadAllText(strMachineLog).Contains("FILE SD_AufrufDaten.CSV"), 40), "nothing downloaded")
-                Assert.True(WaitFor(Function() frm.Text.Contains("Last Synced: " & DateTime.Now.ToString("dd/MM/yyyy")), 10), "not marked as synced today")
-                Dim strSynced = g_AppSettings.LastSynced
-                File.Delete(strMachineLog)
-                WaitFor(Function() False, 3)
-                Assert.False(File.Exists(strMachineLog), "downloaded twice in one day")
-                Assert.Equal(strSynced, g_AppSettings.LastSynced)
-                Assert.Empty(msg.Messages)
-            Finally
-                prcMachine.Kill()
-            End Try
-        End Using
+        WithLabellingMachine(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()), "",
+            Sub(strMachineLog)
+                Using msg As New MessageCatcher(), frm As New frmMain()
+                    frm.Show()
+                    Assert.True(WaitFor(Function() MachineTook(strMachineLog, "FILE SD_AufrufDaten.CSV"), 40), "nothing downloaded")
+                    Assert.True(WaitFor(Function() frm.Text.Contains("Last Synced: " & DateTime.Now.ToString("dd/MM/yyyy")), 10), "not marked as synced today")
+                    Dim strSynced = g_AppSettings.LastSynced
+                    File.Delete(strMachineLog)
+                    WaitFor(Function() False, 3)
+                    Assert.False(File.Exists(strMachineLog), "downloaded twice in one day")
+                    Assert.Equal(strSynced, g_AppSettings.LastSynced)
+                    Assert.Empty(msg.Messages)
+                End Using
+            End Sub)
     End Sub
 
 End Class
