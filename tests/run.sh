@@ -23,5 +23,7 @@ export PRINTER_PDF_FOLDER="$root/run/pdf"
 # (see start.sh).
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 cd tests/Valtatia.Tests/bin/Debug/net48
+# The program's shipped V2 settings, as a fresh install has them (its screens save them back).
+cp "$root/002_ValtatiaPCSInterface/src/AppSettings.xml" .
 mkdir -p logs LabelData C: /127.0.0.1/Espera/Import/Slave
 LANG=en_AU.UTF-8 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Valtatia.Tests.dll -noshadow

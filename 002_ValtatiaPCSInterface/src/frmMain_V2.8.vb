@@ -436,6 +436,7 @@ Partial Public Class frmMain_V2
 
 
     Private Sub frmMain_V2_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If m_blnLabellerMachineConnected Then DoDisconnect()
         CloseScanner()
     End Sub
 

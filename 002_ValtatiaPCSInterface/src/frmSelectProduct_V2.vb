@@ -190,10 +190,11 @@ Public Class frmSelectProduct_V2
 
             Select Case m_frmMode
                 Case FormMode.Normal
-                    ' Binding each combo raises its SelectedIndexChanged, which runs LoadData, so
-                    ' no explicit load is needed in this mode.
+                    ' Binding each combo raises its SelectedIndexChanged before the combo shows
+                    ' "ALL" on some runtimes, so the list is loaded once more after binding.
                     LoadSpecie()
                     LoadProductType()
+                    LoadData()
 
                 Case FormMode.LineEfficiency
                     'Hide users do not need

@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Module TestDatabase
     Public Function ConnectionString(strDatabase As String) As String
-        Return "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "1433") & ";Initial Catalog=" & strDatabase & ";User ID=pcs;Password=pcs;"
+        Return "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "1433") & ";Initial Catalog=" & strDatabase & ";User ID=pcs;Password=pcs;Pooling=false;"
     End Function
 
     Public Sub Execute(strDatabase As String, strSql As String)
@@ -50,7 +50,7 @@ Public Class MessageCatcher
     Private Sub m_tmr_Tick(sender As Object, e As EventArgs) Handles m_tmr.Tick
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is Valtatia.PCSInterface.frmShowMessage).ToList()
             Messages.Add(f.Controls("lblMessage").Text)
-            f.DialogResult = DialogResult.OK
+            f.DialogResult = If(f.Controls.ContainsKey("btnYes"), DialogResult.Yes, DialogResult.OK)
         Next
         ' The framework's own message box (MessageBox.Show) is a form too: caption and text are kept.
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()

@@ -7,38 +7,6 @@ Imports Valtatia.PCSInterface
 ''' </summary>
 Public Class PackingV1Tests
 
-    Private Shared ReadOnly m_strRoot As String = Path.GetFullPath(Path.Combine(LabelFiles.Folder, "..", "..", "..", "..", ".."))
-
-    ''' <summary>Runs act with a labelling-machine stand-in that reports strPacks and logs what it takes to the file given to act.</summary>
-    Private Shared Sub WithLabellingMachine(strOut As String, strPacks As String, act As Action(Of String))
-        Directory.CreateDirectory(strOut)
-        Dim strMachineLog = Path.Combine(strOut, "espera.out")
-        Using prcMachine = Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
-            "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --out """ & strMachineLog & """ --packs " & strPacks) With {.UseShellExecute = False})
-            Try
-                act(strMachineLog)
-            Finally
-                prcMachine.Kill()
-            End Try
-        End Using
-    End Sub
-
-    Private Shared Function MachineTook(strMachineLog As String, strText As String) As Boolean
-        Return File.Exists(strMachineLog) AndAlso File.ReadAllText(strMachineLog).Contains(strText)
-    End Function
-
-    ''' <summary>Sub Main's V1 settings, then a test database with one product (two packs a carton) and one configuration.</summary>
-    Private Shared Sub LoadV1(strDatabase As String)
-        GetType(frmMain).Assembly.GetType("Valtatia.PCSInterface.mdlMain").GetMethod("LoadConfiguration", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
-        g_strConnectionString = TestDatabase.Create(strDatabase, "PCS")
-        g_strDatabaseNamePCS = strDatabase
-        clsDBUpgrade.CheckDatabaseVersion()
-        TestDatabase.Execute(strDatabase, "INSERT INTO PRODUCTTYPE VALUES (1, 'Beef', 1); INSERT INTO SPECIE VALUES (1, 'BEEF', 1); INSERT INTO CustomerOEM VALUES (1, 'Generic', 1); " &
-            "INSERT INTO PRODUCT (fldProductCode, fldProductDescription, fldProductEANBarcode, fldProductGrade, fldProductPackage, fldProductActive, fldProductWeightBase, fldProductFrozen, " &
-            "fldProductTareWeight, fldProductPrice, fldProductPackets, fldProductPacked, fldProductPackedWeight, fldProductLevel, fldProductLevelWeight, fldSpecieCode, fldProductTypeID, fldProductPieces, fldProductShelfSize) " &
-            "VALUES ('1234', 'Beef Rump Steak', '9312345678907', 'A', 'TRAY', 1, 1, 0, 0.010, 19.99, 2, 0, 0, 0, 0, 1, 1, 1, 7)")
-    End Sub
-
     ''' <summary>What the operator types on the next keypads (2, the packs a carton, when none is left).</summary>
     Private Shared ReadOnly m_qKeypad As New Queue(Of String)
 
@@ -69,21 +37,12 @@ Public Class PackingV1Tests
         End If
     End Sub
 
-    Private Shared Function WaitFor(fnDone As Func(Of Boolean), intSeconds As Integer) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do Until fnDone() OrElse sw.Elapsed.TotalSeconds > intSeconds
-            Application.DoEvents()
-            Threading.Thread.Sleep(100)
-        Loop
-        Return fnDone()
-    End Function
-
     ''' <summary>
     ''' Runs actTest on frmMain with the product and configuration chosen, connected to a labelling-machine
     ''' stand-in that reports strPacks; returns what the machine took. Labels go to strOut\printed.
     ''' </summary>
     Private Shared Function WithPackingScreen(strDatabase As String, strPacks As String, strOut As String, actTest As Action(Of frmMain, MessageCatcher)) As String
-        LoadV1(strDatabase)
+        LoadSettings("LoadConfiguration", strDatabase)
         Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
         Dim strMachine As String = ""
         WithLabellingMachine(strOut, strPacks,
@@ -104,11 +63,6 @@ Public Class PackingV1Tests
                 strMachine = File.ReadAllText(strMachineLog)
             End Sub)
         Return strMachine
-    End Function
-
-    Private Shared Function Labels(strOut As String) As String()
-        Dim strFolder = Path.Combine(strOut, "printed")
-        Return If(Directory.Exists(strFolder), Directory.GetFiles(strFolder, "*.txt").OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToArray(), {})
     End Function
 
     Private Shared Function Scalar(strDatabase As String, strSql As String) As String
@@ -148,7 +102,7 @@ Public Class PackingV1Tests
 
     <Fact>
     Public Sub CartonItems_ChangeCountAndWeight_ProductionCount_Clear()
-        LoadV1("t_v1_items")
+        LoadSettings("LoadConfiguration", "t_v1_items")
         TestDatabase.Execute("t_v1_items", "INSERT INTO ProductProduction (fldProductCode, fldProductProductionMachine, fldProductProductionPackedQTY, fldProductProductionPackedWeight, fldProductProductionPackets, " &
             "fldProductProductionPicked, fldProductProductionTargetQTY, fldProductProductionTargetWGT) VALUES ('1234', '" & GetDomainComputer() & "', 3, 1.5, 2, 0, 0, 0)")
         Dim fnProduction = Function() Scalar("t_v1_items", "SELECT CONCAT(CAST(fldProductProductionPackedQTY AS DECIMAL(9,2)), '|', CAST(fldProductProductionPackedWeight AS DECIMAL(9,2)), '|', CAST(fldProductProductionTargetQTY AS DECIMAL(9,2))) FROM ProductProduction")
@@ -184,7 +138,7 @@ Public Class PackingV1Tests
 
     <Fact>
     Public Sub FreshFrozen_AndRetailReady_SetOffsetPackageAndSending()
-        LoadV1("t_v1_modes")
+        LoadSettings("LoadConfiguration", "t_v1_modes")
         TestDatabase.Execute("t_v1_modes", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 0, 'TRAY', 180); UPDATE PRODUCT SET fldProductRetailReadyPackage = 'RRTRAY', fldPriceRetailPrice2 = 7.5 WHERE fldProductCode = '1234'; " &
             "INSERT INTO ProductRetail VALUES ('1234', 1, 2)")
         g_strConnectionStringSMS = TestDatabase.Create("t_v1_modes_sms", "SMS")
@@ -211,13 +165,9 @@ Public Class PackingV1Tests
         End Using
     End Sub
 
-    Private Shared Sub ClickOn(ctl As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub PackDetails_FromKeypadsAndLists_LabelFormatAndBypass()
-        LoadV1("t_v1_details")
+        LoadSettings("LoadConfiguration", "t_v1_details")
         TestDatabase.Execute("t_v1_details", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 1, 'VAC', 9); " &
             "INSERT INTO CONFIG VALUES ('BoningRoomTareEspera Tray', '0.025', NULL); " &
             "CREATE TEMPORARY TABLE tmpLabel AS SELECT * FROM LabelFormat; UPDATE tmpLabel SET fldLabelFormatID = 1, fldLabelFormatName = 'Export Label'; INSERT INTO LabelFormat SELECT * FROM tmpLabel")
@@ -248,7 +198,7 @@ Public Class PackingV1Tests
 
     <Fact>
     Public Sub DownloadProducts_AfterConfirmingWritesEveryActiveProductToTheMachine()
-        LoadV1("t_v1_download")
+        LoadSettings("LoadConfiguration", "t_v1_download")
         Dim strMachine As String = ""
         WithLabellingMachine(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()), "",
             Sub(strMachineLog)
@@ -266,7 +216,7 @@ Public Class PackingV1Tests
 
     <Fact>
     Public Sub ScheduleTimer_DownloadsTheProductsOnceADayAtTheScheduledTime()
-        LoadV1("t_v1_schedule")
+        LoadSettings("LoadConfiguration", "t_v1_schedule")
         ' The settings SyncSchedule TRUE and ScheduleTime this minute.
         g_blnSyncSchedule = True
         g_strScheduleTime = DateTime.Now.ToString("hh:mm tt")

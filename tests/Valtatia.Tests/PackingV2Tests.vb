@@ -1,0 +1,188 @@
+Imports Valtatia.PCSInterface
+
+''' <summary>
+''' The V2 packing screen (frmMain_V2) with the labelling-machine stand-in: settings as Sub Main loads
+''' them from AppSettings.xml, the operator's choices made in the screen's own dialogs.
+''' </summary>
+Public Class PackingV2Tests
+
+    ''' <summary>What the operator types on the next keypads (2 when none is left).</summary>
+    Private ReadOnly m_qKeypad As New Queue(Of String)
+
+    ''' <summary>Answers the V2 dialogs as an operator does: the first row of a list, the queued keypad value.</summary>
+    Private Sub Choose(frm As Form)
+        If TypeOf frm Is frmKeypadNumeric Then
+            CType(frm, frmKeypadNumeric).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "2")
+            CType(frm, frmKeypadNumeric).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmKeypadAlpha Then
+            CType(frm, frmKeypadAlpha).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "")
+            CType(frm, frmKeypadAlpha).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmSelectData_V2 Then
+            CType(frm, frmSelectData_V2).dgvData.CurrentCell = CType(frm, frmSelectData_V2).dgvData.Rows.Cast(Of DataGridViewRow).Last().Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+            CType(frm, frmSelectData_V2).btnSelect.PerformClick()
+        ElseIf TypeOf frm Is frmSelectTareWeight_V2 Then
+            CType(frm.Controls("btnSelect"), Button).PerformClick()
+        ElseIf frm.Controls.Find("grdData", True).Length = 1 Then
+            ' The lists on a DataGrid: product, configuration, SMS customer, batch.
+            CType(frm.Controls.Find("grdData", True).Single(), DataGrid).CurrentRowIndex = 0
+            CType(frm.Controls.Find("btnSelect", True).Single(), Button).PerformClick()
+        End If
+    End Sub
+
+    Private Shared Function Scalar(strSql As String) As String
+        Return CStr(TestDatabase.Scalar(g_strDatabaseNamePCS, strSql))
+    End Function
+
+    ' The screen's own listener port for the machine, apart from the V1 screen's.
+    Private Const m_intPCPort As Integer = 8114
+
+    <Fact>
+    Public Sub SendProduct_PacksFromTheMachineFillACarton_PartialReprintStopAndClose()
+        LoadSettings("LoadConfigurationV2", "t_v2_packing")
+        g_intPCControllerPort = m_intPCPort
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Dim strMachine As String = ""
+        WithLabellingMachine(strOut, "0.512,0.498,0.505",
+            Sub(strMachineLog)
+                Threading.Thread.Sleep(1500)
+                Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+                    frm.Show()
+                    frm.btnSelectProduct.PerformClick()
+                    ClickOn(frm.txtCustomerCode)
+                    ClickOn(frm.txtPacksPerCarton)
+                    Assert.Equal({"1234", "1", "2"}, {frm.txtProductCode.Text, frm.txtCustomerCode.Text, frm.txtPacksPerCarton.Text})
+                    frm.btnConnect.PerformClick()
+                    Assert.Equal("Disconnect", frm.btnConnect.Text)
+                    frm.btnSend.PerformClick()
+                    Assert.False(frm.gbxProductSelection.Enabled)
+                    Assert.True(WaitFor(Function() Labels(strOut).Length = 1 AndAlso Scalar("SELECT CAST(fldProductProductionPackedQTY AS INT) FROM ProductProduction") = "1", 60), "no carton booked and labelled, or the third pack not counted " & String.Join("|", msg.Messages))
+                    WaitFor(Function() False, 1)
+                    Assert.Equal({"1234", "1", "0.505"}, {frm.dgProducts.ActiveRow.Cells("fldProductCode").Value.ToString(), CInt(frm.dgProducts.ActiveRow.Cells("fldProductProductionPackedQTY").Value).ToString(), CDec(frm.dgProducts.ActiveRow.Cells("fldProductProductionPackedWeight").Value).ToString("F3")})
+                    frm.btnStop.PerformClick()
+                    Assert.True(frm.gbxProductSelection.Enabled)
+                    frm.btnPrintPartialCarton.PerformClick()
+                    frm.btnReprintProductCarton.PerformClick()
+                    Assert.True(WaitFor(Function() Labels(strOut).Length = 3, 30), "no partial carton label or no reprint")
+                    frm.btnSendUpdate.PerformClick()
+                    Assert.True(WaitFor(Function() MachineTook(strMachineLog, "RX 820[1]1|"), 20), "no alive frame")
+                    frm.Close()
+                    Assert.Empty(msg.Messages)
+                End Using
+                WaitFor(Function() MachineTook(strMachineLog, "RX 701[0]1|1\"), 10)
+                strMachine = File.ReadAllText(strMachineLog)
+            End Sub)
+        ' Closing the screen frees its port for the machine.
+        Dim tlPort As New Net.Sockets.TcpListener(Net.IPAddress.Any, m_intPCPort)
+        tlPort.Start()
+        tlPort.Stop()
+        Assert.Contains("RX 826[0]1|S\", strMachine)
+        Assert.Contains("FILE SD_AufrufDaten.CSV", strMachine)
+        Assert.Contains("RX 701[0]1|1\", strMachine)
+        Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(strMachine, "RX 824\[0\]1\|").Count)
+        ' Tray mode: the full carton and the partial one are booked as cartons, the full one with its label.
+        Assert.Equal("2|1.0100|1 1|0.5050|1", Scalar("SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight, '|', fldTransactionCarton) ORDER BY fldTransactionID SEPARATOR ' ') FROM [TRANSACTION]"))
+        Assert.Equal("0", Scalar("SELECT CAST(fldProductProductionPackedQTY AS INT) FROM ProductProduction"))
+        Dim arrLabels = Labels(strOut)
+        Assert.Contains("fldLabelNetWeightKg=1.010", arrLabels(0))
+        Assert.Contains("fldLabelPieces=2", arrLabels(0))
+        Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(1))
+        Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(2))
+    End Sub
+
+    <Fact>
+    Public Sub PackDetails_FromKeypadsAndLists_RetailCustomerAndBypass()
+        LoadSettings("LoadConfigurationV2", "t_v2_details")
+        TestDatabase.Execute("t_v2_details", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 1, 'VAC', 9); " &
+            "INSERT INTO CONFIG VALUES ('BoningRoomTareEspera Tray', '0.025', NULL); INSERT INTO Batch (fldBatchNo, fldBatchDate, fldBatchDescription) VALUES (77, NOW(), 'Morning'); " &
+            "UPDATE PRODUCT SET fldPriceRetailPrice2 = 7.5 WHERE fldProductCode = '1234'; INSERT INTO ProductRetail VALUES ('1234', 1, 2); UPDATE CustomerOEM SET fldCustomerOEMID = 5")
+        g_strConnectionStringSMS = TestDatabase.Create("t_v2_details_sms", "SMS")
+        g_strDatabaseNameSMS = "t_v2_details_sms"
+        TestDatabase.Execute("t_v2_details_sms", "INSERT INTO Company (CompanyName) VALUES ('Corner Butcher')")
+        Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+            frm.Show()
+            For Each strValue In {"1234", "3", "0.4", "0.6", "7", "4", "6"}
+                m_qKeypad.Enqueue(strValue)
+            Next
+            ClickOn(frm.txtProductCode)
+            Assert.Equal("Beef Rump Steak", frm.lblProductDescription.Text)
+            ClickOn(frm.txtCustomerCode)
+            ClickOn(frm.txtBatchNo)
+            ClickOn(frm.txtItemsPerPack)
+            ClickOn(frm.txtPackTare)
+            ClickOn(frm.txtMinWeight)
+            ClickOn(frm.txtMaxWeight)
+            ClickOn(frm.txtMetalDetectorNo)
+            ClickOn(frm.txtPackage)
+            Assert.Equal({"VAC", "9"}, {frm.txtPackage.Text, frm.txtPackageOffset.Text})
+            ClickOn(frm.txtPackageOffset)
+            ClickOn(frm.txtPacksPerCarton)
+            Assert.Equal({"5", "77", "3", "0.025", "0.4", "0.600", "7", "4", "6"}, {frm.txtCustomerCode.Text, frm.txtBatchNo.Text, frm.txtItemsPerPack.Text, frm.txtPackTare.Text,
+                frm.txtMinWeight.Text, frm.txtMaxWeight.Text, g_strMetalDetectorNo, frm.txtPackageOffset.Text, frm.txtPacksPerCarton.Text})
+            Assert.Equal("0.4000|0.6000|6", Scalar("SELECT CONCAT(fldProductMinWeight, '|', fldProductMaxWeight, '|', (SELECT CAST(fldProductProductionPackets AS INT) FROM ProductProduction)) FROM PRODUCT"))
+            Assert.Equal(2, msg.Messages.Count)
+
+            ' The second printer is there for configurations 5 and 10.
+            frm.btnBypassFirstPrinter.PerformClick()
+            Assert.Equal("ESPERA PRINTER 2", frm.btnBypassFirstPrinter.Text)
+            Assert.True(g_blnBypass1stPrinter)
+            frm.btnRetailReady.PerformClick()
+            frm.btnSelectCustomer.PerformClick()
+            Assert.Equal({"ENABLED", "Corner Butcher", "2"}, {frm.btnRetailReady.Text, frm.lblCustomer.Text, frm.lblPriceLevel.Text})
+            Assert.Equal(2, msg.Messages.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PackingAndSortingMode_BehindTheAdminPassword_CartonModeBooksEachPack()
+        LoadSettings("LoadConfigurationV2", "t_v2_modes")
+        g_intPCControllerPort = m_intPCPort
+        Dim strSettings = File.ReadAllText(clsSettings.SettingsFile)
+        ' The site's settings that show the two buttons.
+        g_AppSettings.EnableSwitchPackingModeButton = True
+        g_AppSettings.EnableSortingModeSelection = True
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Try
+            WithLabellingMachine(strOut, "0.512,0.498",
+                Sub(strMachineLog)
+                    Threading.Thread.Sleep(1500)
+                    Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+                        frm.Show()
+                        For Each strValue In {"wrong", g_strAdminPassCustom, "wrong", g_strAdminPassCustom}
+                            m_qKeypad.Enqueue(strValue)
+                        Next
+                        frm.btnSwitchPackingMode.PerformClick()
+                        Assert.Equal("TRAY MODE", frm.btnSwitchPackingMode.Text)
+                        frm.btnSwitchPackingMode.PerformClick()
+                        Assert.Equal("CARTON MODE", frm.btnSwitchPackingMode.Text)
+                        Assert.Contains("<EsperaItemMode>false</EsperaItemMode>", File.ReadAllText(clsSettings.SettingsFile))
+                        frm.btnSortingMode.PerformClick()
+                        Assert.Equal({"Invalid Admin Password!"}, msg.Messages)
+                        frm.btnSortingMode.PerformClick()
+                        Assert.Equal({1, True}, {g_intEsperaSortingModeID, frm.btnSortingMode.Text.StartsWith("Sorting Mode 1")})
+
+                        frm.btnSelectProduct.PerformClick()
+                        ClickOn(frm.txtCustomerCode)
+                        ClickOn(frm.txtPacksPerCarton)
+                        frm.btnConnect.PerformClick()
+                        frm.btnSend.PerformClick()
+                        Assert.True(WaitFor(Function() Labels(strOut).Length = 1, 60), "no carton label " & String.Join("|", msg.Messages))
+                        frm.Close()
+                        Assert.Single(msg.Messages)
+                    End Using
+                End Sub)
+        Finally
+            g_AppSettings.EnableSwitchPackingModeButton = False
+            g_AppSettings.EnableSortingModeSelection = False
+            g_AppSettings.EsperaItemMode = True
+            File.WriteAllText(clsSettings.SettingsFile, strSettings)
+        End Try
+        ' Carton mode: each pack is a transaction on the open pallet, and the full carton prints on the pallet template.
+        Assert.Equal("1|0.5120|0 1|0.4980|0", Scalar("SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight, '|', fldTransactionCarton) ORDER BY fldTransactionID SEPARATOR ' ') FROM [TRANSACTION]"))
+        Assert.Equal("2|2", Scalar("SELECT CONCAT(CAST(fldPalletQuantity AS INT), '|', (SELECT COUNT(*) FROM PalletDetails)) FROM Pallet"))
+        Assert.Contains("Pallet.exlabel", Labels(strOut)(0))
+        Assert.Contains("fldLabelNetWeightKg=1.010", Labels(strOut)(0))
+    End Sub
+
+End Class

@@ -1,0 +1,60 @@
+Imports System.Reflection
+Imports Valtatia.PCSInterface
+
+''' <summary>
+''' What the screen tests share: the labelling-machine stand-in, waiting while the screen works,
+''' clicking controls that take no PerformClick, and the labels the label program printed.
+''' </summary>
+Public Module ScreenTestHelpers
+
+    Private ReadOnly m_strRoot As String = Path.GetFullPath(Path.Combine(LabelFiles.Folder, "..", "..", "..", "..", ".."))
+
+    ''' <summary>Sub Main's settings (its loader strLoader), then a test database with one product (two packs a carton) and one configuration.</summary>
+    Public Sub LoadSettings(strLoader As String, strDatabase As String)
+        GetType(frmMain).Assembly.GetType("Valtatia.PCSInterface.mdlMain").GetMethod(strLoader, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        g_strConnectionString = TestDatabase.Create(strDatabase, "PCS")
+        g_strDatabaseNamePCS = strDatabase
+        clsDBUpgrade.CheckDatabaseVersion()
+        TestDatabase.Execute(strDatabase, "INSERT INTO PRODUCTTYPE VALUES (1, 'Beef', 1); INSERT INTO SPECIE VALUES (1, 'BEEF', 1); INSERT INTO CustomerOEM VALUES (1, 'Generic', 1); " &
+            "INSERT INTO PRODUCT (fldProductCode, fldProductDescription, fldProductEANBarcode, fldProductGrade, fldProductPackage, fldProductActive, fldProductWeightBase, fldProductFrozen, " &
+            "fldProductTareWeight, fldProductPrice, fldProductPackets, fldProductPacked, fldProductPackedWeight, fldProductLevel, fldProductLevelWeight, fldSpecieCode, fldProductTypeID, fldProductPieces, fldProductShelfSize) " &
+            "VALUES ('1234', 'Beef Rump Steak', '9312345678907', 'A', 'TRAY', 1, 1, 0, 0.010, 19.99, 2, 0, 0, 0, 0, 1, 1, 1, 7)")
+    End Sub
+
+    ''' <summary>Runs act with a labelling-machine stand-in that reports strPacks and logs what it takes to the file given to act.</summary>
+    Public Sub WithLabellingMachine(strOut As String, strPacks As String, act As Action(Of String))
+        Directory.CreateDirectory(strOut)
+        Dim strMachineLog = Path.Combine(strOut, "espera.out")
+        Using prcMachine = Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
+            "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --out """ & strMachineLog & """ --packs " & strPacks) With {.UseShellExecute = False})
+            Try
+                act(strMachineLog)
+            Finally
+                prcMachine.Kill()
+            End Try
+        End Using
+    End Sub
+
+    Public Function MachineTook(strMachineLog As String, strText As String) As Boolean
+        Return File.Exists(strMachineLog) AndAlso File.ReadAllText(strMachineLog).Contains(strText)
+    End Function
+
+    Public Function WaitFor(fnDone As Func(Of Boolean), intSeconds As Integer) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        Do Until fnDone() OrElse sw.Elapsed.TotalSeconds > intSeconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(100)
+        Loop
+        Return fnDone()
+    End Function
+
+    Public Sub ClickOn(ctl As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    Public Function Labels(strOut As String) As String()
+        Dim strFolder = Path.Combine(strOut, "printed")
+        Return If(Directory.Exists(strFolder), Directory.GetFiles(strFolder, "*.txt").OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToArray(), {})
+    End Function
+
+End Module
