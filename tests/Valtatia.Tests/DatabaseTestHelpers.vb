@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Module TestDatabase
     Public Function ConnectionString(strDatabase As String) As String
-        Return "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "1433") & ";Initial Catalog=" & strDatabase & ";User ID=pcs;Password=pcs;Pooling=false;"
+        Return "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "1433") & ";Initial Catalog=" & strDatabase & ";User ID=pcs;Password=pcs;"
     End Function
 
     Public Sub Execute(strDatabase As String, strSql As String)
