@@ -376,8 +376,8 @@ Public Class clsQuickSendListener
             Dim blnLoop As Boolean
             blnLoop = True
             ' This callback does not return while the connection stays Established. It raises
-            ' ThreadClientConnected(False) once when the state changes, then exits.
-            While blnLoop = True
+            ' ThreadClientConnected(False) once when the state changes, then exits; Close ends it.
+            While blnLoop = True AndAlso m_myTcpListener IsNot Nothing
                 If Not m_myTcpClient Is Nothing AndAlso Not m_myNetworkStream Is Nothing Then
                     If clsMethods.GetTCPClientState(m_myTcpClient) <> TcpState.Established Then
                         blnLoop = False
@@ -388,7 +388,8 @@ Public Class clsQuickSendListener
 
 
         Catch ex As Exception
-            RaiseEvent ThreadException("Exception in AcceptCallback: " & ex.GetType.Name & ": " & ex.Message)
+            ' After Close the connection's objects are gone; that is no error to report.
+            If m_myTcpListener IsNot Nothing Then RaiseEvent ThreadException("Exception in AcceptCallback: " & ex.GetType.Name & ": " & ex.Message)
         End Try
     End Sub
 

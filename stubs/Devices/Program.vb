@@ -3,17 +3,20 @@
 '   printer --port N --out FILE     network label printer: appends every job it receives to FILE
 '   espera [--port 8102] [--import FOLDER] [--out FILE] [--packs W1,W2,...]
 '                                   labelling machine: frames, import CSV files, packs reported (kg)
+'   worldview|digi [--port 8102] [--pc-port 8104] [--out FILE] [--packs W1,W2,...]
+'                                   XML scales: commands answered, packs sent to the PC's weight port
 Module Program
 
     Function Main(args As String()) As Integer
         If args.Length = 0 Then
-            Console.Error.WriteLine("usage: Devices printer|espera [options]")
+            Console.Error.WriteLine("usage: Devices printer|espera|worldview|digi [options]")
             Return 2
         End If
         Dim opts = Options(args)
         Select Case args(0)
             Case "printer" : NetworkPrinter.Run(CInt(Opt(opts, "port", "9100")), Opt(opts, "out", "printer.out"))
             Case "espera" : Espera.Run(CInt(Opt(opts, "port", "8102")), Opt(opts, "import", "/127.0.0.1/Espera/Import/Slave"), Opt(opts, "out", "espera.out"), Opt(opts, "packs", ""))
+            Case "worldview", "digi" : XmlScale.Run(args(0) = "digi", CInt(Opt(opts, "port", "8102")), CInt(Opt(opts, "pc-port", "8104")), Opt(opts, "out", args(0) & ".out"), Opt(opts, "packs", ""))
             Case Else
                 Console.Error.WriteLine("unknown device '" & args(0) & "'")
                 Return 2

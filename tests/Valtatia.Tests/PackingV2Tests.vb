@@ -120,7 +120,7 @@ Public Class PackingV2Tests
             Assert.Equal({"5", "77", "3", "0.025", "0.4", "0.600", "7", "4", "6"}, {frm.txtCustomerCode.Text, frm.txtBatchNo.Text, frm.txtItemsPerPack.Text, frm.txtPackTare.Text,
                 frm.txtMinWeight.Text, frm.txtMaxWeight.Text, g_strMetalDetectorNo, frm.txtPackageOffset.Text, frm.txtPacksPerCarton.Text})
             Assert.Equal("0.4000|0.6000|6", Scalar("SELECT CONCAT(fldProductMinWeight, '|', fldProductMaxWeight, '|', (SELECT CAST(fldProductProductionPackets AS INT) FROM ProductProduction)) FROM PRODUCT"))
-            Assert.Equal(2, msg.Messages.Count)
+            Assert.True(msg.Messages.Count = 2, String.Join("|", msg.Messages))
 
             ' The second printer is there for configurations 5 and 10.
             frm.btnBypassFirstPrinter.PerformClick()
@@ -129,7 +129,7 @@ Public Class PackingV2Tests
             frm.btnRetailReady.PerformClick()
             frm.btnSelectCustomer.PerformClick()
             Assert.Equal({"ENABLED", "Corner Butcher", "2"}, {frm.btnRetailReady.Text, frm.lblCustomer.Text, frm.lblPriceLevel.Text})
-            Assert.Equal(2, msg.Messages.Count)
+            Assert.True(msg.Messages.Count = 2, String.Join("|", msg.Messages))
         End Using
     End Sub
 
@@ -183,6 +183,34 @@ Public Class PackingV2Tests
         Assert.Equal("2|2", Scalar("SELECT CONCAT(CAST(fldPalletQuantity AS INT), '|', (SELECT COUNT(*) FROM PalletDetails)) FROM Pallet"))
         Assert.Contains("Pallet.exlabel", Labels(strOut)(0))
         Assert.Contains("fldLabelNetWeightKg=1.010", Labels(strOut)(0))
+    End Sub
+
+    <Theory>
+    <InlineData("worldview", CInt(ApplicationInterfaceMode.Worldview), "<selectplu>789071</selectplu>")>
+    <InlineData("digi", CInt(ApplicationInterfaceMode.DigiConsole), "<SelectPlu number=""789071"" />")>
+    Public Sub XmlScale_TakesTheProductAndItsWeightsAreBooked(strDevice As String, intMode As Integer, strTaken As String)
+        LoadSettings("LoadConfigurationV2", "t_v2_" & strDevice)
+        g_AppInterfaceMode = CType(intMode, ApplicationInterfaceMode)
+        g_intPCControllerPort = m_intPCPort
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        WithDevice(strOut, strDevice & " --port " & g_intEsperaMachinePort & " --pc-port " & m_intPCPort & " --packs 0.512,0.498",
+            Sub(strScaleLog)
+                Threading.Thread.Sleep(1500)
+                Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+                    frm.Show()
+                    frm.btnSelectProduct.PerformClick()
+                    ClickOn(frm.txtCustomerCode)
+                    ClickOn(frm.txtPacksPerCarton)
+                    frm.btnConnect.PerformClick()
+                    frm.btnSend.PerformClick()
+                    Assert.True(WaitFor(Function() Labels(strOut).Length = 1, 60), "no carton label " & String.Join("|", msg.Messages))
+                    Assert.True(MachineTook(strScaleLog, strTaken), "the product did not reach the scale")
+                    frm.Close()
+                    Assert.Empty(msg.Messages)
+                End Using
+            End Sub)
+        Assert.Equal("2|1.0100|1", Scalar("SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight, '|', fldTransactionCarton)) FROM [TRANSACTION]"))
     End Sub
 
 End Class

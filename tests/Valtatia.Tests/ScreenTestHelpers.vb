@@ -23,14 +23,19 @@ Public Module ScreenTestHelpers
 
     ''' <summary>Runs act with a labelling-machine stand-in that reports strPacks and logs what it takes to the file given to act.</summary>
     Public Sub WithLabellingMachine(strOut As String, strPacks As String, act As Action(Of String))
+        WithDevice(strOut, "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --packs " & strPacks, act)
+    End Sub
+
+    ''' <summary>Runs act with the device stand-in strDevice (subcommand and options), which logs what it takes to the file given to act.</summary>
+    Public Sub WithDevice(strOut As String, strDevice As String, act As Action(Of String))
         Directory.CreateDirectory(strOut)
-        Dim strMachineLog = Path.Combine(strOut, "espera.out")
-        Using prcMachine = Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
-            "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --out """ & strMachineLog & """ --packs " & strPacks) With {.UseShellExecute = False})
+        Dim strDeviceLog = Path.Combine(strOut, strDevice.Split(" "c)(0) & ".out")
+        Using prcDevice = Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
+            strDevice & " --out """ & strDeviceLog & """") With {.UseShellExecute = False})
             Try
-                act(strMachineLog)
+                act(strDeviceLog)
             Finally
-                prcMachine.Kill()
+                prcDevice.Kill()
             End Try
         End Using
     End Sub
