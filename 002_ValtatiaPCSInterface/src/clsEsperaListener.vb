@@ -433,7 +433,8 @@ Public Class clsQuickSendListener
     End Sub
 
     Private Sub m_xsrReceiver_OnException(ByVal sender As Object, ByVal e As clsXmlStreamReceiver.OnExceptionEventArgs) Handles m_xsrReceiver.OnException
-        RaiseEvent ThreadException("m_xsrReceiver_OnException: " & e.Exception.GetType.Name & ": " & e.Exception.Message)
+        ' A read that fails because Close ended the connection is no error to report.
+        If m_myTcpListener IsNot Nothing Then RaiseEvent ThreadException("m_xsrReceiver_OnException: " & e.Exception.GetType.Name & ": " & e.Exception.Message)
     End Sub
 
 End Class
