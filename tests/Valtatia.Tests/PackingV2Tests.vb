@@ -36,23 +36,34 @@ Public Class PackingV2Tests
     ' The screen's own listener port for the machine, apart from the V1 screen's.
     Private Const m_intPCPort As Integer = 8114
 
+    ''' <summary>A folder for a test's output; the label program prints into its "printed" folder.</summary>
+    Private Shared Function NewOutputFolder() As String
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Return strOut
+    End Function
+
+    ''' <summary>Product, configuration and packs per carton chosen in the screen's dialogs, then Connect.</summary>
+    Private Shared Sub ChooseProductAndConnect(frm As frmMain_V2)
+        frm.btnSelectProduct.PerformClick()
+        ClickOn(frm.txtCustomerCode)
+        ClickOn(frm.txtPacksPerCarton)
+        frm.btnConnect.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub SendProduct_PacksFromTheMachineFillACarton_PartialReprintStopAndClose()
         LoadSettings("LoadConfigurationV2", "t_v2_packing")
         g_intPCControllerPort = m_intPCPort
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Dim strOut = NewOutputFolder()
         Dim strMachine As String = ""
         WithLabellingMachine(strOut, "0.512,0.498,0.505",
             Sub(strMachineLog)
                 Threading.Thread.Sleep(1500)
                 Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                     frm.Show()
-                    frm.btnSelectProduct.PerformClick()
-                    ClickOn(frm.txtCustomerCode)
-                    ClickOn(frm.txtPacksPerCarton)
+                    ChooseProductAndConnect(frm)
                     Assert.Equal({"1234", "1", "2"}, {frm.txtProductCode.Text, frm.txtCustomerCode.Text, frm.txtPacksPerCarton.Text})
-                    frm.btnConnect.PerformClick()
                     Assert.Equal("Disconnect", frm.btnConnect.Text)
                     frm.btnSend.PerformClick()
                     Assert.False(frm.gbxProductSelection.Enabled)
@@ -141,8 +152,7 @@ Public Class PackingV2Tests
         ' The site's settings that show the two buttons.
         g_AppSettings.EnableSwitchPackingModeButton = True
         g_AppSettings.EnableSortingModeSelection = True
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Dim strOut = NewOutputFolder()
         Try
             WithLabellingMachine(strOut, "0.512,0.498",
                 Sub(strMachineLog)
@@ -162,10 +172,7 @@ Public Class PackingV2Tests
                         frm.btnSortingMode.PerformClick()
                         Assert.Equal({1, True}, {g_intEsperaSortingModeID, frm.btnSortingMode.Text.StartsWith("Sorting Mode 1")})
 
-                        frm.btnSelectProduct.PerformClick()
-                        ClickOn(frm.txtCustomerCode)
-                        ClickOn(frm.txtPacksPerCarton)
-                        frm.btnConnect.PerformClick()
+                        ChooseProductAndConnect(frm)
                         frm.btnSend.PerformClick()
                         Assert.True(WaitFor(Function() Labels(strOut).Length = 1, 60), "no carton label " & String.Join("|", msg.Messages))
                         frm.Close()
@@ -192,17 +199,13 @@ Public Class PackingV2Tests
         LoadSettings("LoadConfigurationV2", "t_v2_" & strDevice)
         g_AppInterfaceMode = CType(intMode, ApplicationInterfaceMode)
         g_intPCControllerPort = m_intPCPort
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Dim strOut = NewOutputFolder()
         WithDevice(strOut, strDevice & " --port " & g_intEsperaMachinePort & " --pc-port " & m_intPCPort & " --packs 0.512,0.498",
             Sub(strScaleLog)
                 Threading.Thread.Sleep(1500)
                 Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                     frm.Show()
-                    frm.btnSelectProduct.PerformClick()
-                    ClickOn(frm.txtCustomerCode)
-                    ClickOn(frm.txtPacksPerCarton)
-                    frm.btnConnect.PerformClick()
+                    ChooseProductAndConnect(frm)
                     frm.btnSend.PerformClick()
                     Assert.True(WaitFor(Function() Labels(strOut).Length = 1, 60), "no carton label " & String.Join("|", msg.Messages))
                     Assert.True(MachineTook(strScaleLog, strTaken), "the product did not reach the scale")
