@@ -1,7 +1,9 @@
 ' Stand-in for BCSLib.BCSCommunicationClass (Bizerba BCS communication): records of header and data
 ' exchanged with the scale over TCP. A message is a 4-byte big-endian length, then UTF-8 text
 ' "header" TAB "data". Error numbers as the callers read them: Send 1 = buffered, SendCheck 1 = sent,
-' Receive 2 = a record was read, 3 = none within the timeout, 8000000 = connection dropped.
+' Receive 2 = a record was read, 3 = none (at once when the
+' reply to that handle was read already), 8000000 = connection dropped. The scale answers each record it
+' takes with one record.
 Imports System.Net.Sockets
 
 Namespace BCSLib
@@ -13,9 +15,11 @@ Namespace BCSLib
         Public Const ERR_DROPPED As Integer = 8000000
 
         Private m_tcpClient As TcpClient
-        Private ReadOnly m_queReceived As New Queue(Of String())
+        Private ReadOnly m_dicReceived As New Dictionary(Of String, String())
+        Private ReadOnly m_lstDone As New HashSet(Of String)
         Private ReadOnly m_objLock As New Object()
         Private m_intHandle As Integer
+        Private m_strAwaiting As String
 
         ''' <summary>Raised with the handle of a record the scale sent by itself.</summary>
         Public Event DataArrival(strHandle As String)
@@ -38,15 +42,19 @@ Namespace BCSLib
             m_tcpClient = Nothing
         End Sub
 
+        ''' <summary>Sends a record; the scale's reply to it is received under the handle given back.</summary>
         Public Sub Send(strHeader As String, strData As String, ByRef strHandle As String, lTimeout As Integer, ByRef lErrno As Integer)
             Try
                 Dim bytText = Text.Encoding.UTF8.GetBytes(strHeader & vbTab & strData)
                 Dim bytLen = BitConverter.GetBytes(Net.IPAddress.HostToNetworkOrder(bytText.Length))
+                SyncLock m_objLock
+                    m_intHandle += 1
+                    strHandle = m_intHandle.ToString()
+                    m_strAwaiting = strHandle
+                End SyncLock
                 Dim s = m_tcpClient.GetStream()
                 s.Write(bytLen, 0, 4)
                 s.Write(bytText, 0, bytText.Length)
-                m_intHandle += 1
-                strHandle = m_intHandle.ToString()
                 lErrno = ERR_BUFFERED
             Catch ex As Exception
                 lErrno = ERR_DROPPED
@@ -57,20 +65,23 @@ Namespace BCSLib
             lErrno = If(m_tcpClient IsNot Nothing AndAlso m_tcpClient.Connected, ERR_BUFFERED, ERR_DROPPED)
         End Sub
 
-        ''' <summary>Drops records received before the reply to the last send.</summary>
         Public Sub Reset(strHandle As String)
         End Sub
 
+        ''' <summary>The record under strHandle, once; after that "none" at once.</summary>
         Public Sub Receive(ByRef strHeader As String, ByRef strData As String, strHandle As String, lTimeout As Integer, ByRef lErrno As Integer)
             Dim datEnd = DateTime.Now.AddMilliseconds(lTimeout)
             Do
                 SyncLock m_objLock
-                    If m_queReceived.Count > 0 Then
-                        Dim arr = m_queReceived.Dequeue()
+                    If m_dicReceived.ContainsKey(strHandle) Then
+                        Dim arr = m_dicReceived(strHandle)
+                        m_dicReceived.Remove(strHandle)
+                        m_lstDone.Add(strHandle)
                         strHeader = arr(0) : strData = arr(1)
                         lErrno = ERR_RECEIVED
                         Return
                     End If
+                    If m_lstDone.Contains(strHandle) Then Exit Do
                 End SyncLock
                 If m_tcpClient Is Nothing Then
                     lErrno = ERR_DROPPED
@@ -82,6 +93,7 @@ Namespace BCSLib
             lErrno = ERR_NO_DATA
         End Sub
 
+        ''' <summary>The first record after a send is its reply; any other is one the scale sent by itself.</summary>
         Private Sub ReadLoop(objClient As Object)
             Try
                 Dim s = CType(objClient, TcpClient).GetStream()
@@ -89,10 +101,15 @@ Namespace BCSLib
                     Dim bytLen = ReadExactly(s, 4)
                     Dim strText = Text.Encoding.UTF8.GetString(ReadExactly(s, Net.IPAddress.NetworkToHostOrder(BitConverter.ToInt32(bytLen, 0))))
                     Dim intTab = strText.IndexOf(vbTab)
+                    Dim strHandle As String = Nothing
+                    Dim blnReply As Boolean
                     SyncLock m_objLock
-                        m_queReceived.Enqueue({strText.Substring(0, Math.Max(0, intTab)), If(intTab < 0, strText, strText.Substring(intTab + 1))})
+                        blnReply = m_strAwaiting IsNot Nothing
+                        If blnReply Then strHandle = m_strAwaiting Else m_intHandle += 1 : strHandle = m_intHandle.ToString()
+                        m_strAwaiting = Nothing
+                        m_dicReceived(strHandle) = {strText.Substring(0, Math.Max(0, intTab)), If(intTab < 0, strText, strText.Substring(intTab + 1))}
                     End SyncLock
-                    RaiseEvent DataArrival(m_intHandle.ToString())
+                    If Not blnReply Then RaiseEvent DataArrival(strHandle)
                 Loop
             Catch ex As Exception
                 m_tcpClient = Nothing

@@ -195,10 +195,12 @@ Public Class PackingV2Tests
     <Theory>
     <InlineData("worldview", CInt(ApplicationInterfaceMode.Worldview), "<selectplu>789071</selectplu>")>
     <InlineData("digi", CInt(ApplicationInterfaceMode.DigiConsole), "<SelectPlu number=""789071"" />")>
-    Public Sub XmlScale_TakesTheProductAndItsWeightsAreBooked(strDevice As String, intMode As Integer, strTaken As String)
+    <InlineData("bizerba", CInt(ApplicationInterfaceMode.Bizerba), "RX A!XV00|GT19|LX02 78907")>
+    Public Sub Scale_TakesTheProductAndItsWeightsAreBooked(strDevice As String, intMode As Integer, strTaken As String)
         LoadSettings("LoadConfigurationV2", "t_v2_" & strDevice)
         g_AppInterfaceMode = CType(intMode, ApplicationInterfaceMode)
         g_intPCControllerPort = m_intPCPort
+        g_strBizerbaMasterDeviceName = "127.0.0.1:" & g_intEsperaMachinePort
         Dim strOut = NewOutputFolder()
         WithDevice(strOut, strDevice & " --port " & g_intEsperaMachinePort & " --pc-port " & m_intPCPort & " --packs 0.512,0.498",
             Sub(strScaleLog)
