@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Builds everything and runs the tests under Mono, with the services they need:
-# CUPS with the PDF printer "PDF" (writes each job as a PDF file into run/pdf).
+# CUPS with the PDF printer "PDF" (writes each job as a PDF file into run/pdf) and the label printer
+# "LabelPrinter" (raw, to 127.0.0.1:9100).
 set -euo pipefail
 cd "$(dirname "$0")/.."
 root=$(pwd)
@@ -17,6 +18,8 @@ for i in $(seq 1 20); do lpstat -r >/dev/null 2>&1 && break; sleep 0.5; done
 sed -i "s|^#\?Out .*|Out $root/run/pdf|" /etc/cups/cups-pdf.conf
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
 lpadmin -d PDF
+# The label printer the settings name (CABPXQPrinterName), a raw queue on the network printer stand-in.
+lpstat -p LabelPrinter >/dev/null 2>&1 || lpadmin -p LabelPrinter -v socket://127.0.0.1:9100 -E
 export PRINTER_PDF_FOLDER="$root/run/pdf"
 
 # The tests run in their folder as the program runs in its own, with the folders its settings name

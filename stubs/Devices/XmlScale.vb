@@ -61,7 +61,7 @@ Public Class XmlScale
                 End Try
                 Write("RX " & sbText.ToString())
                 sbText.Clear()
-                Dim strCommand = If(xmlDoc.DocumentElement.FirstChild IsNot Nothing, xmlDoc.DocumentElement.FirstChild.Name, xmlDoc.DocumentElement.Name)
+                Dim strCommand = If(TypeOf xmlDoc.DocumentElement.FirstChild Is XmlElement, xmlDoc.DocumentElement.FirstChild.Name, xmlDoc.DocumentElement.Name)
                 Dim arrReply = Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""utf-8""?><response command=""" & strCommand & """ status=""OK""/>")
                 stream.Write(arrReply, 0, arrReply.Length)
                 If xmlDoc.SelectSingleNode("//state[text()='run'] | /StartInfeed") IsNot Nothing Then SendPacks()

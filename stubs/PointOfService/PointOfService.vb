@@ -105,8 +105,10 @@ Namespace Microsoft.PointOfService
             m_blnEnabled = False
         End Sub
 
+        ''' <summary>Closing a device that is not open fails, as every call on a closed device does.</summary>
         Public Sub Close()
-            If m_tcpClient IsNot Nothing Then m_tcpClient.Close()
+            CheckOpen()
+            m_tcpClient.Close()
             m_tcpClient = Nothing
             _Claimed = False
             m_blnEnabled = False

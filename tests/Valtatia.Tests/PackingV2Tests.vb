@@ -218,4 +218,93 @@ Public Class PackingV2Tests
         Assert.Equal("2|1.0100|1", Scalar("SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight, '|', fldTransactionCarton)) FROM [TRANSACTION]"))
     End Sub
 
+    <Fact>
+    Public Sub TestButtons_TheScaleAnswersTheTestCommand_ZplReachesTheLabelPrinter()
+        LoadSettings("LoadConfigurationV2", "t_v2_testbuttons")
+        g_AppInterfaceMode = ApplicationInterfaceMode.Worldview
+        g_intPCControllerPort = m_intPCPort
+        g_AppSettings.EnableTestButton = True
+        Dim strOut = NewOutputFolder()
+        WithDevice(strOut, "printer --port 9100",
+            Sub(strPrinted)
+                WithDevice(strOut, "worldview --port " & g_intEsperaMachinePort & " --pc-port " & m_intPCPort,
+                    Sub(strScaleLog)
+                        Threading.Thread.Sleep(1500)
+                        Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+                            frm.Show()
+                            ChooseProductAndConnect(frm)
+                            frm.txtTestData.Text = "<command><state>stop</state></command>"
+                            frm.btnTest.PerformClick()
+                            Assert.True(MachineTook(strScaleLog, "RX <command><state>stop</state></command>"), "the scale took no test command")
+                            Assert.Contains("command=""state"" status=""OK""", String.Join("|", msg.Messages))
+                            ' The label printer (a CUPS queue on the printer stand-in) takes the typed ZPL.
+                            frm.txtTestData.Text = "^XA^FO50,50^FDTEST 1234^FS^XZ"
+                            frm.btnTestZPLCommand.PerformClick()
+                            Assert.True(WaitFor(Function() MachineTook(strPrinted, "^FDTEST 1234^FS"), 30), "the printer took no ZPL " & String.Join("|", msg.Messages))
+                            frm.Close()
+                        End Using
+                    End Sub)
+            End Sub)
+        g_AppSettings.EnableTestButton = False
+    End Sub
+
+    <Fact>
+    Public Sub Custom_TheCheckweigherTakesTheProductAndStartsTheConveyor()
+        LoadSettings("LoadConfigurationV2", "t_v2_custom")
+        g_AppInterfaceMode = ApplicationInterfaceMode.Custom
+        g_blnEnableBizerbaCheckweigher = True
+        g_strBizerbaMasterDeviceName = "127.0.0.1:" & g_intEsperaMachinePort
+        WithDevice(NewOutputFolder(), "bizerba --port " & g_intEsperaMachinePort,
+            Sub(strScaleLog)
+                Threading.Thread.Sleep(1500)
+                Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+                    frm.Show()
+                    ChooseProductAndConnect(frm)
+                    frm.btnSend.PerformClick()
+                    Assert.True(WaitFor(Function() MachineTook(strScaleLog, "RX A!AW01 1"), 30), "the conveyor was not started " & String.Join("|", msg.Messages))
+                    Dim strTaken = File.ReadAllText(strScaleLog)
+                    Assert.True(strTaken.IndexOf("RX A!AW01 0") < strTaken.IndexOf("RX A!DV05|DW01|DW02|GW09|GL19|GL61|GT90|GT31|GD01|GD02|LX02 0|1|0|789071|789071|Beef Rump Steak|"), strTaken)
+                    Assert.Contains("RX A!XV00|GL19|LX02 789071", strTaken)
+                    frm.Close()
+                    Assert.Empty(msg.Messages)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Scanner_AScannedProductCodeSelectsTheProduct()
+        LoadSettings("LoadConfigurationV2", "t_v2_scanner")
+        g_AppSettings.ScannerOPOSName = "Handheld"
+        Dim strOut = NewOutputFolder()
+        Environment.SetEnvironmentVariable("POS_DEVICES", Path.Combine(strOut, "posdevices.txt"))
+        WithDevice(strOut, "scanner --name Handheld --port 9110 --devices " & Path.Combine(strOut, "posdevices.txt") & " --barcode 1234",
+            Sub(strScannerLog)
+                Threading.Thread.Sleep(1500)
+                Using msg As New MessageCatcher(), frm As New frmMain_V2()
+                    frm.Show()
+                    Assert.True(WaitFor(Function() frm.txtProductCode.Text = "1234", 20), "the scan selected no product " & String.Join("|", msg.Messages))
+                    Assert.Equal("Beef Rump Steak", frm.lblProductDescription.Text)
+                    frm.Close()
+                    Assert.Empty(msg.Messages)
+                End Using
+            End Sub)
+        g_AppSettings.ScannerOPOSName = "Disabled"
+    End Sub
+
+    ''' <summary>Dibalscop.dll cannot be had here: the screen reports it in its own messages and goes on.</summary>
+    <Fact>
+    Public Sub Dibal_WithoutItsLibrary_TheScreenShowsItsOwnErrors()
+        LoadSettings("LoadConfigurationV2", "t_v2_dibal")
+        g_AppInterfaceMode = ApplicationInterfaceMode.Dibal
+        g_intPCControllerPort = m_intPCPort
+        Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+            frm.Show()
+            ChooseProductAndConnect(frm)
+            Assert.True(WaitFor(Function() msg.Messages.Any(Function(m) m.StartsWith("Dibal Scale Communication Error: ")), 20), String.Join("|", msg.Messages))
+            frm.btnSend.PerformClick()
+            Assert.True(WaitFor(Function() msg.Messages.Any(Function(m) m.StartsWith("Error: ") AndAlso m.Contains("Dibalscop")), 20), String.Join("|", msg.Messages))
+            frm.Close()
+        End Using
+    End Sub
+
 End Class
