@@ -204,7 +204,7 @@ CREATE TABLE [TRANSACTION] (
 );
 
 CREATE TABLE [TransactionAdditional] (
-    [TransactionAdditionalID] BIGINT IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [TransactionAdditionalID] UNIQUEIDENTIFIER NOT NULL PRIMARY KEY,
     [fldTransactionID] BIGINT NULL,
     [fldPalletLocationID] BIGINT NULL,
     [CreatedDateTime] DATETIME NULL,

@@ -8,6 +8,7 @@ CREATE TABLE [Company] (
     [CompanyAddress] NVARCHAR(250) NULL,
     [CompanyTel] VARCHAR(50) NULL,
     [SuburbID] INT NULL,
+    [StateID] INT NULL,
     [GroupID] INT NULL,
     [CompanyInactive] BIT NOT NULL DEFAULT 0,
     [CompanyDeliveryPriority] INT NULL,
@@ -20,6 +21,11 @@ CREATE TABLE [Company] (
     [CompanyCustomText3] NVARCHAR(250) NULL,
     [CompanyCustomText4] NVARCHAR(250) NULL,
     [CompanyCustomText5] NVARCHAR(250) NULL
+);
+
+CREATE TABLE [Config] (
+    [fldConfigKey] VARCHAR(100) NOT NULL PRIMARY KEY,
+    [fldConfigValue] NVARCHAR(250) NULL
 );
 
 CREATE TABLE [State] (

@@ -487,7 +487,7 @@ Public Class clsDbSMSOrders
                       " ,OrderItemNote = @OrderItemNote " & _
                       " WHERE (OrderID = " & lngOrderID & ") " & _
                       " AND (ProductID = " & lngProductID & ")"
-                clsDBMethods.ExecuteNonQuery(cn, str, New SqlParameter("@OrderItemNote", strOrderItemNote))
+                SqlHelper.ExecuteNonQuery(g_strConnectionStringSMS, CommandType.Text, str, New SqlParameter("@OrderItemNote", strOrderItemNote))
 
                 ' Checked again after the increment, because this scan may be the one that
                 ' completes the line. Only then is ProductPick set and True returned.
@@ -500,7 +500,7 @@ Public Class clsDbSMSOrders
                 End If
                 ' OrderItemPickInfo is overwritten, not appended, so it holds only the operator of
                 ' the latest scan, with a leading space.
-                clsDBMethods.ExecuteNonQuery(cn, str, New SqlParameter("@OrderItemPickInfo", " " & g_strCurrentOperator))
+                SqlHelper.ExecuteNonQuery(g_strConnectionStringSMS, CommandType.Text, str, New SqlParameter("@OrderItemPickInfo", " " & g_strCurrentOperator))
 
                 Dim blnOrderPicked As Boolean = clsDBSMSOrdersDetails.CheckOrderPicked(cn, lngOrderID)
                 ' OrderInactive follows CheckOrderPicked on every scan, so it can be written as 0

@@ -245,7 +245,6 @@ Public Class PackingV2Tests
                         End Using
                     End Sub)
             End Sub)
-        g_AppSettings.EnableTestButton = False
     End Sub
 
     <Fact>
@@ -288,7 +287,6 @@ Public Class PackingV2Tests
                     Assert.Empty(msg.Messages)
                 End Using
             End Sub)
-        g_AppSettings.ScannerOPOSName = "Disabled"
     End Sub
 
     ''' <summary>Dibalscop.dll cannot be had here: the screen reports it in its own messages and goes on.</summary>

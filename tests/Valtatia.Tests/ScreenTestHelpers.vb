@@ -9,8 +9,9 @@ Public Module ScreenTestHelpers
 
     Private ReadOnly m_strRoot As String = Path.GetFullPath(Path.Combine(LabelFiles.Folder, "..", "..", "..", "..", ".."))
 
-    ''' <summary>Sub Main's settings (its loader strLoader), then a test database with one product (two packs a carton) and one configuration.</summary>
+    ''' <summary>Sub Main's settings as shipped (its loader strLoader), then a test database with one product (two packs a carton) and one configuration.</summary>
     Public Sub LoadSettings(strLoader As String, strDatabase As String)
+        g_AppSettings = clsSettings.LoadSettings()
         GetType(frmMain).Assembly.GetType("Valtatia.PCSInterface.mdlMain").GetMethod(strLoader, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
         g_strConnectionString = TestDatabase.Create(strDatabase, "PCS")
         g_strDatabaseNamePCS = strDatabase
