@@ -17,7 +17,7 @@ CREATE TABLE [Company] (
     [CompanyMargin] DECIMAL(18,4) NULL,
     [CompanyCustomText] NVARCHAR(250) NULL,
     [CompanyCustomText1] NVARCHAR(250) NULL,
-    [CompanyCustomText2] NVARCHAR(250) NULL,
+    [CompanyCustomText2] NVARCHAR(250) NOT NULL DEFAULT '',
     [CompanyCustomText3] NVARCHAR(250) NULL,
     [CompanyCustomText4] NVARCHAR(250) NULL,
     [CompanyCustomText5] NVARCHAR(250) NULL
@@ -26,6 +26,11 @@ CREATE TABLE [Company] (
 CREATE TABLE [Config] (
     [fldConfigKey] VARCHAR(100) NOT NULL PRIMARY KEY,
     [fldConfigValue] NVARCHAR(250) NULL
+);
+
+CREATE TABLE [Group] (
+    [GroupID] INT NOT NULL PRIMARY KEY,
+    [GroupName] NVARCHAR(100) NULL
 );
 
 CREATE TABLE [State] (

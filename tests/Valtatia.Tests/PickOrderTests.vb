@@ -16,17 +16,23 @@ Public Class PickOrderTests
         g_ApplicationMode = ApplicationMode.PickOrderByCustomer
         g_strConnectionStringSMS = TestDatabase.Create(strDatabase & "_sms", "SMS")
         g_strDatabaseNameSMS = strDatabase & "_sms"
-        TestDatabase.Execute(strDatabase & "_sms", "INSERT INTO State VALUES (2, 'NSW'); INSERT INTO Suburb VALUES (3, 'Homebush', '2140', 2); INSERT INTO Company (CompanyName, CompanyTruckRunNo, SuburbID, StateID) VALUES ('Corner Butcher', '1', 3, 2); INSERT INTO OrdersLocation VALUES (1, 'Dock'); " &
+        TestDatabase.Execute(strDatabase & "_sms", "INSERT INTO State VALUES (2, 'NSW'); INSERT INTO Suburb VALUES (3, 'Homebush', '2140', 2); INSERT INTO [Group] VALUES (4, 'Retail'); INSERT INTO Company (CompanyCode, CompanyName, CompanyTruckRunNo, SuburbID, StateID, GroupID) VALUES ('CB1', 'Corner Butcher', '1', 3, 2, 4); INSERT INTO OrdersLocation VALUES (1, 'Dock'); " &
             "INSERT INTO ProductLocation VALUES (1, 'Boning', 1); INSERT INTO Product (ProductCode, ProductDescription, ProductPLUCode, ProductLocationID) VALUES ('1234', 'Beef Rump Steak', '1234', 1); " &
             "INSERT INTO Orders (CompanyID, OrderNo, OrderCheckoutDate, OrdersLocationID) VALUES (1, 'A1', NOW(), 1); " &
             "INSERT INTO OrdersDetails (OrderID, ProductID, OrderItemType, OrderItemQuantity, OrderItemWeight, ItemQuantity) VALUES (1, 1, 'CTN', 0, 0, 3)")
     End Sub
 
-    ''' <summary>Answers the keypads with "1".</summary>
-    Private Shared Sub TypeOne(frm As Form)
+    ''' <summary>What the operator types on the next keypads (1 when none is left).</summary>
+    Private ReadOnly m_qKeypad As New Queue(Of String)
+
+    ''' <summary>Answers the keypads with the queued values.</summary>
+    Private Sub Type(frm As Form)
         If TypeOf frm Is frmKeypadNumeric Then
-            CType(frm, frmKeypadNumeric).txtValue.Text = "1"
+            CType(frm, frmKeypadNumeric).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "1")
             CType(frm, frmKeypadNumeric).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmKeypadAlpha Then
+            CType(frm, frmKeypadAlpha).txtValue.Text = m_qKeypad.Dequeue()
+            CType(frm, frmKeypadAlpha).btnOK.PerformClick()
         End If
     End Sub
 
@@ -42,7 +48,7 @@ Public Class PickOrderTests
         WithLabellingMachine(strOut, "0.512,0.498,0.505",
             Sub(strMachineLog)
                 Threading.Thread.Sleep(1500)
-                Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf TypeOne), frm As New frmPickOrder()
+                Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrder()
                     frm.Show()
                     frm.btnRefresh.PerformClick()
                     Assert.Equal({"1", "1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
@@ -64,6 +70,80 @@ Public Class PickOrderTests
         Assert.Contains("Corner Butcher", arrLabels(3))
         Assert.Contains("FROZEN", arrLabels(4))
         Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(5))
+    End Sub
+
+    <Fact>
+    Public Sub PickByProduct_AdjustButtonsChangeTheLine_ResetClearsItsPick()
+        LoadOrder("t_pick_product")
+        g_ApplicationMode = ApplicationMode.PickOrderByProduct
+        g_AppSettings.EnableAdjustQtyButton = True
+        g_AppSettings.EnableAdjustWeightButton = True
+        g_AppSettings.EnableAdjustQtyOrderButton = True
+        g_AppSettings.EnableResetLineButton = True
+        Dim strLine = "SELECT CONCAT(CAST(ItemQuantity AS INT), '|', CAST(OrderItemQuantity AS INT), '|', OrderItemWeight) FROM OrdersDetails"
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrder()
+            frm.Show()
+            frm.btnRefresh.PerformClick()
+            Assert.Equal({"1", "1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
+            For Each strValue In {"5", "2", "3"}
+                m_qKeypad.Enqueue(strValue)
+            Next
+            frm.btnAdjustQtyOrdered.PerformClick()
+            Assert.Equal("5|0|0.0000", Scalar("t_pick_product_sms", strLine))
+            frm.btnAdjustQty.PerformClick()
+            frm.btnAdjustWGT.PerformClick()
+            Assert.Equal("5|2|3.0000", Scalar("t_pick_product_sms", strLine))
+            frm.btnResetLinePick.PerformClick()
+            Assert.Equal("5|0|0.0000", Scalar("t_pick_product_sms", strLine))
+            Assert.Equal(2, msg.Messages.Count)
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OrderHistory_FindsTheProductsOrders_ChangesTheQtyOrderedAndResetsThePick()
+        LoadOrder("t_pick_history")
+        g_ApplicationMode = ApplicationMode.PickOrderByProduct
+        g_AppSettings.EnableResetLineButton = True
+        TestDatabase.Execute("t_pick_history_sms", "UPDATE OrdersDetails SET OrderItemQuantity = 1, OrderItemWeight = 0.5")
+        Dim strLine = "SELECT CONCAT(CAST(ItemQuantity AS INT), '|', CAST(OrderItemQuantity AS INT), '|', OrderItemWeight) FROM OrdersDetails"
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrderHistory()
+            frm.Show()
+            m_qKeypad.Enqueue("1234")
+            frm.btnSearch.PerformClick()
+            Assert.Equal(1, frm.dgPendingOrders.Rows.Count)
+            ClickRow(frm.dgPendingOrders, 0)
+            ClickRow(frm.dgPendingOrderDetails, 0)
+            m_qKeypad.Enqueue("4")
+            frm.btnAdjustQtyOrder.PerformClick()
+            Assert.Equal("4|1|0.5000", Scalar("t_pick_history_sms", strLine))
+            ClickRow(frm.dgPendingOrderDetails, 0)
+            frm.btnResetLinePick.PerformClick()
+            Assert.Equal("4|0|0.0000", Scalar("t_pick_history_sms", strLine))
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrayHistory_FindsATrayBySerial_DeletingItTakesItOffTheLine()
+        LoadOrder("t_pick_trays")
+        TestDatabase.Execute("t_pick_trays_sms", "UPDATE OrdersDetails SET OrderItemQuantity = 2, OrderItemWeight = 1.1, OrderItemNote = 'SERIAL NO: 1, 2'")
+        TestDatabase.Execute("t_pick_trays", "INSERT INTO [TRANSACTION] (fldTransactionID, fldTransactionDateTime, fldProductCode, fldTransactionOrderID, fldTransactionPC, fldExternalSerial, fldTransactionNetWeight) VALUES " &
+            "(1, NOW(), '1234', 1, '" & g_strComputerName & "', '501', 0.6), (2, NOW(), '1234', 1, '" & g_strComputerName & "', '502', 0.5)")
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrderTrayHistory()
+            frm.Show()
+            Assert.Equal(2, frm.dgTransactions.Rows.Count)
+            m_qKeypad.Enqueue("502")
+            ClickOn(frm.txtSerialNo)
+            frm.btnSearch.PerformClick()
+            Assert.Equal("502", frm.dgTransactions.Rows.Single().Cells("TransactionTraySerial").Value.ToString())
+            frm.dgTransactions.Rows(0).Cells("colSelect").Value = True
+            frm.btnDelete.PerformClick()
+            ' The tray leaves the line's count, weight and serial list, and the transactions.
+            Assert.Equal("1|0.6000|SERIAL NO: 1", Scalar("t_pick_trays_sms", "SELECT CONCAT(CAST(OrderItemQuantity AS INT), '|', OrderItemWeight, '|', OrderItemNote) FROM OrdersDetails"))
+            Assert.Equal("1", Scalar("t_pick_trays", "SELECT GROUP_CONCAT(fldTransactionID) FROM [TRANSACTION]"))
+            frm.Close()
+        End Using
     End Sub
 
 End Class

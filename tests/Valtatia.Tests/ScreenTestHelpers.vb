@@ -58,6 +58,13 @@ Public Module ScreenTestHelpers
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>Clicks the first shown cell of row intRow of the grid, as the operator's touch does.</summary>
+    Public Sub ClickRow(grd As Infragistics.Win.UltraWinGrid.UltraGrid, intRow As Integer)
+        Dim dgv = CType(grd.Controls(0), DataGridView)
+        Dim intColumn = dgv.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Visible).Index
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New DataGridViewCellEventArgs(intColumn, intRow)})
+    End Sub
+
     Public Function Labels(strOut As String) As String()
         Dim strFolder = Path.Combine(strOut, "printed")
         Return If(Directory.Exists(strFolder), Directory.GetFiles(strFolder, "*.txt").OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToArray(), {})
