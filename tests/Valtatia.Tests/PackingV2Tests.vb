@@ -6,29 +6,6 @@ Imports Valtatia.PCSInterface
 ''' </summary>
 Public Class PackingV2Tests
 
-    ''' <summary>What the operator types on the next keypads (2 when none is left).</summary>
-    Private ReadOnly m_qKeypad As New Queue(Of String)
-
-    ''' <summary>Answers the V2 dialogs as an operator does: the first row of a list, the queued keypad value.</summary>
-    Private Sub Choose(frm As Form)
-        If TypeOf frm Is frmKeypadNumeric Then
-            CType(frm, frmKeypadNumeric).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "2")
-            CType(frm, frmKeypadNumeric).btnOK.PerformClick()
-        ElseIf TypeOf frm Is frmKeypadAlpha Then
-            CType(frm, frmKeypadAlpha).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "")
-            CType(frm, frmKeypadAlpha).btnOK.PerformClick()
-        ElseIf TypeOf frm Is frmSelectData_V2 Then
-            CType(frm, frmSelectData_V2).dgvData.CurrentCell = CType(frm, frmSelectData_V2).dgvData.Rows.Cast(Of DataGridViewRow).Last().Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
-            CType(frm, frmSelectData_V2).btnSelect.PerformClick()
-        ElseIf TypeOf frm Is frmSelectTareWeight_V2 Then
-            CType(frm.Controls("btnSelect"), Button).PerformClick()
-        ElseIf frm.Controls.Find("grdData", True).Length = 1 Then
-            ' The lists on a DataGrid: product, configuration, SMS customer, batch.
-            CType(frm.Controls.Find("grdData", True).Single(), DataGrid).CurrentRowIndex = 0
-            CType(frm.Controls.Find("btnSelect", True).Single(), Button).PerformClick()
-        End If
-    End Sub
-
     Private Shared Function Scalar(strSql As String) As String
         Return CStr(TestDatabase.Scalar(g_strDatabaseNamePCS, strSql))
     End Function
@@ -113,7 +90,7 @@ Public Class PackingV2Tests
         Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
             frm.Show()
             For Each strValue In {"1234", "3", "0.4", "0.6", "7", "4", "6"}
-                m_qKeypad.Enqueue(strValue)
+                Keypad.Enqueue(strValue)
             Next
             ClickOn(frm.txtProductCode)
             Assert.Equal("Beef Rump Steak", frm.lblProductDescription.Text)
@@ -160,7 +137,7 @@ Public Class PackingV2Tests
                     Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                         frm.Show()
                         For Each strValue In {"wrong", g_strAdminPassCustom, "wrong", g_strAdminPassCustom}
-                            m_qKeypad.Enqueue(strValue)
+                            Keypad.Enqueue(strValue)
                         Next
                         frm.btnSwitchPackingMode.PerformClick()
                         Assert.Equal("TRAY MODE", frm.btnSwitchPackingMode.Text)

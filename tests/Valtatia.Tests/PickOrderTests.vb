@@ -22,20 +22,6 @@ Public Class PickOrderTests
             "INSERT INTO OrdersDetails (OrderID, ProductID, OrderItemType, OrderItemQuantity, OrderItemWeight, ItemQuantity) VALUES (1, 1, 'CTN', 0, 0, 3)")
     End Sub
 
-    ''' <summary>What the operator types on the next keypads (1 when none is left).</summary>
-    Private ReadOnly m_qKeypad As New Queue(Of String)
-
-    ''' <summary>Answers the keypads with the queued values.</summary>
-    Private Sub Type(frm As Form)
-        If TypeOf frm Is frmKeypadNumeric Then
-            CType(frm, frmKeypadNumeric).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "1")
-            CType(frm, frmKeypadNumeric).btnOK.PerformClick()
-        ElseIf TypeOf frm Is frmKeypadAlpha Then
-            CType(frm, frmKeypadAlpha).txtValue.Text = m_qKeypad.Dequeue()
-            CType(frm, frmKeypadAlpha).btnOK.PerformClick()
-        End If
-    End Sub
-
     <Fact>
     Public Sub PickByCustomer_PacksFromTheMachineAreBookedAgainstTheLine_LabelsPrint()
         LoadOrder("t_pick_customer")
@@ -48,7 +34,7 @@ Public Class PickOrderTests
         WithLabellingMachine(strOut, "0.512,0.498,0.505",
             Sub(strMachineLog)
                 Threading.Thread.Sleep(1500)
-                Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrder()
+                Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrder()
                     frm.Show()
                     frm.btnRefresh.PerformClick()
                     Assert.Equal({"1", "1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
@@ -81,12 +67,12 @@ Public Class PickOrderTests
         g_AppSettings.EnableAdjustQtyOrderButton = True
         g_AppSettings.EnableResetLineButton = True
         Dim strLine = "SELECT CONCAT(CAST(ItemQuantity AS INT), '|', CAST(OrderItemQuantity AS INT), '|', OrderItemWeight) FROM OrdersDetails"
-        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrder()
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrder()
             frm.Show()
             frm.btnRefresh.PerformClick()
             Assert.Equal({"1", "1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
             For Each strValue In {"5", "2", "3"}
-                m_qKeypad.Enqueue(strValue)
+                Keypad.Enqueue(strValue)
             Next
             frm.btnAdjustQtyOrdered.PerformClick()
             Assert.Equal("5|0|0.0000", Scalar("t_pick_product_sms", strLine))
@@ -107,14 +93,14 @@ Public Class PickOrderTests
         g_AppSettings.EnableResetLineButton = True
         TestDatabase.Execute("t_pick_history_sms", "UPDATE OrdersDetails SET OrderItemQuantity = 1, OrderItemWeight = 0.5")
         Dim strLine = "SELECT CONCAT(CAST(ItemQuantity AS INT), '|', CAST(OrderItemQuantity AS INT), '|', OrderItemWeight) FROM OrdersDetails"
-        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrderHistory()
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrderHistory()
             frm.Show()
-            m_qKeypad.Enqueue("1234")
+            Keypad.Enqueue("1234")
             frm.btnSearch.PerformClick()
             Assert.Equal(1, frm.dgPendingOrders.Rows.Count)
             ClickRow(frm.dgPendingOrders, 0)
             ClickRow(frm.dgPendingOrderDetails, 0)
-            m_qKeypad.Enqueue("4")
+            Keypad.Enqueue("4")
             frm.btnAdjustQtyOrder.PerformClick()
             Assert.Equal("4|1|0.5000", Scalar("t_pick_history_sms", strLine))
             ClickRow(frm.dgPendingOrderDetails, 0)
@@ -130,10 +116,10 @@ Public Class PickOrderTests
         TestDatabase.Execute("t_pick_trays_sms", "UPDATE OrdersDetails SET OrderItemQuantity = 2, OrderItemWeight = 1.1, OrderItemNote = 'SERIAL NO: 1, 2'")
         TestDatabase.Execute("t_pick_trays", "INSERT INTO [TRANSACTION] (fldTransactionID, fldTransactionDateTime, fldProductCode, fldTransactionOrderID, fldTransactionPC, fldExternalSerial, fldTransactionNetWeight) VALUES " &
             "(1, NOW(), '1234', 1, '" & g_strComputerName & "', '501', 0.6), (2, NOW(), '1234', 1, '" & g_strComputerName & "', '502', 0.5)")
-        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Type), frm As New frmPickOrderTrayHistory()
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrderTrayHistory()
             frm.Show()
             Assert.Equal(2, frm.dgTransactions.Rows.Count)
-            m_qKeypad.Enqueue("502")
+            Keypad.Enqueue("502")
             ClickOn(frm.txtSerialNo)
             frm.btnSearch.PerformClick()
             Assert.Equal("502", frm.dgTransactions.Rows.Single().Cells("TransactionTraySerial").Value.ToString())
@@ -143,6 +129,42 @@ Public Class PickOrderTests
             Assert.Equal("1|0.6000|SERIAL NO: 1", Scalar("t_pick_trays_sms", "SELECT CONCAT(CAST(OrderItemQuantity AS INT), '|', OrderItemWeight, '|', OrderItemNote) FROM OrdersDetails"))
             Assert.Equal("1", Scalar("t_pick_trays", "SELECT GROUP_CONCAT(fldTransactionID) FROM [TRANSACTION]"))
             frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PickDetails_FromKeypadsAndLists_CustomerSearchPriceAndOrderLock()
+        LoadOrder("t_pick_details")
+        TestDatabase.Execute("t_pick_details", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 1, 'VAC', 9); INSERT INTO CONFIG VALUES ('BoningRoomTareEspera Tray', '0.025', NULL)")
+        g_AppSettings.EnableSearchCustomertButton = True
+        g_blnEnablePriceChange = True
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrder()
+            frm.Show()
+            ' The customer chosen in the search lists its order and selects the line's product.
+            frm.btnSearch.PerformClick()
+            Assert.Equal({"1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.txtProductCode.Text})
+            For Each strValue In {"3", "4", "6", "12.5"}
+                Keypad.Enqueue(strValue)
+            Next
+            ClickOn(frm.txtCustomerOEM)
+            ClickOn(frm.txtPackTare)
+            ClickOn(frm.txtPackage)
+            ClickOn(frm.txtItemsPerPack)
+            ClickOn(frm.txtPackageOffset)
+            ClickOn(frm.txtPacksPerCarton)
+            Assert.Equal({"1", "0.025", "VAC", "3", "4", "6"}, {frm.txtCustomerOEM.Text, frm.txtPackTare.Text, frm.txtPackage.Text, frm.txtItemsPerPack.Text, frm.txtPackageOffset.Text, frm.txtPacksPerCarton.Text})
+            frm.btnTraySize.PerformClick()
+            frm.btnLabelFormat.PerformClick()
+            frm.btnFreshFrozen.PerformClick()
+            Assert.Equal({"Default Tray", "Generic Label", "FROZEN"}, {frm.btnTraySize.Text, frm.btnLabelFormat.Text, frm.btnFreshFrozen.Text})
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.lblPrice, {EventArgs.Empty})
+            Assert.Equal("$12.50", frm.lblPrice.Text)
+            ' The locking timer locks the chosen line for this machine.
+            GetType(frmPickOrder).GetMethod("tmrLockingOrder_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty})
+            Assert.Equal("1|" & g_strComputerName, Scalar("t_pick_details_sms", "SELECT CONCAT(OrdersDetailLock, '|', OrdersDetailLockMachine) FROM OrdersDetails"))
+            frm.btnStop.PerformClick()
+            frm.Close()
+            Assert.Empty(msg.Messages)
         End Using
     End Sub
 

@@ -9,9 +9,33 @@ Public Module ScreenTestHelpers
 
     Private ReadOnly m_strRoot As String = Path.GetFullPath(Path.Combine(LabelFiles.Folder, "..", "..", "..", "..", ".."))
 
+    ''' <summary>What the operator types on the next keypads (2 when none is left).</summary>
+    Public ReadOnly Keypad As New Queue(Of String)
+
+    ''' <summary>Answers the screens' dialogs as an operator does: the first row of a list, the queued keypad value.</summary>
+    Public Sub Choose(frm As Form)
+        If TypeOf frm Is frmKeypadNumeric Then
+            CType(frm, frmKeypadNumeric).txtValue.Text = If(Keypad.Count > 0, Keypad.Dequeue(), "2")
+            CType(frm, frmKeypadNumeric).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmKeypadAlpha Then
+            CType(frm, frmKeypadAlpha).txtValue.Text = If(Keypad.Count > 0, Keypad.Dequeue(), "")
+            CType(frm, frmKeypadAlpha).btnOK.PerformClick()
+        ElseIf TypeOf frm Is frmSelectData_V2 Then
+            CType(frm, frmSelectData_V2).dgvData.CurrentCell = CType(frm, frmSelectData_V2).dgvData.Rows.Cast(Of DataGridViewRow).Last().Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+            CType(frm, frmSelectData_V2).btnSelect.PerformClick()
+        ElseIf TypeOf frm Is frmSelectTareWeight_V2 Then
+            CType(frm.Controls("btnSelect"), Button).PerformClick()
+        ElseIf frm.Controls.Find("grdData", True).Length = 1 Then
+            ' The lists on a DataGrid: product, configuration, SMS customer, batch.
+            CType(frm.Controls.Find("grdData", True).Single(), DataGrid).CurrentRowIndex = 0
+            CType(frm.Controls.Find("btnSelect", True).Single(), Button).PerformClick()
+        End If
+    End Sub
+
     ''' <summary>Sub Main's settings as shipped (its loader strLoader), then a test database with one product (two packs a carton) and one configuration.</summary>
     Public Sub LoadSettings(strLoader As String, strDatabase As String)
         g_AppSettings = clsSettings.LoadSettings()
+        Keypad.Clear()
         GetType(frmMain).Assembly.GetType("Valtatia.PCSInterface.mdlMain").GetMethod(strLoader, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
         g_strConnectionString = TestDatabase.Create(strDatabase, "PCS")
         g_strDatabaseNamePCS = strDatabase
