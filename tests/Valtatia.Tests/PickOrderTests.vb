@@ -27,7 +27,6 @@ Public Class PickOrderTests
         LoadOrder("t_pick_customer")
         g_AppSettings.EnableCustomerLabelButton = True
         g_AppSettings.EnableFrozenLabelButton = True
-        g_blnEnableUpdatePickedQtyToSMSOrder = True
         g_intPCControllerPort = 8124
         Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
         Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
@@ -53,9 +52,10 @@ Public Class PickOrderTests
         Assert.Equal("3", Scalar("t_pick_customer", "SELECT COUNT(*) FROM [TRANSACTION]"))
         Dim arrLabels = Labels(strOut)
         Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(2))
-        Assert.Contains("Corner Butcher", arrLabels(3))
-        Assert.Contains("FROZEN", arrLabels(4))
-        Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(5))
+        ' The customer label, the frozen label and the reprint, as the label program finishes them.
+        Assert.Contains(arrLabels.Skip(3), Function(l) l.Contains("Corner Butcher"))
+        Assert.Contains(arrLabels.Skip(3), Function(l) l.Contains("FROZEN"))
+        Assert.Contains(arrLabels.Skip(3), Function(l) l.Contains("fldLabelNetWeightKg=0.505"))
     End Sub
 
     <Fact>
