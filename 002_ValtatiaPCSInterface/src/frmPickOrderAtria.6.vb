@@ -140,7 +140,7 @@ Partial Public Class frmPickOrderAtria
         Else
             ' 4. Update Product Level Count
             Log.LogInfo("Update Product Level Count...")
-            mdlMain.UpdateProductLevelCount(clsMethods.AddleadingZeros(g_strCurrentProductCode, 4), decWeight, 1)
+            mdlMain.UpdateProductLevelCount(clsMethods.AddleadingZeros(m_ProductEntity.ProductCode, 4), decWeight, 1)
             Log.LogInfo("Insert Transaction...")
             ' Update Transaction Data 
             Dim trnId = clsDbPCSTransaction.InsertTransaction(m_ProductEntity, decWeight, decWeight, 1, Nothing, True, Nothing)

@@ -9,11 +9,13 @@
 '                                   Bizerba scale: BCS records answered, packs sent to the PC's weight port
 '   scanner --name NAME --barcode CODE [--port 9110] [--devices FILE] [--out FILE]
 '                                   barcode scanner: listed in the POS devices file, sends CODE once opened
+'   atria [--url http://127.0.0.1:8110/ATRIA/api/] [--out FILE] [--packs W1,W2,...]
+'                                   Atria web API: items taken, labels with the packs' weights returned
 Module Program
 
     Function Main(args As String()) As Integer
         If args.Length = 0 Then
-            Console.Error.WriteLine("usage: Devices printer|espera|worldview|digi|bizerba|scanner [options]")
+            Console.Error.WriteLine("usage: Devices printer|espera|worldview|digi|bizerba|scanner|atria [options]")
             Return 2
         End If
         Dim opts = Options(args)
@@ -23,6 +25,7 @@ Module Program
             Case "worldview", "digi" : XmlScale.Run(args(0) = "digi", CInt(Opt(opts, "port", "8102")), CInt(Opt(opts, "pc-port", "8104")), Opt(opts, "out", args(0) & ".out"), Opt(opts, "packs", ""))
             Case "bizerba" : Bizerba.Run(CInt(Opt(opts, "port", "10047")), CInt(Opt(opts, "pc-port", "8104")), Opt(opts, "out", "bizerba.out"), Opt(opts, "packs", ""))
             Case "scanner" : Scanner.Run(Opt(opts, "name", "Scanner"), CInt(Opt(opts, "port", "9110")), Opt(opts, "devices", IO.Path.Combine(IO.Path.GetTempPath(), "posdevices.txt")), Opt(opts, "barcode", ""), Opt(opts, "out", "scanner.out"))
+            Case "atria" : Atria.Run(Opt(opts, "url", "http://127.0.0.1:8110/ATRIA/api/"), Opt(opts, "out", "atria.out"), Opt(opts, "packs", ""))
             Case Else
                 Console.Error.WriteLine("unknown device '" & args(0) & "'")
                 Return 2

@@ -11,7 +11,7 @@ Public Class PickOrderTests
     End Function
 
     ''' <summary>Sub Main's V2 settings for pick by customer, and an SMS database with one order of three packs of product 1234.</summary>
-    Private Shared Sub LoadOrder(strDatabase As String)
+    Friend Shared Sub LoadOrder(strDatabase As String)
         LoadSettings("LoadConfigurationV2", strDatabase)
         g_ApplicationMode = ApplicationMode.PickOrderByCustomer
         g_strConnectionStringSMS = TestDatabase.Create(strDatabase & "_sms", "SMS")
