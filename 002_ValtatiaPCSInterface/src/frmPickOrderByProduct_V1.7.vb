@@ -379,7 +379,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
                 ' The Product table write and the production packet write below are separate
                 ' calls. If the second one fails, Product already holds the new count.
-                clsDBMethods.ExecuteNonQuery(g_strConnectionString, strSQL, params.ToArray())
+                SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL, params.ToArray())
 
                 'go into product production packet update as well
                 clsDbPCSProductProduction.UpdateProductProductionMachinePacket(g_strCurrentProductCode, GetDomainComputer, g_intCurrentPacksCarton)

@@ -7,11 +7,8 @@ Imports Valtatia.PCSInterface
 ''' </summary>
 Public Class PackingV1Tests
 
-    ''' <summary>What the operator types on the next keypads (2, the packs a carton, when none is left).</summary>
-    Private Shared ReadOnly m_qKeypad As New Queue(Of String)
-
-    ''' <summary>Answers the product, packs-per-carton and configuration dialogs as an operator does.</summary>
-    Private Shared Sub Choose(frm As Form)
+    ''' <summary>Answers the V1 dialogs as an operator does: the first row of a list, the queued keypad value (2 when none is left).</summary>
+    Friend Shared Sub Choose(frm As Form)
         If TypeOf frm Is frmSelectProduct Then
             Dim frmProduct = CType(frm, frmSelectProduct)
             frmProduct.cmbSpecie.SelectedIndex = 0
@@ -21,7 +18,7 @@ Public Class PackingV1Tests
             frmProduct.grdData.CurrentRowIndex = 0
             frmProduct.btnSelect.PerformClick()
         ElseIf TypeOf frm Is frmKeyboardNumeric Then
-            CType(frm, frmKeyboardNumeric).txtValue.Text = If(m_qKeypad.Count > 0, m_qKeypad.Dequeue(), "2")
+            CType(frm, frmKeyboardNumeric).txtValue.Text = If(Keypad.Count > 0, Keypad.Dequeue(), "2")
             CType(frm, frmKeyboardNumeric).btnOK.PerformClick()
         ElseIf TypeOf frm Is frmSelectData_V2 Then
             CType(frm, frmSelectData_V2).dgvData.CurrentCell = CType(frm, frmSelectData_V2).dgvData.Rows.Cast(Of DataGridViewRow).Last().Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
@@ -111,16 +108,16 @@ Public Class PackingV1Tests
             frm.btnSelectProduct.PerformClick()
             Assert.Equal(1, frm.dgvProducts.Rows.Count)
             frm.dgvProducts.Rows(0).Activate()
-            m_qKeypad.Enqueue("5")
+            Keypad.Enqueue("5")
             frm.btnChangeProductItems.PerformClick()
-            m_qKeypad.Enqueue("2.25")
+            Keypad.Enqueue("2.25")
             frm.btnChangeProductItemsWeight.PerformClick()
             Assert.Equal("5.00|2.25|0.00", fnProduction())
             frm.btnUseCurrent.PerformClick()
             Assert.Equal({"1234", "2"}, {frm.txtProductCode.Text, frm.txtPacksPerCarton.Text})
 
             frm.dgvProducts.Rows(0).Activate()
-            m_qKeypad.Enqueue("10")
+            Keypad.Enqueue("10")
             frm.btnSetProductionCount.PerformClick()
             Assert.Equal("5.00|2.25|10.00", fnProduction())
             frm.dgvProductionTarget.Rows(0).Activate()
@@ -175,7 +172,7 @@ Public Class PackingV1Tests
             frm.Show()
             frm.btnSelectProduct.PerformClick()
             For Each strValue In {"3", "4", "7", "2"}
-                m_qKeypad.Enqueue(strValue)
+                Keypad.Enqueue(strValue)
             Next
             ClickOn(frm.txtItemsPerPack)
             ClickOn(frm.txtPacksPerCarton)
