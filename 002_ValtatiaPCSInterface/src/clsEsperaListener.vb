@@ -342,8 +342,10 @@ Public Class clsQuickSendListener
     Public Sub Close()
         Try
             If Not m_myTcpListener Is Nothing Then
-                m_myTcpListener.Stop()
+                ' Cleared before Stop, so the accept that Stop ends is not reported as an error.
+                Dim tlListener As TcpListener = m_myTcpListener
                 m_myTcpListener = Nothing
+                tlListener.Stop()
                 If Not m_myNetworkStream Is Nothing Then
                     m_myNetworkStream.Close()
                     m_myNetworkStream.Dispose()

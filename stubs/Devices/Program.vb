@@ -11,11 +11,13 @@
 '                                   barcode scanner: listed in the POS devices file, sends CODE once opened
 '   atria [--url http://127.0.0.1:8110/ATRIA/api/] [--out FILE] [--packs W1,W2,...]
 '                                   Atria web API: items taken, labels with the packs' weights returned
+'   io [--state FILE] [--out FILE] [--pulses PIN:COUNT,...] [--width 300]
+'                                   MCP2200 I/O board: sensor pulses made, the program's output pins logged
 Module Program
 
     Function Main(args As String()) As Integer
         If args.Length = 0 Then
-            Console.Error.WriteLine("usage: Devices printer|espera|worldview|digi|bizerba|scanner|atria [options]")
+            Console.Error.WriteLine("usage: Devices printer|espera|worldview|digi|bizerba|scanner|atria|io [options]")
             Return 2
         End If
         Dim opts = Options(args)
@@ -26,11 +28,18 @@ Module Program
             Case "bizerba" : Bizerba.Run(CInt(Opt(opts, "port", "10047")), CInt(Opt(opts, "pc-port", "8104")), Opt(opts, "out", "bizerba.out"), Opt(opts, "packs", ""))
             Case "scanner" : Scanner.Run(Opt(opts, "name", "Scanner"), CInt(Opt(opts, "port", "9110")), Opt(opts, "devices", IO.Path.Combine(IO.Path.GetTempPath(), "posdevices.txt")), Opt(opts, "barcode", ""), Opt(opts, "out", "scanner.out"))
             Case "atria" : Atria.Run(Opt(opts, "url", "http://127.0.0.1:8110/ATRIA/api/"), Opt(opts, "out", "atria.out"), Opt(opts, "packs", ""))
+            Case "io" : IOBoard.Run(Opt(opts, "state", SimpleIOStateFile()), Opt(opts, "out", "io.out"), Opt(opts, "pulses", ""), CInt(Opt(opts, "width", "300")))
             Case Else
                 Console.Error.WriteLine("unknown device '" & args(0) & "'")
                 Return 2
         End Select
         Return 0
+    End Function
+
+    ''' <summary>Where the SimpleIO stand-in looks for the board's pins.</summary>
+    Function SimpleIOStateFile() As String
+        Dim strPath = Environment.GetEnvironmentVariable("SIMPLEIO_STATE")
+        Return If(String.IsNullOrEmpty(strPath), IO.Path.Combine(IO.Path.GetTempPath(), "mcp2200.pins"), strPath)
     End Function
 
     Function Options(args As String()) As Dictionary(Of String, String)
