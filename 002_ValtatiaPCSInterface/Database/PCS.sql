@@ -213,7 +213,7 @@ CREATE TABLE [TransactionAdditional] (
 
 CREATE TABLE [TransactionPC] (
     [TransactionPCID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [TransactionPC] VARCHAR(50) NULL
+    [fldTransactionPC] VARCHAR(50) NULL
 );
 
 CREATE TABLE [Pallet] (

@@ -2,7 +2,7 @@
 ' states in the state file (SIMPLEIO_STATE, default <temp>/mcp2200.pins; eight '0'/'1' for GP0..GP7)
 ' and removes it when it ends, so the board is connected while it runs.
 ' - Pulses given on the command line (--pulses PIN:COUNT,... with GP numbers) are made one after the
-'   other, a second after the start: the pin high for --width ms, then low as long.
+'   other, --after ms after the start (1000): the pin high for --width ms, then low as long.
 ' Changes of the other pins (the program's outputs, e.g. the alarm) are appended to the output file:
 ' "PIN <n> <0|1>"; each pulse made is written as "PULSE <n>".
 Imports System.IO
@@ -10,7 +10,7 @@ Imports System.Threading
 
 Public Class IOBoard
 
-    Public Shared Sub Run(strStateFile As String, strOut As String, strPulses As String, intWidth As Integer)
+    Public Shared Sub Run(strStateFile As String, strOut As String, strPulses As String, intWidth As Integer, intAfter As Integer)
         File.WriteAllText(strStateFile, "00000000")
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() File.Delete(strStateFile)
         Console.WriteLine("io board state in " & strStateFile & ", writing to " & strOut)
@@ -18,7 +18,7 @@ Public Class IOBoard
         Dim lstPulsing As New HashSet(Of Integer)
         Dim thPulses As New Thread(
             Sub()
-                Thread.Sleep(1000)
+                Thread.Sleep(intAfter)
                 For Each strPulse In strPulses.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
                     Dim arr = strPulse.Split(":"c)
                     Dim intPin = CInt(arr(0))

@@ -11,7 +11,7 @@
 '                                   barcode scanner: listed in the POS devices file, sends CODE once opened
 '   atria [--url http://127.0.0.1:8110/ATRIA/api/] [--out FILE] [--packs W1,W2,...]
 '                                   Atria web API: items taken, labels with the packs' weights returned
-'   io [--state FILE] [--out FILE] [--pulses PIN:COUNT,...] [--width 300]
+'   io [--state FILE] [--out FILE] [--pulses PIN:COUNT,...] [--width 300] [--after 1000]
 '                                   MCP2200 I/O board: sensor pulses made, the program's output pins logged
 Module Program
 
@@ -28,7 +28,7 @@ Module Program
             Case "bizerba" : Bizerba.Run(CInt(Opt(opts, "port", "10047")), CInt(Opt(opts, "pc-port", "8104")), Opt(opts, "out", "bizerba.out"), Opt(opts, "packs", ""))
             Case "scanner" : Scanner.Run(Opt(opts, "name", "Scanner"), CInt(Opt(opts, "port", "9110")), Opt(opts, "devices", IO.Path.Combine(IO.Path.GetTempPath(), "posdevices.txt")), Opt(opts, "barcode", ""), Opt(opts, "out", "scanner.out"))
             Case "atria" : Atria.Run(Opt(opts, "url", "http://127.0.0.1:8110/ATRIA/api/"), Opt(opts, "out", "atria.out"), Opt(opts, "packs", ""))
-            Case "io" : IOBoard.Run(Opt(opts, "state", SimpleIOStateFile()), Opt(opts, "out", "io.out"), Opt(opts, "pulses", ""), CInt(Opt(opts, "width", "300")))
+            Case "io" : IOBoard.Run(Opt(opts, "state", SimpleIOStateFile()), Opt(opts, "out", "io.out"), Opt(opts, "pulses", ""), CInt(Opt(opts, "width", "300")), CInt(Opt(opts, "after", "1000")))
             Case Else
                 Console.Error.WriteLine("unknown device '" & args(0) & "'")
                 Return 2
