@@ -97,7 +97,9 @@ CREATE TABLE [ProductAdditional] (
     [ProductCode] VARCHAR(25) NOT NULL PRIMARY KEY,
     [ProductCoOLPercentage] INT NULL,
     [ProductCoOLDescription] NVARCHAR(250) NULL,
-    [ProductCoOLLogo] BIT NULL
+    [ProductCoOLLogo] BIT NULL,
+    [ProductPPMTarget] INT NULL,
+    [ProductRejectTarget] INT NULL
 );
 
 CREATE TABLE [ProductRetail] (

@@ -36,4 +36,40 @@ Public Class LineEfficiencyTests
         Assert.Equal("-1:-1:0 -1:1234:0 1:1234:1", CStr(TestDatabase.Scalar("t_kpi", "SELECT GROUP_CONCAT(CONCAT(ReasonID, ':', ProductCode, ':', IFNULL(DailyRejectActual, '')) ORDER BY ProductionID SEPARATOR ' ') FROM KPIProduction")))
     End Sub
 
+    <Fact>
+    Public Sub PPMTarget_EditedOnItsKPI_IsSavedForTheProduct_DowntimeStatisticShows()
+        LoadSettings("LoadConfigurationV2", "t_kpi_targets")
+        TestDatabase.Execute("t_kpi_targets", "UPDATE PRODUCT SET fldProductTypeID = 3; INSERT INTO ProductAdditional (ProductCode) VALUES ('1234')")
+        Dim strStatistic As String = Nothing
+        Dim actAnswer = Sub(f As Form)
+                            If f.Name = "frmProductLineEfficiencyStat" Then
+                                strStatistic = f.Text
+                                CType(f.Controls("btnClose"), Button).PerformClick()
+                            Else
+                                Choose(f)
+                            End If
+                        End Sub
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(actAnswer), frm As New frmProductLineEfficiency()
+            frm.Show()
+            Dim fnKPI = Function(strName As String) GetType(frmProductLineEfficiency).GetField("_" & strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)
+            Dim lblPPMTarget = CType(fnKPI("m_ucProductPPM"), ucKPIPPM).lblPPMTarget
+            ' No product yet: the target is refused.
+            ClickOn(lblPPMTarget)
+            Assert.Equal({"Please select a product first!"}, msg.Messages)
+            For Each strValue In {"4", "0", "12"}
+                Keypad.Enqueue(strValue)
+            Next
+            ClickOn(frm.lblProductTitle)
+            ClickOn(lblPPMTarget)
+            Assert.Equal("PPM Target cannot be Zero or Empty!", msg.Messages.Last())
+            ClickOn(lblPPMTarget)
+            Assert.Equal("12", lblPPMTarget.Text)
+            ClickOn(CType(fnKPI("m_ucDailyDownTime"), ucKPIDailyDownTime).lblTitle)
+            Assert.Equal("Downtime Statistic", strStatistic)
+            frm.Close()
+            Assert.Equal(2, msg.Messages.Count)
+        End Using
+        Assert.Equal(12, CInt(TestDatabase.Scalar("t_kpi_targets", "SELECT ProductPPMTarget FROM ProductAdditional")))
+    End Sub
+
 End Class
