@@ -20,7 +20,7 @@ Public Class AtriaTests
         LoadAtriaOrder("t_atria_" & blnItemMode.ToString().ToLower())
         g_blnEsperaItemMode = blnItemMode
         Dim strDatabase = "t_atria_" & blnItemMode.ToString().ToLower()
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Dim strOut = NewOutputFolder()
         WithDevice(strOut, "atria --url " & g_AppSettings.AtriaAPIURL & " --packs 0.512,0.498,0.505",
             Sub(strAtriaLog)
                 Threading.Thread.Sleep(1500)

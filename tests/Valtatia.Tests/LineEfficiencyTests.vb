@@ -10,7 +10,7 @@ Public Class LineEfficiencyTests
     Public Sub SensorPulsesAreCounted_StoppingTheLineSavesTheReasonGiven()
         LoadSettings("LoadConfigurationV2", "t_kpi")
         TestDatabase.Execute("t_kpi", "INSERT INTO KPIReasonList (ReasonDescription, ReasonActive) VALUES ('Jam', 1); UPDATE PRODUCT SET fldProductTypeID = 3")
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Dim strOut = NewOutputFolder()
         Dim strState = Path.Combine(strOut, "pins")
         Environment.SetEnvironmentVariable("SIMPLEIO_STATE", strState)
         ' Three packs pass the leading sensor (GP0) and two the trailing one (GP5): one reject.

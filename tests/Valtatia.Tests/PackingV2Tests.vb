@@ -13,13 +13,6 @@ Public Class PackingV2Tests
     ' The screen's own listener port for the machine, apart from the V1 screen's.
     Private Const m_intPCPort As Integer = 8114
 
-    ''' <summary>A folder for a test's output; the label program prints into its "printed" folder.</summary>
-    Private Shared Function NewOutputFolder() As String
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
-        Return strOut
-    End Function
-
     ''' <summary>Product, configuration and packs per carton chosen in the screen's dialogs, then Connect.</summary>
     Private Shared Sub ChooseProductAndConnect(frm As frmMain_V2)
         frm.btnSelectProduct.PerformClick()

@@ -18,8 +18,7 @@ Public Class PalletBuildTests
         LoadSettings("LoadConfigurationV2", strDatabase)
         TestDatabase.Execute(strDatabase, "INSERT INTO [TRANSACTION] (fldTransactionID, fldTransactionDateTime, fldProductCode, fldTransactionNetWeight, fldTransactionExpiryDate, fldTransactionCarton, fldTransactionCustomer) VALUES " &
             "(11, NOW(), '1234', 5.5, '2027-01-10', 1, NULL), (12, NOW(), '1234', 6.25, '2027-01-08', 1, NULL), (13, NOW(), '1234', 4.75, '2027-01-12', 1, NULL), (14, NOW(), '1234', 5, '2027-01-12', 1, 'Corner Butcher')")
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Dim strOut = NewOutputFolder()
         Return strOut
     End Function
 

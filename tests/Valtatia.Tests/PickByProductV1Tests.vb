@@ -20,12 +20,9 @@ Public Class PickByProductV1Tests
 
     ''' <summary>Sub Main's V1 settings for pick by product, operator 1 and the SMS order of the pick tests.</summary>
     Private Shared Sub LoadOrder(strDatabase As String)
-        LoadSettings("LoadConfiguration", strDatabase)
+        PickOrderTests.LoadOrder(strDatabase, "LoadConfiguration")
         g_blnPickByProductEnable = True
         TestDatabase.Execute(strDatabase, "INSERT INTO Operator (fldOperatorCode, fldOperatorName, fldOperatorPassword, fldOperatorActive) VALUES (1, 'Operator One', 'SECRET', 1)")
-        g_strConnectionStringSMS = TestDatabase.Create(strDatabase & "_sms", "SMS")
-        g_strDatabaseNameSMS = strDatabase & "_sms"
-        TestDatabase.Execute(strDatabase & "_sms", PickOrderTests.OrderSql)
     End Sub
 
     Private Shared Function Line(strDatabase As String) As String
@@ -37,8 +34,7 @@ Public Class PickByProductV1Tests
     <Fact>
     Public Sub PickByProduct_PacksFromTheMachineAreBookedOnTheOrderLine()
         LoadOrder("t_v1_pick")
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Dim strOut = NewOutputFolder()
         WithLabellingMachine(strOut, "0.512,0.498",
             Sub(strMachineLog)
                 Threading.Thread.Sleep(1500)

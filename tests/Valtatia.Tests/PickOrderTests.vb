@@ -11,14 +11,14 @@ Public Class PickOrderTests
     End Function
 
     ''' <summary>An SMS order of three packs of product 1234 for one customer, with the rows its lists join.</summary>
-    Friend Const OrderSql As String = "INSERT INTO State VALUES (2, 'NSW'); INSERT INTO Suburb VALUES (3, 'Homebush', '2140', 2); INSERT INTO [Group] VALUES (4, 'Retail'); INSERT INTO Company (CompanyCode, CompanyName, CompanyTruckRunNo, SuburbID, StateID, GroupID) VALUES ('CB1', 'Corner Butcher', '1', 3, 2, 4); INSERT INTO OrdersLocation VALUES (1, 'Dock'); " &
+    Private Const OrderSql As String = "INSERT INTO State VALUES (2, 'NSW'); INSERT INTO Suburb VALUES (3, 'Homebush', '2140', 2); INSERT INTO [Group] VALUES (4, 'Retail'); INSERT INTO Company (CompanyCode, CompanyName, CompanyTruckRunNo, SuburbID, StateID, GroupID) VALUES ('CB1', 'Corner Butcher', '1', 3, 2, 4); INSERT INTO OrdersLocation VALUES (1, 'Dock'); " &
             "INSERT INTO ProductLocation VALUES (1, 'Boning', 1); INSERT INTO Product (ProductCode, ProductDescription, ProductPLUCode, ProductEANBarcode, ProductLocationID) VALUES ('1234', 'Beef Rump Steak', '1234', '9312345678907', 1); " &
             "INSERT INTO Orders (CompanyID, OrderNo, OrderCheckoutDate, OrdersLocationID) VALUES (1, 'A1', NOW(), 1); " &
             "INSERT INTO OrdersDetails (OrderID, ProductID, OrderItemType, OrderItemQuantity, OrderItemWeight, ItemQuantity) VALUES (1, 1, 'CTN', 0, 0, 3)"
 
-    ''' <summary>Sub Main's V2 settings for pick by customer, and an SMS database with one order of three packs of product 1234.</summary>
-    Friend Shared Sub LoadOrder(strDatabase As String)
-        LoadSettings("LoadConfigurationV2", strDatabase)
+    ''' <summary>Sub Main's settings (V2 unless strLoader says otherwise) for pick by customer, and an SMS database with one order of three packs of product 1234.</summary>
+    Friend Shared Sub LoadOrder(strDatabase As String, Optional strLoader As String = "LoadConfigurationV2")
+        LoadSettings(strLoader, strDatabase)
         g_ApplicationMode = ApplicationMode.PickOrderByCustomer
         g_strConnectionStringSMS = TestDatabase.Create(strDatabase & "_sms", "SMS")
         g_strDatabaseNameSMS = strDatabase & "_sms"
@@ -31,8 +31,7 @@ Public Class PickOrderTests
         g_AppSettings.EnableCustomerLabelButton = True
         g_AppSettings.EnableFrozenLabelButton = True
         g_intPCControllerPort = 8124
-        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Dim strOut = NewOutputFolder()
         WithLabellingMachine(strOut, "0.512,0.498,0.505",
             Sub(strMachineLog)
                 Threading.Thread.Sleep(1500)

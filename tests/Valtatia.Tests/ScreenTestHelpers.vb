@@ -82,6 +82,13 @@ Public Module ScreenTestHelpers
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>A folder for a test's output; the label program prints into its "printed" folder.</summary>
+    Public Function NewOutputFolder() As String
+        Dim strOut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Environment.SetEnvironmentVariable("LABEL_PROGRAM_OUTPUT", Path.Combine(strOut, "printed"))
+        Return strOut
+    End Function
+
     ''' <summary>Clicks the first shown cell of row intRow of the grid, as the operator's touch does.</summary>
     Public Sub ClickRow(grd As Infragistics.Win.UltraWinGrid.UltraGrid, intRow As Integer)
         Dim dgv = CType(grd.Controls(0), DataGridView)
