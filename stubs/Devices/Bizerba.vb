@@ -23,22 +23,9 @@ Public Class Bizerba
         m_intPCPort = intPCPort
         m_strOut = strOut
         m_arrPacks = strPacks.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
-        Dim listener As New TcpListener(IPAddress.Loopback, intPort)
-        listener.Start()
-        Console.WriteLine("bizerba listening on 127.0.0.1:" & intPort & ", weights to PC port " & intPCPort & ", writing to " & strOut)
-        Do
-            Dim client = listener.AcceptTcpClient()
-            Dim th As New Thread(Sub() Serve(client)) With {.IsBackground = True}
-            th.Start()
-        Loop
+        ServeEachClient(intPort, "bizerba listening on 127.0.0.1:" & intPort & ", weights to PC port " & intPCPort & ", writing to " & strOut, Sub(client) Serve(client))
     End Sub
 
-    Private Shared Sub Write(strLine As String)
-        SyncLock m_objLock
-            File.AppendAllLines(m_strOut, {strLine})
-        End SyncLock
-        Console.WriteLine(strLine)
-    End Sub
 
     Private Shared Function ReadExactly(s As Stream, intCount As Integer) As Byte()
         Dim arr(intCount - 1) As Byte
@@ -57,7 +44,7 @@ Public Class Bizerba
             Do
                 Dim strText = Encoding.UTF8.GetString(ReadExactly(s, IPAddress.NetworkToHostOrder(BitConverter.ToInt32(ReadExactly(s, 4), 0))))
                 Dim arrRecord = strText.Split({vbTab}, 2, StringSplitOptions.None)
-                Write("RX " & arrRecord(0) & " " & If(arrRecord.Length > 1, arrRecord(1), ""))
+                Record(m_strOut, "RX " & arrRecord(0) & " " & If(arrRecord.Length > 1, arrRecord(1), ""))
                 Dim bytReply = Encoding.UTF8.GetBytes(arrRecord(0) & vbTab & "OK")
                 s.Write(BitConverter.GetBytes(IPAddress.HostToNetworkOrder(bytReply.Length)), 0, 4)
                 s.Write(bytReply, 0, bytReply.Length)
@@ -67,7 +54,6 @@ Public Class Bizerba
                 End If
             Loop
         Catch ex As IOException
-        Catch ex As EndOfStreamException
         End Try
         client.Close()
     End Sub
@@ -91,7 +77,7 @@ Public Class Bizerba
             Dim s = tc.GetStream()
             Dim bytHandshake = Encoding.ASCII.GetBytes("BIZERBA STAND-IN".PadRight(24))
             s.Write(bytHandshake, 0, bytHandshake.Length)
-            Write("RX " & Encoding.ASCII.GetString(ReadExactly(s, 10)))
+            Record(m_strOut, "RX " & Encoding.ASCII.GetString(ReadExactly(s, 10)))
             Dim intSequence = 0
             For Each strPack In m_arrPacks
                 intSequence += 1
@@ -104,8 +90,8 @@ Public Class Bizerba
                 lstMessage.AddRange(BigEndian(lstItems.Count, 2))
                 lstMessage.AddRange(lstItems)
                 s.Write(lstMessage.ToArray(), 0, lstMessage.Count)
-                Write("TX weight " & intSequence & " " & strPack)
-                Write("RX " & Encoding.ASCII.GetString(ReadExactly(s, 10)))
+                Record(m_strOut, "TX weight " & intSequence & " " & strPack)
+                Record(m_strOut, "RX " & Encoding.ASCII.GetString(ReadExactly(s, 10)))
             Next
         End Using
     End Sub

@@ -14,7 +14,6 @@ Imports System.Text
 Imports System.Threading
 
 Public Class Espera
-    Private Shared ReadOnly m_objLock As New Object
     Private Shared m_strOut As String
     Private Shared m_arrPacks As String()
 
@@ -24,21 +23,7 @@ Public Class Espera
         Directory.CreateDirectory(strImportFolder)
         Dim thImport As New Thread(Sub() WatchImport(strImportFolder)) With {.IsBackground = True}
         thImport.Start()
-        Dim listener As New TcpListener(IPAddress.Loopback, intPort)
-        listener.Start()
-        Console.WriteLine("espera listening on 127.0.0.1:" & intPort & ", import folder " & strImportFolder & ", writing to " & strOut)
-        Do
-            Dim client = listener.AcceptTcpClient()
-            Dim th As New Thread(Sub() Serve(client, False)) With {.IsBackground = True}
-            th.Start()
-        Loop
-    End Sub
-
-    Private Shared Sub Write(ParamArray arrLines As String())
-        SyncLock m_objLock
-            File.AppendAllLines(m_strOut, arrLines)
-        End SyncLock
-        Console.WriteLine(String.Join(Environment.NewLine, arrLines))
+        ServeEachClient(intPort, "espera listening on 127.0.0.1:" & intPort & ", import folder " & strImportFolder & ", writing to " & strOut, Sub(client) Serve(client, False))
     End Sub
 
     Private Shared Sub Send(ns As NetworkStream, strFrame As String)
@@ -67,7 +52,7 @@ Public Class Espera
                     If intRead <= 0 Then Exit Do
                     sb.Append(Encoding.Unicode.GetString(bytBuffer, 0, intRead))
                     For Each strFrame In TakeFrames(sb)
-                        Write("RX " & strFrame)
+                        Record(m_strOut, "RX " & strFrame)
                         If strFrame.StartsWith("111[0]0|") Then
                             Send(ns, "111[0]0|1\")
                             Dim strAddress = FieldValue(strFrame, "100[0]0"), intPCPort = CInt(Val(FieldValue(strFrame, "100[0]1")))
@@ -81,7 +66,7 @@ Public Class Espera
                 Loop
             End Using
         Catch ex As Exception
-            Write("ERROR " & ex.Message)
+            Record(m_strOut, "ERROR " & ex.Message)
         End Try
     End Sub
 
@@ -112,11 +97,11 @@ Public Class Espera
                 client.Connect(strAddress, intPort)
             Catch ex As SocketException
                 client.Close()
-                If intTry = 60 Then Write("ERROR connecting to " & strAddress & ":" & intPort & ": " & ex.Message)
+                If intTry = 60 Then Record(m_strOut, "ERROR connecting to " & strAddress & ":" & intPort & ": " & ex.Message)
                 Thread.Sleep(500)
                 Continue For
             End Try
-            Write("CONNECTED " & strAddress & ":" & intPort)
+            Record(m_strOut, "CONNECTED " & strAddress & ":" & intPort)
             Serve(client, True)
             Exit For
         Next
@@ -134,7 +119,7 @@ Public Class Espera
             Next
             Dim strFrame = String.Join("\", lstFields) & "\"
             Send(ns, strFrame)
-            Write("TX " & strFrame)
+            Record(m_strOut, "TX " & strFrame)
             Thread.Sleep(500)
         Next
     End Sub
@@ -149,7 +134,7 @@ Public Class Espera
                         arrLines = sr.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
                     End Using
                     File.Delete(strFile)
-                    Write({"FILE " & Path.GetFileName(strFile)}.Concat(arrLines).ToArray())
+                    Record(m_strOut, {"FILE " & Path.GetFileName(strFile)}.Concat(arrLines).ToArray())
                 Catch ex As IOException
                 End Try
             Next

@@ -13,7 +13,13 @@
 '                                   Atria web API: items taken, labels with the packs' weights returned
 '   io [--state FILE] [--out FILE] [--pulses PIN:COUNT,...] [--width 300] [--after 1000]
 '                                   MCP2200 I/O board: sensor pulses made, the program's output pins logged
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+
 Module Program
+    Private ReadOnly m_objOutLock As New Object
 
     Function Main(args As String()) As Integer
         If args.Length = 0 Then
@@ -35,6 +41,26 @@ Module Program
         End Select
         Return 0
     End Function
+
+    ''' <summary>Listens on 127.0.0.1:intPort, shows strBanner once it does, then serves each connection on its own background thread.</summary>
+    Sub ServeEachClient(intPort As Integer, strBanner As String, actServe As Action(Of TcpClient))
+        Dim listener As New TcpListener(IPAddress.Loopback, intPort)
+        listener.Start()
+        Console.WriteLine(strBanner)
+        Do
+            Dim client = listener.AcceptTcpClient()
+            Dim th As New Thread(Sub() actServe(client)) With {.IsBackground = True}
+            th.Start()
+        Loop
+    End Sub
+
+    ''' <summary>Appends the lines to a device's output file, one writer at a time, and shows them.</summary>
+    Sub Record(strOut As String, ParamArray arrLines As String())
+        SyncLock m_objOutLock
+            File.AppendAllLines(strOut, arrLines)
+        End SyncLock
+        Console.WriteLine(String.Join(Environment.NewLine, arrLines))
+    End Sub
 
     ''' <summary>Where the SimpleIO stand-in looks for the board's pins.</summary>
     Function SimpleIOStateFile() As String

@@ -14,7 +14,6 @@ Imports System.Threading
 Imports System.Xml
 
 Public Class XmlScale
-    Private Shared ReadOnly m_objLock As New Object
     Private Shared m_strOut As String
     Private Shared m_blnDigi As Boolean
     Private Shared m_intPCPort As Integer
@@ -27,22 +26,9 @@ Public Class XmlScale
         m_intPCPort = intPCPort
         m_strOut = strOut
         m_arrPacks = strPacks.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
-        Dim listener As New TcpListener(IPAddress.Loopback, intPort)
-        listener.Start()
-        Console.WriteLine(If(blnDigi, "digi", "worldview") & " listening on 127.0.0.1:" & intPort & ", weights to PC port " & intPCPort & ", writing to " & strOut)
-        Do
-            Dim client = listener.AcceptTcpClient()
-            Dim th As New Thread(Sub() Serve(client)) With {.IsBackground = True}
-            th.Start()
-        Loop
+        ServeEachClient(intPort, If(blnDigi, "digi", "worldview") & " listening on 127.0.0.1:" & intPort & ", weights to PC port " & intPCPort & ", writing to " & strOut, Sub(client) Serve(client))
     End Sub
 
-    Private Shared Sub Write(strLine As String)
-        SyncLock m_objLock
-            File.AppendAllLines(m_strOut, {strLine})
-        End SyncLock
-        Console.WriteLine(strLine)
-    End Sub
 
     Private Shared Sub Serve(client As TcpClient)
         Dim stream = client.GetStream()
@@ -59,7 +45,7 @@ Public Class XmlScale
                 Catch ex As XmlException
                     Continue Do ' not the whole document yet
                 End Try
-                Write("RX " & sbText.ToString())
+                Record(m_strOut, "RX " & sbText.ToString())
                 sbText.Clear()
                 Dim strCommand = If(TypeOf xmlDoc.DocumentElement.FirstChild Is XmlElement, xmlDoc.DocumentElement.FirstChild.Name, xmlDoc.DocumentElement.Name)
                 Dim arrReply = Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""utf-8""?><response command=""" & strCommand & """ status=""OK""/>")
@@ -83,7 +69,7 @@ Public Class XmlScale
                 "<weight Unique_Sequence_Number=""" & m_intSequence & """ Weightnet=""" & decKg.ToString(Globalization.CultureInfo.InvariantCulture) & """/>")
             Dim arrWeight = Encoding.UTF8.GetBytes(strWeight)
             m_tcWeights.GetStream().Write(arrWeight, 0, arrWeight.Length)
-            Write("TX " & strWeight)
+            Record(m_strOut, "TX " & strWeight)
             Thread.Sleep(300)
         Next
     End Sub

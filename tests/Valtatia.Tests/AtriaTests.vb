@@ -23,7 +23,6 @@ Public Class AtriaTests
         Dim strOut = NewOutputFolder()
         WithDevice(strOut, "atria --url " & g_AppSettings.AtriaAPIURL & " --packs 0.512,0.498,0.505",
             Sub(strAtriaLog)
-                Threading.Thread.Sleep(1500)
                 Using msg As New MessageCatcher(), frm As New frmPickOrderAtria()
                     frm.Show()
                     frm.btnRefresh.PerformClick()

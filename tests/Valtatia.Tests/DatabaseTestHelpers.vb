@@ -55,8 +55,7 @@ Public Class MessageCatcher
         ' The framework's own message box (MessageBox.Show) is a form too: caption and text are kept, a question is answered Yes (or OK).
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
             Messages.Add(f.Text & ": " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
-            Dim btnYes = f.Controls.OfType(Of Button)().OrderBy(Function(b) b.Text <> "Yes").FirstOrDefault(Function(b) b.Text = "Yes" OrElse b.Text = "OK")
-            If btnYes IsNot Nothing Then btnYes.PerformClick() Else f.Close()
+            f.DialogResult = If(f.Controls.OfType(Of Button)().Any(Function(b) b.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
         Next
     End Sub
 

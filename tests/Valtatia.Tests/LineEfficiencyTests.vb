@@ -16,7 +16,6 @@ Public Class LineEfficiencyTests
         ' Three packs pass the leading sensor (GP0) and two the trailing one (GP5): one reject.
         WithDevice(strOut, "io --state " & strState & " --pulses 0:3,5:2 --after 4000",
             Sub(strBoardLog)
-                Threading.Thread.Sleep(1000)
                 Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmProductLineEfficiency()
                     frm.Show()
                     ClickOn(frm.lblProductTitle)

@@ -44,7 +44,6 @@ Public Class PackingV1Tests
         Dim strMachine As String = ""
         WithLabellingMachine(strOut, strPacks,
             Sub(strMachineLog)
-                Threading.Thread.Sleep(1500)
                 Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain()
                     frm.Show()
                     frm.btnSelectProduct.PerformClick()

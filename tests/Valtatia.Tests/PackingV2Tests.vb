@@ -29,7 +29,6 @@ Public Class PackingV2Tests
         Dim strMachine As String = ""
         WithLabellingMachine(strOut, "0.512,0.498,0.505",
             Sub(strMachineLog)
-                Threading.Thread.Sleep(1500)
                 Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                     frm.Show()
                     ChooseProductAndConnect(frm)
@@ -126,7 +125,6 @@ Public Class PackingV2Tests
         Try
             WithLabellingMachine(strOut, "0.512,0.498",
                 Sub(strMachineLog)
-                    Threading.Thread.Sleep(1500)
                     Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                         frm.Show()
                         For Each strValue In {"wrong", g_strAdminPassCustom, "wrong", g_strAdminPassCustom}
@@ -174,7 +172,6 @@ Public Class PackingV2Tests
         Dim strOut = NewOutputFolder()
         WithDevice(strOut, strDevice & " --port " & g_intEsperaMachinePort & " --pc-port " & m_intPCPort & " --packs 0.512,0.498",
             Sub(strScaleLog)
-                Threading.Thread.Sleep(1500)
                 Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                     frm.Show()
                     ChooseProductAndConnect(frm)
@@ -199,7 +196,6 @@ Public Class PackingV2Tests
             Sub(strPrinted)
                 WithDevice(strOut, "worldview --port " & g_intEsperaMachinePort & " --pc-port " & m_intPCPort,
                     Sub(strScaleLog)
-                        Threading.Thread.Sleep(1500)
                         Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                             frm.Show()
                             ChooseProductAndConnect(frm)
@@ -225,7 +221,6 @@ Public Class PackingV2Tests
         g_strBizerbaMasterDeviceName = "127.0.0.1:" & g_intEsperaMachinePort
         WithDevice(NewOutputFolder(), "bizerba --port " & g_intEsperaMachinePort,
             Sub(strScaleLog)
-                Threading.Thread.Sleep(1500)
                 Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
                     frm.Show()
                     ChooseProductAndConnect(frm)
@@ -248,7 +243,6 @@ Public Class PackingV2Tests
         Environment.SetEnvironmentVariable("POS_DEVICES", Path.Combine(strOut, "posdevices.txt"))
         WithDevice(strOut, "scanner --name Handheld --port 9110 --devices " & Path.Combine(strOut, "posdevices.txt") & " --barcode 1234",
             Sub(strScannerLog)
-                Threading.Thread.Sleep(1500)
                 Using msg As New MessageCatcher(), frm As New frmMain_V2()
                     frm.Show()
                     Assert.True(WaitFor(Function() frm.txtProductCode.Text = "1234", 20), "the scan selected no product " & String.Join("|", msg.Messages))

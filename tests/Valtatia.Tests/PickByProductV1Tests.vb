@@ -37,7 +37,6 @@ Public Class PickByProductV1Tests
         Dim strOut = NewOutputFolder()
         WithLabellingMachine(strOut, "0.512,0.498",
             Sub(strMachineLog)
-                Threading.Thread.Sleep(1500)
                 Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Answer), frm As New frmPickOrderByProduct_V1()
                     frm.Show()
                     GetType(frmPickOrderByProduct_V1).GetField("m_intMasterPort", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, 8134)

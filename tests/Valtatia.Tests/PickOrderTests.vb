@@ -34,7 +34,6 @@ Public Class PickOrderTests
         Dim strOut = NewOutputFolder()
         WithLabellingMachine(strOut, "0.512,0.498,0.505",
             Sub(strMachineLog)
-                Threading.Thread.Sleep(1500)
                 Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrder()
                     frm.Show()
                     frm.btnRefresh.PerformClick()

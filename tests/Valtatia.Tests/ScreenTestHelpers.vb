@@ -51,12 +51,23 @@ Public Module ScreenTestHelpers
         WithDevice(strOut, "espera --port " & System.Configuration.ConfigurationManager.AppSettings("clnPort") & " --import /127.0.0.1/Espera/Import/Slave --packs " & strPacks, act)
     End Sub
 
-    ''' <summary>Runs act with the device stand-in strDevice (subcommand and options), which logs what it takes to the file given to act.</summary>
+    ''' <summary>
+    ''' Runs act, once the device stand-in strDevice (subcommand and options) is up, with the file it logs what it
+    ''' takes to. A device shows its first line when it is listening; its lines go on to the test's output.
+    ''' </summary>
     Public Sub WithDevice(strOut As String, strDevice As String, act As Action(Of String))
         Directory.CreateDirectory(strOut)
         Dim strDeviceLog = Path.Combine(strOut, strDevice.Split(" "c)(0) & ".out")
-        Using prcDevice = Process.Start(New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
-            strDevice & " --out """ & strDeviceLog & """") With {.UseShellExecute = False})
+        Dim evtUp As New Threading.ManualResetEventSlim()
+        Using prcDevice As New Process With {.StartInfo = New ProcessStartInfo(Path.Combine(m_strRoot, "stubs", "Devices", "bin", "Debug", "net48", "Devices.exe"),
+            strDevice & " --out """ & strDeviceLog & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+            AddHandler prcDevice.OutputDataReceived, Sub(sender, e)
+                                                         If e.Data IsNot Nothing Then Console.WriteLine(e.Data)
+                                                         evtUp.Set()
+                                                     End Sub
+            prcDevice.Start()
+            prcDevice.BeginOutputReadLine()
+            evtUp.Wait(TimeSpan.FromSeconds(20))
             Try
                 act(strDeviceLog)
             Finally
