@@ -19,6 +19,6 @@ export MONO_IOMAP=all
 # The sites' regional settings: the code writes and reads dates day first (dd/MM/yyyy).
 export LANG=en_AU.UTF-8
 if [ -z "${DISPLAY:-}" ]; then
-  exec xvfb-run -a -s "-screen 0 1280x1024x24" mono ValtatiaPCSInterface.exe "$@"
+  exec xvfb-run -a -s "-screen 0 1280x1024x24 -screen 1 1024x768x24 +xinerama" mono ValtatiaPCSInterface.exe "$@"
 fi
 exec mono ValtatiaPCSInterface.exe "$@"

@@ -866,6 +866,7 @@ Public Class frmProductLineEfficiency
             m_dtmDailyUpTimeActual = m_dtmDailyUpTimeActual.AddSeconds(1)
             Dim strDailyUpTimeActual As String = m_dtmDailyUpTimeActual.ToString("HH:mm:ss")
             SetControlText(m_ucDailyUpTime.lblDailyUpTimeActual, strDailyUpTimeActual)
+            g_clsDisplayManager?.SecondaryForm?.UpdateKPI(strDailyUpTimeActual, ucKPISecondary.KPIType.UpTime)
 
             ' The label must hold HH:mm:ss text or ParseExact throws. It is set to 00:00:00 when a
             ' product is chosen and when the panels are built.
@@ -896,6 +897,7 @@ Public Class frmProductLineEfficiency
 
         m_dtmDailyDownTimeActual = m_dtmDailyDownTimeActual.AddSeconds(1)
         SetControlText(m_ucDailyDownTime.lblDailyDownTimeActual, m_dtmDailyDownTimeActual.ToString("HH:mm:ss"))
+        g_clsDisplayManager?.SecondaryForm?.UpdateKPI("1", If(m_blnIsDowntimeNoValid, ucKPISecondary.KPIType.DownTimeNoValid, ucKPISecondary.KPIType.DownTimeValid))
 
         CalculateTimeSpent()
 

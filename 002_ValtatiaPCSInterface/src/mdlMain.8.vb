@@ -61,7 +61,8 @@ Partial Module mdlMain
 								Case ApplicationMode.AutoPalletBuilding
 									Application.Run(frmPalletBuild)
 								Case ApplicationMode.ProductLineEfficiency
-									Application.Run(frmProductLineEfficiency)
+									g_clsDisplayManager = New clsDisplayManager
+									Application.Run(g_clsDisplayManager.PrimaryForm)
 								Case Else
 
 							End Select

@@ -7,7 +7,7 @@ Imports Valtatia.PCSInterface
 Public Class LineEfficiencyTests
 
     <Fact>
-    Public Sub SensorPulsesAreCounted_StoppingTheLineSavesTheReasonGiven()
+    Public Sub SensorPulsesAreCounted_BothScreensShowTheTimes_StoppingTheLineSavesTheReasonGiven()
         LoadSettings("LoadConfigurationV2", "t_kpi")
         TestDatabase.Execute("t_kpi", "INSERT INTO KPIReasonList (ReasonDescription, ReasonActive) VALUES ('Jam', 1); UPDATE PRODUCT SET fldProductTypeID = 3")
         Dim strOut = NewOutputFolder()
@@ -16,8 +16,10 @@ Public Class LineEfficiencyTests
         ' Three packs pass the leading sensor (GP0) and two the trailing one (GP5): one reject.
         WithDevice(strOut, "io --state " & strState & " --pulses 0:3,5:2 --after 4000",
             Sub(strBoardLog)
-                Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmProductLineEfficiency()
-                    frm.Show()
+                ' Both screens, as Sub Main starts them; disposing the manager closes them without ending the program.
+                Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), objScreens As New clsDisplayManager
+                    g_clsDisplayManager = objScreens
+                    Dim frm = objScreens.PrimaryForm
                     ClickOn(frm.lblProductTitle)
                     Assert.Equal("1234 - Beef Rump Steak", frm.lblProductTitle.Text)
                     frm.btnStartStopLine.PerformClick()
@@ -27,7 +29,13 @@ Public Class LineEfficiencyTests
                     Assert.True(WaitFor(Function() ucUpTime.lblDailyRejectActual.Text = "1", 10), "rejects shown: " & ucUpTime.lblDailyRejectActual.Text)
                     frm.btnStartStopLine.PerformClick()
                     Assert.Equal("Start Line", frm.btnStartStopLine.Text)
-                    frm.Close()
+                    ' The secondary screen shows the up time and counts the stop as valid down time.
+                    Dim fnTile = Function(strName As String) CType(GetType(frmProductLineEfficiencySecondary).GetField(strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objScreens.SecondaryForm), ucKPISecondary).lblActual.Text
+                    Assert.True(WaitFor(Function() fnTile("m_ucDownTimeValid") <> "00:00:00", 5), "no valid down time on the secondary screen")
+                    Dim ucDailyUpTime = CType(GetType(frmProductLineEfficiency).GetField("_m_ucDailyUpTime", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), ucKPIDailyUpTime)
+                    Assert.NotEqual("00:00:00", fnTile("m_ucUpTime"))
+                    Assert.Equal(ucDailyUpTime.lblDailyUpTimeActual.Text, fnTile("m_ucUpTime"))
+                    Assert.Equal("00:00:00", fnTile("m_ucDownTimeNoValid"))
                     Assert.Empty(msg.Messages)
                 End Using
             End Sub)
