@@ -6,6 +6,11 @@ Imports Valtatia.PCSInterface
 ''' </summary>
 Public Class LineEfficiencyTests
 
+    ''' <summary>A KPI control of the screen, by the name of its field.</summary>
+    Private Shared Function KPI(frm As frmProductLineEfficiency, strName As String) As Object
+        Return GetType(frmProductLineEfficiency).GetField("_" & strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)
+    End Function
+
     <Fact>
     Public Sub SensorPulsesAreCounted_BothScreensShowTheTimes_StoppingTheLineSavesTheReasonGiven()
         LoadSettings("LoadConfigurationV2", "t_kpi")
@@ -25,14 +30,14 @@ Public Class LineEfficiencyTests
                     frm.btnStartStopLine.PerformClick()
                     Assert.Equal("Stop Line", frm.btnStartStopLine.Text)
                     Assert.True(WaitFor(Function() MachineTook(strBoardLog, "PULSE 5" & vbLf & "PULSE 5"), 20), "the board made no pulses")
-                    Dim ucUpTime = CType(GetType(frmProductLineEfficiency).GetField("_m_ucProductUpTime", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), ucKPIProductUpTime)
+                    Dim ucUpTime = CType(KPI(frm, "m_ucProductUpTime"), ucKPIProductUpTime)
                     Assert.True(WaitFor(Function() ucUpTime.lblDailyRejectActual.Text = "1", 10), "rejects shown: " & ucUpTime.lblDailyRejectActual.Text)
                     frm.btnStartStopLine.PerformClick()
                     Assert.Equal("Start Line", frm.btnStartStopLine.Text)
                     ' The secondary screen shows the up time and counts the stop as valid down time.
                     Dim fnTile = Function(strName As String) CType(GetType(frmProductLineEfficiencySecondary).GetField(strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objScreens.SecondaryForm), ucKPISecondary).lblActual.Text
                     Assert.True(WaitFor(Function() fnTile("m_ucDownTimeValid") <> "00:00:00", 5), "no valid down time on the secondary screen")
-                    Dim ucDailyUpTime = CType(GetType(frmProductLineEfficiency).GetField("_m_ucDailyUpTime", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), ucKPIDailyUpTime)
+                    Dim ucDailyUpTime = CType(KPI(frm, "m_ucDailyUpTime"), ucKPIDailyUpTime)
                     Assert.NotEqual("00:00:00", fnTile("m_ucUpTime"))
                     Assert.Equal(ucDailyUpTime.lblDailyUpTimeActual.Text, fnTile("m_ucUpTime"))
                     Assert.Equal("00:00:00", fnTile("m_ucDownTimeNoValid"))
@@ -58,8 +63,7 @@ Public Class LineEfficiencyTests
                         End Sub
         Using msg As New MessageCatcher(), dlg As New DialogDriver(actAnswer), frm As New frmProductLineEfficiency()
             frm.Show()
-            Dim fnKPI = Function(strName As String) GetType(frmProductLineEfficiency).GetField("_" & strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)
-            Dim lblPPMTarget = CType(fnKPI("m_ucProductPPM"), ucKPIPPM).lblPPMTarget
+            Dim lblPPMTarget = CType(KPI(frm, "m_ucProductPPM"), ucKPIPPM).lblPPMTarget
             ' No product yet: the target is refused.
             ClickOn(lblPPMTarget)
             Assert.Equal({"Please select a product first!"}, msg.Messages)
@@ -71,7 +75,7 @@ Public Class LineEfficiencyTests
             Assert.Equal("PPM Target cannot be Zero or Empty!", msg.Messages.Last())
             ClickOn(lblPPMTarget)
             Assert.Equal("12", lblPPMTarget.Text)
-            ClickOn(CType(fnKPI("m_ucDailyDownTime"), ucKPIDailyDownTime).lblTitle)
+            ClickOn(CType(KPI(frm, "m_ucDailyDownTime"), ucKPIDailyDownTime).lblTitle)
             Assert.Equal("Downtime Statistic", strStatistic)
             frm.Close()
             Assert.Equal(2, msg.Messages.Count)

@@ -20,17 +20,13 @@ Public Class PackingV1Tests
         ElseIf TypeOf frm Is frmKeyboardNumeric Then
             CType(frm, frmKeyboardNumeric).txtValue.Text = If(Keypad.Count > 0, Keypad.Dequeue(), "2")
             CType(frm, frmKeyboardNumeric).btnOK.PerformClick()
-        ElseIf TypeOf frm Is frmSelectData_V2 Then
-            CType(frm, frmSelectData_V2).dgvData.CurrentCell = CType(frm, frmSelectData_V2).dgvData.Rows.Cast(Of DataGridViewRow).Last().Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
-            CType(frm, frmSelectData_V2).btnSelect.PerformClick()
         ElseIf frm.GetType().Name = "MessageBoxForm" Then
             frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
         ElseIf TypeOf frm Is frmKeyboard Then
             CType(frm, frmKeyboard).btnOK.PerformClick()
-        ElseIf TypeOf frm Is frmSelectTareWeight OrElse TypeOf frm Is frmSelectCustomerSMSRetail OrElse TypeOf frm Is frmSelectCustomerOEM Then
-            ' The V1 lists: the first row of grdData, then SELECT.
-            CType(frm.Controls.Find("grdData", True).Single(), DataGrid).CurrentRowIndex = 0
-            CType(frm.Controls.Find("btnSelect", True).Single(), Button).PerformClick()
+        Else
+            ' The reason list, and the V1 lists (tare, SMS customer, OEM): as in the V2 screens.
+            ScreenTestHelpers.Choose(frm)
         End If
     End Sub
 
