@@ -61,8 +61,10 @@ Public Class clsBizerbaListener
     Public Sub Disconnect()
         Try
             If Not m_tlListener Is Nothing Then
-                m_tlListener.Stop()
+                ' Cleared before Stop, so the accept that Stop ends is not reported as an error.
+                Dim tlListener As TcpListener = m_tlListener
                 m_tlListener = Nothing
+                tlListener.Stop()
 
                 If Not m_nsStream Is Nothing Then
                     m_nsStream.Close()
@@ -114,7 +116,7 @@ Public Class clsBizerbaListener
             End If
             If Not m_tcSocket Is Nothing Then m_tcSocket.Close()
             If Not m_tlListener Is Nothing Then m_tlListener.Stop()
-            RaiseEvent ThreadException("Exception in OnConnection: " & ex.GetType.Name & ": " & ex.Message)
+            If Not m_tlListener Is Nothing Then RaiseEvent ThreadException("Exception in OnConnection: " & ex.GetType.Name & ": " & ex.Message)
         End Try
     End Sub
 

@@ -185,6 +185,18 @@ Public Class PackingV2Tests
         Assert.Equal("2|1.0100|1", Scalar("SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight, '|', fldTransactionCarton)) FROM [TRANSACTION]"))
     End Sub
 
+    ''' <summary>The screen disconnects the Bizerba weight listener while it waits for the scale (also after the scale left).</summary>
+    <Fact>
+    Public Sub BizerbaListener_DisconnectedWhileWaitingForTheScale_ReportsNoError()
+        Dim lstErrors As New Concurrent.ConcurrentQueue(Of String)
+        Dim objListener As New clsBizerbaListener(m_intPCPort)
+        AddHandler objListener.ThreadException, Sub(strException) lstErrors.Enqueue(strException)
+        objListener.StartListening()
+        objListener.Disconnect()
+        WaitFor(Function() lstErrors.Count > 0, 2)
+        Assert.Empty(lstErrors)
+    End Sub
+
     <Fact>
     Public Sub TestButtons_TheScaleAnswersTheTestCommand_ZplReachesTheLabelPrinter()
         LoadSettings("LoadConfigurationV2", "t_v2_testbuttons")
