@@ -236,7 +236,7 @@ Partial Public Class frmPickOrder
                 Dim lngOrderID As Long = dgPendingOrderDetails.ActiveRow.Cells("OrderID").Value
                 Using frmKeypad As New frmKeypadNumeric("WGT PICKED: ", "", "", True, False)
                     If frmKeypad.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                        Dim intNewPickedWGT As Integer = ParseDecimal(frmKeypad.Value, 0D, -1)
+                        Dim intNewPickedWGT As Decimal = ParseDecimal(frmKeypad.Value, 0D, -1)
                         UpdateOrderProductPickedWeight_SMS(lngOrderID, CLng(strProductID), intNewPickedWGT)
                         LoadOrderDetailsPickByProduct(CLng(strProductID), strProductType, lngOrderID)
                     End If

@@ -574,6 +574,7 @@ Public Class frmProductLineEfficiency
             m_ucProductPPM = New ucKPIPPM(ucKPIPPM.KPIType.ProductPPM)
             m_ucProductCPH = New ucKPICartonPerHour(m_intPackPerCartonCurrentLine)
             m_ucProductUpTime = New ucKPIProductUpTime()
+            AddHandler m_ucProductUpTime.lblDailyRejectTarget.Click, AddressOf m_ucReject_TargetValueClicked
             m_ucDailyUpTime = New ucKPIDailyUpTime()
             m_ucDailyDownTime = New ucKPIDailyDownTime()
 

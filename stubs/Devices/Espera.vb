@@ -3,8 +3,9 @@
 ' - On its port it takes the PC's frames; a registration (111[0]0, with the PC's address in 100[0]0
 '   and port in 100[0]1) is acknowledged on the same connection, and the machine then connects to
 '   the PC's listener, where it takes further frames (826 mode, 824 start product, z stop, ...).
-' - When told on its command line (--packs w1,w2,...), it reports one pack a weight (kg) on that
-'   connection after the first start frame, with the product number of the start frame.
+' - When told on its command line (--packs w1,w2,...;w3,...), it reports one pack a weight (kg) on
+'   that connection after a start frame, with the product number of the start frame: the first
+'   group of weights after the first start frame, the next group after the next, and so on.
 ' - It reads and removes the CSV files that the PC drops into its import folder.
 ' Everything taken is appended to the output file: "RX <frame>", "FILE <name>" and the file's lines.
 Imports System.IO
@@ -16,10 +17,11 @@ Imports System.Threading
 Public Class Espera
     Private Shared m_strOut As String
     Private Shared m_arrPacks As String()
+    Private Shared m_intStarts As Integer
 
     Public Shared Sub Run(intPort As Integer, strImportFolder As String, strOut As String, strPacks As String)
         m_strOut = strOut
-        m_arrPacks = strPacks.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+        m_arrPacks = strPacks.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
         Directory.CreateDirectory(strImportFolder)
         Dim thImport As New Thread(Sub() WatchImport(strImportFolder)) With {.IsBackground = True}
         thImport.Start()
@@ -46,7 +48,6 @@ Public Class Espera
                 Dim ns = client.GetStream()
                 Dim sb As New StringBuilder()
                 Dim bytBuffer(4095) As Byte
-                Dim blnStarted As Boolean = False
                 Do
                     Dim intRead = ns.Read(bytBuffer, 0, bytBuffer.Length)
                     If intRead <= 0 Then Exit Do
@@ -58,9 +59,9 @@ Public Class Espera
                             Dim strAddress = FieldValue(strFrame, "100[0]0"), intPCPort = CInt(Val(FieldValue(strFrame, "100[0]1")))
                             Dim th As New Thread(Sub() ConnectToPC(strAddress, intPCPort)) With {.IsBackground = True}
                             th.Start()
-                        ElseIf blnToPC AndAlso strFrame.StartsWith("824[0]1|") AndAlso Not blnStarted Then
-                            blnStarted = True
-                            SendPacks(ns, FieldValue(strFrame, "1[1]0"), FieldValue(strFrame, "1[1]1"))
+                        ElseIf blnToPC AndAlso strFrame.StartsWith("824[0]1|") AndAlso m_intStarts < m_arrPacks.Length Then
+                            m_intStarts += 1
+                            SendPacks(ns, FieldValue(strFrame, "1[1]0"), FieldValue(strFrame, "1[1]1"), m_arrPacks(m_intStarts - 1).Split(","c))
                         End If
                     Next
                 Loop
@@ -107,11 +108,14 @@ Public Class Espera
         Next
     End Sub
 
-    ''' <summary>One pack frame a weight: pack number, product and config number, weight, then the fields the machine reports with no value here.</summary>
-    Private Shared Sub SendPacks(ns As NetworkStream, strPID As String, strCID As String)
+    ''' <summary>
+    ''' One pack frame a weight, at a line's pace of one pack every 2 s: pack number, product and config
+    ''' number, weight, then the fields the machine reports with no value here.
+    ''' </summary>
+    Private Shared Sub SendPacks(ns As NetworkStream, strPID As String, strCID As String, arrPacks As String())
         Thread.Sleep(1000)
-        For i = 0 To m_arrPacks.Length - 1
-            Dim dblWeight = Double.Parse(m_arrPacks(i), Globalization.CultureInfo.InvariantCulture)
+        For i = 0 To arrPacks.Length - 1
+            Dim dblWeight = Double.Parse(arrPacks(i), Globalization.CultureInfo.InvariantCulture)
             Dim lstFields As New List(Of String) From {"800[0]1|" & (i + 1), "1[1]0|" & strPID, "1[1]1|" & strCID,
                 "1[5]0|" & dblWeight.ToString("0.000", Globalization.CultureInfo.InvariantCulture)}
             For intField = 1 To 16
@@ -120,7 +124,7 @@ Public Class Espera
             Dim strFrame = String.Join("\", lstFields) & "\"
             Send(ns, strFrame)
             Record(m_strOut, "TX " & strFrame)
-            Thread.Sleep(500)
+            Thread.Sleep(2000)
         Next
     End Sub
 

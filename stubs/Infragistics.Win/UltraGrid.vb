@@ -468,7 +468,12 @@ Namespace Infragistics.Win.UltraWinGrid
             End Set
         End Property
         Public Sub Delete(blnDisplayPrompt As Boolean)
-            Grid.Inner.Rows.Remove(GridRow)
+            ' A bound row goes from its data, so the grid's other rows keep their own values.
+            If TypeOf GridRow.DataBoundItem Is DataRowView Then
+                CType(GridRow.DataBoundItem, DataRowView).Delete()
+            Else
+                Grid.Inner.Rows.Remove(GridRow)
+            End If
         End Sub
         Public Sub Refresh()
             Grid.Inner.InvalidateRow(GridRow.Index)
@@ -684,7 +689,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 DisplayLayout.Bands(0).Columns.ApplyAll()
                 If DisplayLayout.AutoFitStyle = AutoFitStyle.ResizeAllColumns Then Inner.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                 DisplayLayout.Override.RowAppearance.ApplyTo(Inner.RowsDefaultCellStyle)
-                DisplayLayout.Override.ActiveRowAppearance.ApplyTo(Inner.DefaultCellStyle)
+                DisplayLayout.Override.CellAppearance.ApplyTo(Inner.DefaultCellStyle)
                 Inner.DefaultCellStyle.SelectionBackColor = If(DisplayLayout.Override.ActiveRowAppearance.BackColor <> Color.Empty, DisplayLayout.Override.ActiveRowAppearance.BackColor, SystemColors.Highlight)
                 Inner.DefaultCellStyle.SelectionForeColor = If(DisplayLayout.Override.ActiveRowAppearance.ForeColor <> Color.Empty, DisplayLayout.Override.ActiveRowAppearance.ForeColor, SystemColors.HighlightText)
                 If DisplayLayout.Bands(0).Override.MinRowHeight > 0 Then Inner.RowTemplate.Height = DisplayLayout.Bands(0).Override.MinRowHeight

@@ -26,37 +26,49 @@ Public Class PickOrderTests
     End Sub
 
     <Fact>
-    Public Sub PickByCustomer_PacksFromTheMachineAreBookedAgainstTheLine_LabelsPrint()
+    Public Sub PickByCustomer_PacksFromTheMachineAreBookedAgainstTheLine_TheNextLineFollows_LabelsPrint()
         LoadOrder("t_pick_customer")
+        ' A second line, of one carton of product 1235.
+        TestDatabase.Execute("t_pick_customer", "INSERT INTO PRODUCT (fldProductCode, fldProductDescription, fldProductEANBarcode, fldProductGrade, fldProductPackage, fldProductActive, fldProductWeightBase, fldProductFrozen, " &
+            "fldProductTareWeight, fldProductPrice, fldProductPackets, fldProductPacked, fldProductPackedWeight, fldProductLevel, fldProductLevelWeight, fldSpecieCode, fldProductTypeID, fldProductPieces, fldProductShelfSize) " &
+            "SELECT '1235', 'Beef Mince', '9312345678914', fldProductGrade, fldProductPackage, fldProductActive, fldProductWeightBase, fldProductFrozen, fldProductTareWeight, fldProductPrice, fldProductPackets, fldProductPacked, " &
+            "fldProductPackedWeight, fldProductLevel, fldProductLevelWeight, fldSpecieCode, fldProductTypeID, fldProductPieces, fldProductShelfSize FROM PRODUCT WHERE fldProductCode = '1234'")
+        TestDatabase.Execute("t_pick_customer_sms", "INSERT INTO Product (ProductCode, ProductDescription, ProductPLUCode, ProductEANBarcode, ProductLocationID) VALUES ('1235', 'Beef Mince', '1235', '9312345678914', 1); " &
+            "INSERT INTO OrdersDetails (OrderID, ProductID, OrderItemType, OrderItemQuantity, OrderItemWeight, ItemQuantity) VALUES (1, 2, 'CTN', 0, 0, 1)")
         g_AppSettings.EnableCustomerLabelButton = True
         g_AppSettings.EnableFrozenLabelButton = True
         g_intPCControllerPort = 8124
         Dim strOut = NewOutputFolder()
-        WithLabellingMachine(strOut, "0.512,0.498,0.505",
+        WithLabellingMachine(strOut, "0.512,0.498,0.505;0.734",
             Sub(strMachineLog)
                 Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrder()
                     frm.Show()
                     frm.btnRefresh.PerformClick()
-                    Assert.Equal({"1", "1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
+                    Assert.Equal({"1", "2", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
                     frm.btnConnect.PerformClick()
                     frm.btnSend.PerformClick()
-                    Assert.True(WaitFor(Function() frm.dgPendingOrderDetails.Rows.Count = 0, 60), "the line was not picked " & String.Join("|", msg.Messages))
-                    Assert.Equal("3.0000|1.5150|SERIAL NO: 1, 2, 3|1|1", Scalar("t_pick_customer_sms", "SELECT CONCAT(OrderItemQuantity, '|', OrderItemWeight, '|', OrderItemNote, '|', ProductPick, '|', (SELECT OrderInactive FROM Orders)) FROM OrdersDetails"))
+                    Assert.True(WaitFor(Function() frm.dgPendingOrderDetails.Rows.Count = 1, 60), "the line was not picked " & String.Join("|", msg.Messages))
+                    ' The filled line leaves the list and the next line's product is chosen and sent.
+                    Assert.True(WaitFor(Function() MachineTook(strMachineLog, "TX 800[0]1|3"), 10))
+                    Assert.Equal("1235", frm.txtProductCode.Text)
+                    frm.btnSend.PerformClick()
+                    Assert.True(WaitFor(Function() frm.dgPendingOrderDetails.Rows.Count = 0, 60), "the second line was not picked " & String.Join("|", msg.Messages))
+                    Assert.Equal("3.0000|1.5150|SERIAL NO: 1, 2, 3|1;1.0000|0.7340|SERIAL NO: 4|1;1", Scalar("t_pick_customer_sms", "SELECT CONCAT(GROUP_CONCAT(CONCAT(OrderItemQuantity, '|', OrderItemWeight, '|', OrderItemNote, '|', ProductPick) ORDER BY ProductID SEPARATOR ';'), ';', (SELECT OrderInactive FROM Orders)) FROM OrdersDetails"))
                     frm.btnCustomerLabel.PerformClick()
                     frm.btnFrozenLabel.PerformClick()
                     frm.btnReprintProductCarton.PerformClick()
-                    Assert.True(WaitFor(Function() Labels(strOut).Length = 6, 30), "labels " & Labels(strOut).Length & " " & String.Join("|", msg.Messages))
+                    Assert.True(WaitFor(Function() Labels(strOut).Length = 7, 30), "labels " & Labels(strOut).Length & " " & String.Join("|", msg.Messages))
                     frm.Close()
                     Assert.Empty(msg.Messages)
                 End Using
             End Sub)
-        Assert.Equal("3", Scalar("t_pick_customer", "SELECT COUNT(*) FROM [TRANSACTION]"))
+        Assert.Equal("1234,1234,1234,1235", Scalar("t_pick_customer", "SELECT GROUP_CONCAT(fldProductCode ORDER BY fldTransactionID) FROM [TRANSACTION]"))
         Dim arrLabels = Labels(strOut)
         Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(2))
         ' The customer label, the frozen label and the reprint, as the label program finishes them.
-        Assert.Contains(arrLabels.Skip(3), Function(l) l.Contains("Corner Butcher"))
-        Assert.Contains(arrLabels.Skip(3), Function(l) l.Contains("FROZEN"))
-        Assert.Contains(arrLabels.Skip(3), Function(l) l.Contains("fldLabelNetWeightKg=0.505"))
+        Assert.Contains(arrLabels.Skip(4), Function(l) l.Contains("Corner Butcher"))
+        Assert.Contains(arrLabels.Skip(4), Function(l) l.Contains("FROZEN"))
+        Assert.Contains(arrLabels.Skip(4), Function(l) l.Contains("fldLabelNetWeightKg=0.734"))
     End Sub
 
     <Fact>
@@ -72,14 +84,14 @@ Public Class PickOrderTests
             frm.Show()
             frm.btnRefresh.PerformClick()
             Assert.Equal({"1", "1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
-            For Each strValue In {"5", "2", "3"}
+            For Each strValue In {"5", "2", "1.734"}
                 Keypad.Enqueue(strValue)
             Next
             frm.btnAdjustQtyOrdered.PerformClick()
             Assert.Equal("5|0|0.0000", Scalar("t_pick_product_sms", strLine))
             frm.btnAdjustQty.PerformClick()
             frm.btnAdjustWGT.PerformClick()
-            Assert.Equal("5|2|3.0000", Scalar("t_pick_product_sms", strLine))
+            Assert.Equal("5|2|1.7340", Scalar("t_pick_product_sms", strLine))
             frm.btnResetLinePick.PerformClick()
             Assert.Equal("5|0|0.0000", Scalar("t_pick_product_sms", strLine))
             Assert.Equal(2, msg.Messages.Count)

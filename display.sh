@@ -1,0 +1,56 @@
+#!/usr/bin/env bash
+# Runs a command on a virtual display of two monitors side by side (1600x1200, and 1280x1024 to its
+# right, joined by Xinerama), as the line efficiency screens expect: an X server with the dummy
+# video driver. The display ends with the command.
+set -uo pipefail
+dir=$(mktemp -d)
+cat > "$dir/xorg.conf" <<'EOF'
+Section "Device"
+  Identifier "Card0"
+  Driver "dummy"
+  VideoRam 64000
+EndSection
+Section "Device"
+  Identifier "Card1"
+  Driver "dummy"
+  VideoRam 64000
+EndSection
+Section "Monitor"
+  Identifier "Monitor0"
+  HorizSync 5.0-1000.0
+  VertRefresh 5.0-200.0
+EndSection
+Section "Screen"
+  Identifier "Screen0"
+  Device "Card0"
+  Monitor "Monitor0"
+  DefaultDepth 24
+  SubSection "Display"
+    Depth 24
+    Modes "1600x1200"
+  EndSubSection
+EndSection
+Section "Screen"
+  Identifier "Screen1"
+  Device "Card1"
+  Monitor "Monitor0"
+  DefaultDepth 24
+  SubSection "Display"
+    Depth 24
+    Modes "1280x1024"
+  EndSubSection
+EndSection
+Section "ServerLayout"
+  Identifier "Layout0"
+  Screen 0 "Screen0" 0 0
+  Screen 1 "Screen1" RightOf "Screen0"
+  Option "Xinerama" "on"
+EndSection
+EOF
+n=90
+while [ -e "/tmp/.X$n-lock" ]; do n=$((n + 1)); done
+Xorg ":$n" -noreset -nolisten tcp -config "$dir/xorg.conf" -configdir "$dir" -logfile "$dir/x.log" > /dev/null 2>&1 &
+xpid=$!
+trap 'kill $xpid 2> /dev/null; wait $xpid 2> /dev/null; rm -rf "$dir"' EXIT
+for i in $(seq 1 100); do [ -S "/tmp/.X11-unix/X$n" ] && break; sleep 0.1; done
+DISPLAY=":$n" "$@"
