@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Runs a command on a virtual display of two monitors side by side (1600x1200, and 1280x1024 to its
 # right, joined by Xinerama), as the line efficiency screens expect: an X server with the dummy
-# video driver. The display ends with the command.
+# video driver. The display ends with the command. The forms' "Microsoft Sans Serif" is shown in
+# Liberation Sans, which has its widths, so their texts take the room they were laid out for.
 set -uo pipefail
 dir=$(mktemp -d)
 cat > "$dir/xorg.conf" <<'EOF'
@@ -47,9 +48,18 @@ Section "ServerLayout"
   Option "Xinerama" "on"
 EndSection
 EOF
+cat > "$dir/fonts.conf" <<'EOF'
+<?xml version="1.0"?>
+<!DOCTYPE fontconfig SYSTEM "fonts.dtd">
+<fontconfig>
+  <include ignore_missing="yes">/etc/fonts/fonts.conf</include>
+  <alias binding="same"><family>Microsoft Sans Serif</family><prefer><family>Liberation Sans</family></prefer></alias>
+</fontconfig>
+EOF
+export FONTCONFIG_FILE="$dir/fonts.conf"
 n=90
 while [ -e "/tmp/.X$n-lock" ]; do n=$((n + 1)); done
-Xorg ":$n" -noreset -nolisten tcp -config "$dir/xorg.conf" -configdir "$dir" -logfile "$dir/x.log" > /dev/null 2>&1 &
+Xorg ":$n" -noreset -nolisten tcp -config "$dir/xorg.conf" -logfile "$dir/x.log" > /dev/null 2>&1 &
 xpid=$!
 trap 'kill $xpid 2> /dev/null; wait $xpid 2> /dev/null; rm -rf "$dir"' EXIT
 for i in $(seq 1 100); do [ -S "/tmp/.X11-unix/X$n" ] && break; sleep 0.1; done

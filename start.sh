@@ -1,5 +1,6 @@
 #!/usr/bin/env bash
-# Starts the program on this machine under Mono (in a virtual display when there is none).
+# Starts the program on this machine under Mono (in a virtual display of two monitors when there is
+# none, see display.sh).
 # Extra arguments are passed to the program.
 set -euo pipefail
 cd "$(dirname "$0")"
@@ -19,6 +20,6 @@ export MONO_IOMAP=all
 # The sites' regional settings: the code writes and reads dates day first (dd/MM/yyyy).
 export LANG=en_AU.UTF-8
 if [ -z "${DISPLAY:-}" ]; then
-  exec xvfb-run -a -s "-screen 0 1280x1024x24 -screen 1 1024x768x24 +xinerama" mono ValtatiaPCSInterface.exe "$@"
+  exec bash "$root/display.sh" mono ValtatiaPCSInterface.exe "$@"
 fi
 exec mono ValtatiaPCSInterface.exe "$@"

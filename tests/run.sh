@@ -29,4 +29,4 @@ cd tests/Valtatia.Tests/bin/Debug/net48
 # The program's shipped V2 settings, as a fresh install has them (its screens save them back).
 cp "$root/002_ValtatiaPCSInterface/src/AppSettings.xml" .
 mkdir -p logs LabelData C: /127.0.0.1/Espera/Import/Slave
-LANG=en_AU.UTF-8 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24 -screen 1 1024x768x24 +xinerama" mono "$runner" Valtatia.Tests.dll -noshadow
+LANG=en_AU.UTF-8 MONO_IOMAP=all bash "$root/display.sh" mono "$runner" Valtatia.Tests.dll -noshadow

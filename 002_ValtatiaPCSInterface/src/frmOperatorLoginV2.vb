@@ -29,6 +29,9 @@ Public Class frmOperatorLoginV2
     Private Sub btnExit_Click(sender As Object, e As EventArgs) Handles btnExit.Click
         If clsMethods.ShowMessage("Exit application!" & ControlChars.CrLf & ControlChars.CrLf & "Are you sure you want to continue?", "Confirmation", True, Nothing) = DialogResult.Yes Then
             System.Windows.Forms.Application.Exit()
+            ' Under Mono, Exit from this dialog opened over a running screen does not end that
+            ' screen's message loop, so the exit handler never runs; the program ends here instead.
+            End
         End If
     End Sub
 

@@ -49,7 +49,7 @@ Public Class LineEfficiencyTests
     End Sub
 
     <Fact>
-    Public Sub PPMTarget_EditedOnItsKPI_IsSavedForTheProduct_DowntimeStatisticShows()
+    Public Sub PPMAndRejectTargets_EditedOnTheirKPIs_AreSavedForTheProduct_DowntimeStatisticShows()
         LoadSettings("LoadConfigurationV2", "t_kpi_targets")
         TestDatabase.Execute("t_kpi_targets", "UPDATE PRODUCT SET fldProductTypeID = 3; INSERT INTO ProductAdditional (ProductCode) VALUES ('1234')")
         Dim strStatistic As String = Nothing
@@ -67,7 +67,7 @@ Public Class LineEfficiencyTests
             ' No product yet: the target is refused.
             ClickOn(lblPPMTarget)
             Assert.Equal({"Please select a product first!"}, msg.Messages)
-            For Each strValue In {"4", "0", "12"}
+            For Each strValue In {"4", "0", "12", "3"}
                 Keypad.Enqueue(strValue)
             Next
             ClickOn(frm.lblProductTitle)
@@ -75,12 +75,15 @@ Public Class LineEfficiencyTests
             Assert.Equal("PPM Target cannot be Zero or Empty!", msg.Messages.Last())
             ClickOn(lblPPMTarget)
             Assert.Equal("12", lblPPMTarget.Text)
+            Dim lblRejectTarget = CType(KPI(frm, "m_ucProductUpTime"), ucKPIProductUpTime).lblDailyRejectTarget
+            ClickOn(lblRejectTarget)
+            Assert.Equal("3", lblRejectTarget.Text)
             ClickOn(CType(KPI(frm, "m_ucDailyDownTime"), ucKPIDailyDownTime).lblTitle)
             Assert.Equal("Downtime Statistic", strStatistic)
             frm.Close()
             Assert.Equal(2, msg.Messages.Count)
         End Using
-        Assert.Equal(12, CInt(TestDatabase.Scalar("t_kpi_targets", "SELECT ProductPPMTarget FROM ProductAdditional")))
+        Assert.Equal("12|3", CStr(TestDatabase.Scalar("t_kpi_targets", "SELECT CONCAT(ProductPPMTarget, '|', ProductRejectTarget) FROM ProductAdditional")))
     End Sub
 
 End Class

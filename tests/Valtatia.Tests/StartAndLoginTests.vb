@@ -52,4 +52,24 @@ Public Class StartAndLoginTests
             Assert.Equal("Test Operator", g_strCurrentOperator)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Settings_AChangedSettingIsSavedToTheSettingsFile()
+        g_AppSettings = clsSettings.LoadSettings()
+        Dim strShipped = g_AppSettings.CABPXQPrinterName
+        ' The screen as the login's settings button opens it once the admin password is accepted.
+        Using frm As New frmSettings(), msg As New MessageCatcher()
+            frm.Show()
+            Dim dv = CType(frm.gvConfig.DataSource, DataView)
+            dv.Cast(Of DataRowView).Single(Function(r) CStr(r("Key")) = "CABPXQPrinterName")("Value") = "Line 2 Printer"
+            frm.btnSave.PerformClick()
+            Assert.Equal({"Saved Successfully!"}, msg.Messages.ToArray())
+        End Using
+        Try
+            Assert.Contains("<CABPXQPrinterName>Line 2 Printer</CABPXQPrinterName>", File.ReadAllText(clsSettings.SettingsFile))
+        Finally
+            g_AppSettings.CABPXQPrinterName = strShipped
+            g_AppSettings.SaveSettings()
+        End Try
+    End Sub
 End Class
