@@ -121,7 +121,9 @@ Public Class LabelPrintDocument
             End Using
 
         End If
-        e.Graphics.DrawImageUnscaled(objImageRecord, New Rectangle(0, 0, objImageRecord.Width, objImageRecord.Height))
+        ' Drawn at its physical size (page units are hundredths of an inch), as DrawImageUnscaled does on
+        ' Windows; Mono's DrawImageUnscaled draws one pixel a page unit.
+        e.Graphics.DrawImage(objImageRecord, 0, 0, objImageRecord.Width * 100.0F / objImageRecord.HorizontalResolution, objImageRecord.Height * 100.0F / objImageRecord.VerticalResolution)
         intCopy += 1
         If intCopy >= Copies Then
             intCopy = 0

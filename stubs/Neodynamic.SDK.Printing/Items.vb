@@ -113,8 +113,27 @@ Namespace Neodynamic.SDK.Printing
         Public Property LabelsPerRow As Integer = 1
         Public Property LabelsHorizontalGapLength As Double
         Public Property SheetLabelsCount As Integer
+        Private m_dblSheetLabelsWidth As Double
+        Private m_dblSheetLabelsHeight As Double
+
+        ''' <summary>The sheet's width; a label with no sheet size (0) is a sheet of its own size.</summary>
         Public Property SheetLabelsWidth As Double
+            Get
+                Return If(m_dblSheetLabelsWidth > 0, m_dblSheetLabelsWidth, Width)
+            End Get
+            Set(value As Double)
+                m_dblSheetLabelsWidth = value
+            End Set
+        End Property
+
         Public Property SheetLabelsHeight As Double
+            Get
+                Return If(m_dblSheetLabelsHeight > 0, m_dblSheetLabelsHeight, Height)
+            End Get
+            Set(value As Double)
+                m_dblSheetLabelsHeight = value
+            End Set
+        End Property
         Public Property SheetLabelsMargin As New FrameThickness(0, 0, 0, 0)
         Public Property Items As New List(Of Item)
         Public Property DataSource As DataTable

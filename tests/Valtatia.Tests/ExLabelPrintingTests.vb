@@ -41,20 +41,31 @@ Public Class ExLabelPrintingTests
     End Sub
 
     <Fact>
-    Public Sub PrintLabel_AsGraphicPrintsOnTheSystemPrinter()
+    Public Sub PrintLabel_AsGraphicPrintsEachLabelWholeOnAPageOfItsSize()
         ' The test command sets up the CUPS printer "PDF", which writes each job as a PDF file into PRINTER_PDF_FOLDER.
         Dim strOut = Environment.GetEnvironmentVariable("PRINTER_PDF_FOLDER")
-        Dim intBefore = If(Directory.Exists(strOut), Directory.GetFiles(strOut).Length, 0)
+        Dim arrBefore = If(Directory.Exists(strOut), Directory.GetFiles(strOut), {})
         Dim strTemplate = CartonTemplate(9100)
         File.WriteAllText(strTemplate, File.ReadAllText(strTemplate).Replace("<PrintAsGraphic>false</PrintAsGraphic>", "<PrintAsGraphic>true</PrintAsGraphic>"))
         Using objPrinting As New ExLabelPrinting With {.ExLabelFilePath = strTemplate, .PrinterName = "PDF"}
-            objPrinting.PrintLabel(CartonTable({"A", "1", "1", "09312345678907"}))
+            objPrinting.PrintLabel(CartonTable({"A", "1", "4711", "09312345678907"}, {"B", "2", "4712", "09312345678907"}))
         End Using
         Dim datEnd = DateTime.Now.AddSeconds(30)
-        While (Not Directory.Exists(strOut) OrElse Directory.GetFiles(strOut).Length = intBefore) AndAlso DateTime.Now < datEnd
+        While (Not Directory.Exists(strOut) OrElse Directory.GetFiles(strOut).Length = arrBefore.Length) AndAlso DateTime.Now < datEnd
             Threading.Thread.Sleep(200)
         End While
-        Assert.Equal(intBefore + 1, Directory.GetFiles(strOut).Length)
+        Threading.Thread.Sleep(1000)
+        Dim strPdf = Directory.GetFiles(strOut).Except(arrBefore).Single()
+        ' Each page as an image at 100 dpi: the 4 by 2 inch label, with that row's barcode readable.
+        Dim strPages = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(strPages)
+        Process.Start("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=png16m -r100 -sOutputFile=" & strPages & "/%d.png " & strPdf).WaitForExit()
+        Dim arrRead = Directory.GetFiles(strPages).OrderBy(Function(f) f).Select(Function(f)
+                                                                                    Using bmp As New Bitmap(f)
+                                                                                        Return bmp.Width & "x" & bmp.Height & " " & New ZXing.BarcodeReader().Decode(bmp)?.Text
+                                                                                    End Using
+                                                                                End Function).ToArray()
+        Assert.Equal({"400x200 0109312345678907214711", "400x200 0109312345678907214712"}, arrRead)
     End Sub
 
     <Fact>
