@@ -58,6 +58,8 @@ Public Class PickOrderTests
                     frm.btnFrozenLabel.PerformClick()
                     frm.btnReprintProductCarton.PerformClick()
                     Assert.True(WaitFor(Function() Labels(strOut).Length = 7, 30), "labels " & Labels(strOut).Length & " " & String.Join("|", msg.Messages))
+                    ' Disconnect, so the screen's listener has stopped when the machine goes.
+                    frm.btnConnect.PerformClick()
                     frm.Close()
                     Assert.Empty(msg.Messages)
                 End Using
