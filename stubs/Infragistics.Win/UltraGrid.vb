@@ -194,12 +194,27 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim c = GridColumn()
             If c Is Nothing Then Return
             c.Visible = Not m_blnHidden
+            ' Mono's grid keeps the current cell (the first, made current as the data was bound) in a
+            ' column that is hidden, its edit box over the next column: the row's first shown cell is
+            ' current instead, not in edit.
+            Dim dgv = Band.Grid.Inner
+            If m_blnHidden AndAlso dgv.CurrentCell IsNot Nothing AndAlso dgv.CurrentCell.ColumnIndex = c.Index Then
+                Dim objShown = dgv.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(x) x.Visible)
+                dgv.CurrentCell = If(objShown Is Nothing, Nothing, dgv.CurrentRow.Cells(objShown.Index))
+                dgv.EndEdit()
+            End If
             If m_intWidth >= 0 Then c.Width = Math.Max(If(MinWidth > 0, MinWidth, 2), If(MaxWidth > 0, Math.Min(MaxWidth, m_intWidth), m_intWidth))
             c.DefaultCellStyle.Format = m_strFormat
             If m_blnMultiLine = DefaultableBoolean.True Then c.DefaultCellStyle.WrapMode = DataGridViewTriState.True
             If Header.Caption <> "" Then c.HeaderText = Header.Caption
             ' Cells are edited where the column allows it and the layout does not forbid updates.
             c.ReadOnly = Not (m_objActivation = Activation.AllowEdit AndAlso (m_blnActivationSet OrElse Band.Grid.DisplayLayout.Override.AllowUpdate <> DefaultableBoolean.False))
+            ' Mono's grid finds a clicked cell by the column's index, not its display position, so the
+            ' added check column is moved to its place.
+            If TypeOf c Is DataGridViewCheckBoxColumn AndAlso Not c.IsDataBound AndAlso c.Index <> Header.VisiblePosition Then
+                dgv.Columns.Remove(c)
+                dgv.Columns.Insert(Math.Min(Header.VisiblePosition, dgv.Columns.Count), c)
+            End If
             If Header.VisiblePosition > 0 OrElse TypeOf c Is DataGridViewCheckBoxColumn Then c.DisplayIndex = Math.Min(Header.VisiblePosition, Band.Grid.Inner.Columns.Count - 1)
             CellAppearance.ApplyTo(c.DefaultCellStyle)
         End Sub
@@ -692,7 +707,12 @@ Namespace Infragistics.Win.UltraWinGrid
                 DisplayLayout.Override.CellAppearance.ApplyTo(Inner.DefaultCellStyle)
                 Inner.DefaultCellStyle.SelectionBackColor = If(DisplayLayout.Override.ActiveRowAppearance.BackColor <> Color.Empty, DisplayLayout.Override.ActiveRowAppearance.BackColor, SystemColors.Highlight)
                 Inner.DefaultCellStyle.SelectionForeColor = If(DisplayLayout.Override.ActiveRowAppearance.ForeColor <> Color.Empty, DisplayLayout.Override.ActiveRowAppearance.ForeColor, SystemColors.HighlightText)
-                If DisplayLayout.Bands(0).Override.MinRowHeight > 0 Then Inner.RowTemplate.Height = DisplayLayout.Bands(0).Override.MinRowHeight
+                If DisplayLayout.Bands(0).Override.MinRowHeight > 0 Then
+                    Inner.RowTemplate.Height = DisplayLayout.Bands(0).Override.MinRowHeight
+                    For Each r As DataGridViewRow In Inner.Rows
+                        r.Height = Inner.RowTemplate.Height
+                    Next
+                End If
                 For i = 0 To Inner.Rows.Count - 1
                     RaiseEvent InitializeRow(Me, New InitializeRowEventArgs(New UltraGridRow(Me, Inner.Rows(i)), False))
                 Next

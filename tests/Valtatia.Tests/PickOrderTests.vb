@@ -86,6 +86,9 @@ Public Class PickOrderTests
             frm.Show()
             frm.btnRefresh.PerformClick()
             Assert.Equal({"1", "1", "1234"}, {frm.dgPendingOrders.Rows.Count.ToString(), frm.dgPendingOrderDetails.Rows.Count.ToString(), frm.txtProductCode.Text})
+            ' The chosen line shows no edit box, none with a hidden column's value.
+            Dim dgvLines = CType(frm.dgPendingOrderDetails.Controls(0), DataGridView)
+            Assert.Equal({True, False}, {dgvLines.CurrentCell.OwningColumn.Visible, dgvLines.IsCurrentCellInEditMode})
             For Each strValue In {"5", "2", "1.734"}
                 Keypad.Enqueue(strValue)
             Next
@@ -126,23 +129,28 @@ Public Class PickOrderTests
     End Sub
 
     <Fact>
-    Public Sub TrayHistory_FindsATrayBySerial_DeletingItTakesItOffTheLine()
+    Public Sub TrayHistory_ATrayTickedOnTheListAsOpenedIsDeletedFromTheLine_ASerialFindsItsTray()
         LoadOrder("t_pick_trays")
         TestDatabase.Execute("t_pick_trays_sms", "UPDATE OrdersDetails SET OrderItemQuantity = 2, OrderItemWeight = 1.1, OrderItemNote = 'SERIAL NO: 1, 2'")
         TestDatabase.Execute("t_pick_trays", "INSERT INTO [TRANSACTION] (fldTransactionID, fldTransactionDateTime, fldProductCode, fldTransactionOrderID, fldTransactionPC, fldExternalSerial, fldTransactionNetWeight) VALUES " &
             "(1, NOW(), '1234', 1, '" & g_strComputerName & "', '501', 0.6), (2, NOW(), '1234', 1, '" & g_strComputerName & "', '502', 0.5)")
         Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrderTrayHistory()
             frm.Show()
-            Assert.Equal(2, frm.dgTransactions.Rows.Count)
-            Keypad.Enqueue("502")
-            ClickOn(frm.txtSerialNo)
-            frm.btnSearch.PerformClick()
-            Assert.Equal("502", frm.dgTransactions.Rows.Single().Cells("TransactionTraySerial").Value.ToString())
-            frm.dgTransactions.Rows(0).Cells("colSelect").Value = True
+            Application.DoEvents()
+            ' The list as opened: the operator ticks tray 502's box, then presses Delete.
+            Dim intRow = frm.dgTransactions.Rows.Single(Function(r) r.Cells("TransactionTraySerial").Value.ToString() = "502").Index
+            ClickCell(frm.dgTransactions, "colSelect", intRow)
+            frm.btnDelete.Focus()
+            Application.DoEvents()
             frm.btnDelete.PerformClick()
-            ' The tray leaves the line's count, weight and serial list, and the transactions.
+            ' The tray leaves the line's count, weight and serial list, the transactions and the list.
             Assert.Equal("1|0.6000|SERIAL NO: 1", Scalar("t_pick_trays_sms", "SELECT CONCAT(CAST(OrderItemQuantity AS INT), '|', OrderItemWeight, '|', OrderItemNote) FROM OrdersDetails"))
             Assert.Equal("1", Scalar("t_pick_trays", "SELECT GROUP_CONCAT(fldTransactionID) FROM [TRANSACTION]"))
+            Assert.Equal(1, frm.dgTransactions.Rows.Count)
+            Keypad.Enqueue("501")
+            ClickOn(frm.txtSerialNo)
+            frm.btnSearch.PerformClick()
+            Assert.Equal("501", frm.dgTransactions.Rows.Single().Cells("TransactionTraySerial").Value.ToString())
             frm.Close()
         End Using
     End Sub

@@ -107,6 +107,17 @@ Public Module ScreenTestHelpers
         GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New DataGridViewCellEventArgs(intColumn, intRow)})
     End Sub
 
+    ''' <summary>Presses and releases the mouse on a grid's cell (column strKey, row intRow), as the operator's touch does.</summary>
+    Public Sub ClickCell(grd As Infragistics.Win.UltraWinGrid.UltraGrid, strKey As String, intRow As Integer)
+        Dim dgv = CType(grd.Controls(0), DataGridView)
+        Dim rc = dgv.GetCellDisplayRectangle(dgv.Columns(strKey).Index, intRow, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
+        ' The events of a click, in the order the control raises them.
+        For Each strMethod In {"OnMouseDown", "OnMouseUp", "OnClick", "OnMouseClick"}
+            GetType(DataGridView).GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {If(strMethod = "OnClick", GetType(EventArgs), GetType(MouseEventArgs))}, Nothing).Invoke(dgv, {e})
+        Next
+    End Sub
+
     Public Function Labels(strOut As String) As String()
         Dim strFolder = Path.Combine(strOut, "printed")
         Return If(Directory.Exists(strFolder), Directory.GetFiles(strFolder, "*.txt").OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToArray(), {})
