@@ -199,8 +199,8 @@ Namespace Infragistics.Win.UltraWinGrid
             ' current instead, not in edit.
             Dim dgv = Band.Grid.Inner
             If m_blnHidden AndAlso dgv.CurrentCell IsNot Nothing AndAlso dgv.CurrentCell.ColumnIndex = c.Index Then
-                Dim objShown = dgv.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(x) x.Visible)
-                dgv.CurrentCell = If(objShown Is Nothing, Nothing, dgv.CurrentRow.Cells(objShown.Index))
+                Dim intShown = Band.Grid.FirstShownColumn()
+                dgv.CurrentCell = If(intShown < 0, Nothing, dgv.CurrentRow.Cells(intShown))
                 dgv.EndEdit()
             End If
             If m_intWidth >= 0 Then c.Width = Math.Max(If(MinWidth > 0, MinWidth, 2), If(MaxWidth > 0, Math.Min(MaxWidth, m_intWidth), m_intWidth))
@@ -740,13 +740,18 @@ Namespace Infragistics.Win.UltraWinGrid
                     Inner.ClearSelection()
                     Return
                 End If
-                Dim intCol = Inner.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Index).DefaultIfEmpty(-1).First()
+                Dim intCol = FirstShownColumn()
                 If intCol >= 0 Then Inner.CurrentCell = Inner.Rows(value.Index).Cells(intCol)
                 Inner.ClearSelection()
                 Inner.Rows(value.Index).Selected = True
                 RaiseEvent AfterRowActivate(Me, EventArgs.Empty)
             End Set
         End Property
+
+        ''' <summary>Index of the first shown column; -1 when none is shown.</summary>
+        Friend Function FirstShownColumn() As Integer
+            Return Inner.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Index).DefaultIfEmpty(-1).First()
+        End Function
 
         ''' <summary>Binds the data source again, so the layout and row events run anew.</summary>
         Public Sub DataBind()
