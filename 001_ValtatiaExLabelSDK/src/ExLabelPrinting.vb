@@ -262,8 +262,7 @@ Public Class ExLabelPrinting
                 Case SerialPortHandshake.DtrDsr
                     blnDtrDsrEnabled = True
                 Case SerialPortHandshake.Xon_XOff
-                    blnRtsCtsEnabled = True
-                    blnDtrDsrEnabled = True
+                    blnXonXoffEnabled = True
             End Select
 
             Using prn As New RM5800BitmapPrinter(objWindowsPrintJob.PrinterSettings.Communication.SerialPortName, _
@@ -286,7 +285,6 @@ Public Class ExLabelPrinting
                             bmp.Dispose()
                         End Using
                     End Using
-                    Exit For
                 Next
 
             End Using
@@ -437,7 +435,7 @@ Public Class ExLabelPrinting
             ' subtractions are 0. For example, 4 labels, 2 per row, on a 100 x 60 mm sheet
             ' give 2 rows of 50 x 30 mm labels.
             If blnPreview = False AndAlso tlLabelPrint.SheetLabelsCount > 1 Then
-                Dim intRowCount As Integer = GeneralMethods.ConvertToInteger((tlLabelPrint.SheetLabelsCount / tlLabelPrint.LabelsPerRow), 0)
+                Dim intRowCount As Integer = GeneralMethods.ConvertToInteger(Math.Ceiling(tlLabelPrint.SheetLabelsCount / tlLabelPrint.LabelsPerRow), 0)
                 tlLabelPrint.SheetLabelsMargin = New FrameThickness(0, 0, 0, 0)
                 tlLabelPrint.Width = (tlLabelPrint.SheetLabelsWidth - tlLabelPrint.SheetLabelsMargin.Left - tlLabelPrint.SheetLabelsMargin.Right) / tlLabelPrint.LabelsPerRow
                 tlLabelPrint.Height = (tlLabelPrint.SheetLabelsHeight - tlLabelPrint.SheetLabelsMargin.Top - tlLabelPrint.SheetLabelsMargin.Bottom) / intRowCount
@@ -532,7 +530,9 @@ Public Class ExLabelPrinting
         Dim lstByteOfBitmap As List(Of Byte()) = GetLabelBitmapBytes(Nothing, intDpi, poOrientation, tlLabel, dtTable, intNumOfCopies, False, blnPreview, strPrinterName, strDocumentName)
         For Each b In lstByteOfBitmap
             Using oMemStream As New MemoryStream(b)
-                bmpLabelBitmap = System.Drawing.Bitmap.FromStream(oMemStream)
+                Using imgStreamImage As Image = System.Drawing.Bitmap.FromStream(oMemStream)
+                    bmpLabelBitmap = New Bitmap(imgStreamImage)
+                End Using
                 bmpLabelBitmap.SetResolution(intDpi, intDpi)
                 lstResultBitmap.Add(bmpLabelBitmap)
             End Using
