@@ -445,7 +445,7 @@ Public Class LabelCustomFunction
 
                    ' The price in cents, so 12.34 becomes 01234. From 1000.00 upwards it has more
                    ' than 5 digits and no verifier is added.
-                   strPrice = price.ToString("F2").Replace(".", "").PadLeft(5, "0") '5 is default price number digits
+                   strPrice = price.ToString("F2", System.Globalization.CultureInfo.InvariantCulture).Replace(".", "").PadLeft(5, "0") '5 is default price number digits
                    If strPrice.Length = 5 Then
                        result &= CF_GetPriceVerifier5Digit().Invoke(strPrice)
                    End If
@@ -474,7 +474,7 @@ Public Class LabelCustomFunction
                    netWeight = GeneralMethods.ConvertToDecimal(CType(objNetWeightKg, String), Decimal.Zero)
                    totalPrice = GeneralMethods.ConvertToDecimal(pricePerKg * netWeight, Decimal.Zero)
 
-                   strPrice = totalPrice.ToString("F2").Replace(".", "").PadLeft(intNumberOfPriceDigits, "0")
+                   strPrice = totalPrice.ToString("F2", System.Globalization.CultureInfo.InvariantCulture).Replace(".", "").PadLeft(intNumberOfPriceDigits, "0")
                    ' Both 6+1+5 and 7+1+4 give 12 characters before the check digit. A short
                    ' prefix is padded with trailing zeros and a long one is cut. A total needing
                    ' more digits than intNumberOfPriceDigits lengthens strPrice; the verifier then
