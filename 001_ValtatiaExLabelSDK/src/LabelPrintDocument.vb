@@ -97,8 +97,8 @@ Public Class LabelPrintDocument
     ''' each image once.
     ''' </summary>
     Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)
-        ' These Static counters belong to this instance and keep their values between pages and
-        ' between jobs.
+        ' These Static counters belong to this instance and keep their values between pages; they
+        ' return to zero when a job finishes.
         Static intBytesIdx = 0
         Static intCopy = 0
         Dim intTotalLabels As Integer = Me.ListBitMapBytes.Count
@@ -116,7 +116,9 @@ Public Class LabelPrintDocument
         ' Each image is decoded only once and reused for all of its copies.
         If objImageRecord Is Nothing Then
             Using mstrm = New MemoryStream(ListBitMapBytes(intBytesIdx))
-                objImageRecord = Image.FromStream(mstrm)
+                Using imgDecoded = Image.FromStream(mstrm)
+                    objImageRecord = New Bitmap(imgDecoded)
+                End Using
                 objImageRecord.SetResolution(m_intDpi, m_intDpi)
             End Using
 
@@ -131,7 +133,10 @@ Public Class LabelPrintDocument
             objImageRecord.Dispose()
             ' Setting this to Nothing makes the next page decode the next image.
             objImageRecord = Nothing
-            If intBytesIdx >= intTotalLabels Then e.HasMorePages = False ' all records processed, no more pages to print
+            If intBytesIdx >= intTotalLabels Then
+                e.HasMorePages = False ' all records processed, no more pages to print
+                intBytesIdx = 0
+            End If
         End If
 
     End Sub
