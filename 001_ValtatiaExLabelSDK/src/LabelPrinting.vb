@@ -175,14 +175,18 @@ Public Class LabelPrinting
                             c += len
                         Loop While c <> zstream.Entries(0).Length() AndAlso len <> 0
                         Using objImageStream As New MemoryStream(arr)
-                            bmp = CType(Image.FromStream(objImageStream), Bitmap)
+                            Using imgLoaded As Image = Image.FromStream(objImageStream)
+                                bmp = New Bitmap(imgLoaded)
+                            End Using
                         End Using
                     End Using
                 End Using
             End Using
         Else
             Using objImageStream As New MemoryStream(buffer)
-                bmp = CType(Image.FromStream(objImageStream), Bitmap)
+                Using imgLoaded As Image = Image.FromStream(objImageStream)
+                    bmp = New Bitmap(imgLoaded)
+                End Using
             End Using
         End If
 
@@ -260,8 +264,10 @@ Public Class LabelPrinting
             ' DataSource of Nothing throws here.
             Using dt As DataTable = DataSource.Copy
 
-                ' Each call reports no further pages, so the document ends after this page.
-                e.HasMorePages = False
+                ' Each call counts one copy, and the document ends after the last copy.
+                intCurrentCopy += 1
+                e.HasMorePages = intCurrentCopy < Me.Copies
+                If Not e.HasMorePages Then intCurrentCopy = 0
                 e.PageSettings.Margins = New Printing.Margins(0, 0, 0, 0)
 
                 e.Graphics.CompositingQuality = Drawing2D.CompositingQuality.HighSpeed
