@@ -381,7 +381,7 @@ Public Class LabelContainer
                                     Else
                                         ' Reached only when the identifier is the last source in
                                         ' the list, so there is nothing after it to group.
-                                        Exit Select
+                                        Continue For
                                     End If
                                 Loop Until i = intDataSourcesCount - 1
                                 objNewDataSource.DataValue = "CF_GS1Field(""" & strAID & """," & strExpression & ")"
@@ -617,7 +617,7 @@ Public Class LabelContainer
                 objTemplate.Directory.Create()
             End If
             If objTemplate.Exists Then
-                Using objFileStream As New IO.FileStream(objTemplate.FullName, IO.FileMode.Open)
+                Using objFileStream As New IO.FileStream(objTemplate.FullName, IO.FileMode.Open, IO.FileAccess.Read)
                     Dim objDeserializer As New XmlSerializer(GetType(LabelContainer))
                     objLabelContainer = CType(objDeserializer.Deserialize(objFileStream), LabelContainer)
                     objFileStream.Close()
