@@ -24,6 +24,7 @@ Public Class XmlStreamReceiver
             m_sStream.BeginRead(m_abytReceiveBuffer, 0, m_abytReceiveBuffer.Length, AddressOf OnReceive, Nothing)
         Catch ex As Exception
             RaiseEvent OnException(Me, New OnExceptionEventArgs(ex))
+            Throw
         End Try
     End Sub
 
@@ -138,6 +139,7 @@ Public Class XmlStreamReceiver
         Private m_abytBuffer(BUFFER_INIT_SIZE - 1) As Byte
         Private m_intWritePointer As Integer
         Private m_intReadPointer As Integer
+        Private m_strPending As String = ""
 
         ''' <summary>
         ''' Grows in 1024-byte steps until the data fits. For example, 1000 bytes held plus 100 new
@@ -159,6 +161,7 @@ Public Class XmlStreamReceiver
 
         Public Sub ResetRead()
             m_intReadPointer = 0
+            m_strPending = ""
         End Sub
 
         ''' <summary>
@@ -178,7 +181,7 @@ Public Class XmlStreamReceiver
 
         Public ReadOnly Property IsAtEnd As Boolean
             Get
-                Return m_intReadPointer >= m_intWritePointer
+                Return m_intReadPointer >= m_intWritePointer AndAlso m_strPending.Length = 0
             End Get
         End Property
 
@@ -194,10 +197,16 @@ Public Class XmlStreamReceiver
         ''' <summary>
         ''' The lead byte gives the byte count: 11110xxx is 4, 1110xxxx is 3, 110xxxxx is 2,
         ''' anything else 1. If a character is cut at the buffer end, ReadByte throws and the whole
-        ''' pass is retried after the next read. For a 4-byte sequence only the first UTF-16 unit is
-        ''' returned.
+        ''' pass is retried after the next read. For a 4-byte sequence the second UTF-16 unit is
+        ''' returned by the next call.
         ''' </summary>
         Public Function ReadChar() As Char
+            If m_strPending.Length > 0 Then
+                Dim chPending As Char = m_strPending(0)
+                m_strPending = ""
+                Return chPending
+            End If
+
             Dim abytEncapsulatedData(3) As Byte
             Dim bytFirstByte As Byte = ReadByte()
             abytEncapsulatedData(0) = bytFirstByte
@@ -214,8 +223,9 @@ Public Class XmlStreamReceiver
             For intIndex As Integer = 1 To intByteCount - 1
                 abytEncapsulatedData(intIndex) = ReadByte()
             Next
-            Return Text.Encoding.UTF8.GetString(
-                abytEncapsulatedData, 0, intByteCount).Chars(0)
+            Dim strDecoded As String = Text.Encoding.UTF8.GetString(abytEncapsulatedData, 0, intByteCount)
+            If strDecoded.Length > 1 Then m_strPending = strDecoded.Substring(1)
+            Return strDecoded(0)
         End Function
 
     End Class
