@@ -27,6 +27,7 @@ Public Class clsAtriaAPIWrapper
         Dim strRequest As String = strType + "/receive"
         'Send data
         Dim hrResponse = Await m_hcClient.PostAsync(strRequest, Nothing)
+        hrResponse.EnsureSuccessStatusCode()
         Dim strHeader = hrResponse.Headers.Location
         Dim intRetryCount As Integer = 0
         ' The body always runs once, so the first poll comes 5 seconds after the post. Polling
@@ -36,9 +37,15 @@ Public Class clsAtriaAPIWrapper
             hrResponse = Await m_hcClient.GetAsync(strHeader)
             intRetryCount += 1
         Loop While hrResponse.StatusCode <> HttpStatusCode.Created And intRetryCount < intRetry
+        If hrResponse.StatusCode <> HttpStatusCode.Created Then
+            Throw New HttpRequestException("Receive job for " + strType + " did not complete: " + hrResponse.StatusCode.ToString())
+        End If
         Dim strMessage As String = Await hrResponse.Content.ReadAsStringAsync()
         Dim lstLogEntries As List(Of Wedderburn.SamPlus.Model.DTO.ApplicationLogEntry) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of Wedderburn.SamPlus.Model.DTO.ApplicationLogEntry))(strMessage)
         Dim blnAnyError As Boolean = lstLogEntries.Any(Function(l) l.EventType = "Error")
+        If blnAnyError Then
+            Throw New HttpRequestException("Receive job for " + strType + " reported errors: " + String.Join("; ", lstLogEntries.Where(Function(l) l.EventType = "Error").Select(Function(l) l.Message)))
+        End If
         ' The Location from the last poll response, not the one from the post, is followed to
         ' fetch the final result.
         Dim strLocation = hrResponse.Headers.Location
@@ -59,7 +66,7 @@ Public Class clsAtriaAPIWrapper
         'Send data
         Dim hrResponse As HttpResponseMessage = Await m_hcClient.PostAsync(Of Object())(strRequest, lstObjects.ToArray(), New Net.Http.Formatting.JsonMediaTypeFormatter())
         Dim lstResult As New List(Of Wedderburn.SamPlus.Model.DTO.ApplicationLogEntry)
-        If hrResponse.IsSuccessStatusCode Then
+        If hrResponse.IsSuccessStatusCode AndAlso Not (blnImmediateMode AndAlso hrResponse.StatusCode = HttpStatusCode.Accepted) Then
             'Atria returns a message with errors (if any)
             If hrResponse.Content IsNot Nothing Then
                 strResult = Await hrResponse.Content.ReadAsStringAsync()
@@ -85,7 +92,7 @@ Public Class clsAtriaAPIWrapper
                         Dim strMessage = Await hrResponse.Content.ReadAsStringAsync()
                         'deserialize the error log
                         Dim lstLogEntries = Newtonsoft.Json.JsonConvert.DeserializeObject(strMessage, GetType(List(Of Wedderburn.SamPlus.Model.DTO.ApplicationLogEntry)))
-                        lstResult.AddRange(lstLogEntries)
+                        If lstLogEntries IsNot Nothing Then lstResult.AddRange(lstLogEntries)
                         Dim blnAnyError = lstResult.Any(Function(l) l.EventType = "Error")
                         If blnAnyError Then
                             For Each item In lstLogEntries
