@@ -34,6 +34,8 @@ Public Class clsAtriaHelper
 
         response = Await m_hcClient.PostAsync(strPath, Nothing)
 
+        response.EnsureSuccessStatusCode()
+
         ' The Location header of the receive request is the receipt URL polled below.
         objReceipt = response.Headers.Location
 
@@ -42,7 +44,7 @@ Public Class clsAtriaHelper
         Do
 
             ' Each poll waits 5 seconds first, so the default of 3 retries waits about 15 seconds
-            ' before the last status is used.
+            ' before the receipt is given up.
             Await Task.Delay(5000)
 
             response = Await m_hcClient.GetAsync(objReceipt)
@@ -51,11 +53,17 @@ Public Class clsAtriaHelper
 
         Loop While response.StatusCode <> Net.HttpStatusCode.Created And intLoopCount < intRetry
 
+        If response.StatusCode <> Net.HttpStatusCode.Created Then
+            Throw New TimeoutException("The receipt was not created in time.")
+        End If
+
         Dim logString As String = Await response.Content.ReadAsStringAsync()
 
         lstLogEntries = JsonConvert.DeserializeObject(Of List(Of ApplicationLogEntry))(logString)
 
-        lstLogEntries.Any(Function(l) l.EventType = "Error")
+        If lstLogEntries.Any(Function(l) l.EventType = "Error") Then
+            Throw New InvalidOperationException(String.Join(vbCrLf, lstLogEntries.Select(Function(l) l.EventType & ": " & l.Message)))
+        End If
 
         ' After the receipt loop, the Location header points to the received data, which is
         ' fetched and returned.
@@ -121,7 +129,7 @@ Public Class clsAtriaHelper
 
                         ' If any entry is an error, every entry is listed, one per line, not just
                         ' the errors.
-                        If lstLogEntries.Any(Function(l) l.EventType = "Error") Then
+                        If lstLogEntries IsNot Nothing AndAlso lstLogEntries.Any(Function(l) l.EventType = "Error") Then
 
                             For Each logEntry In lstLogEntries
 
