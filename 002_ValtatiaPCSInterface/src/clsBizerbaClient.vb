@@ -220,11 +220,12 @@ Public Class clsBizerbaClient
             Loop While g_blnBreak = False
 
         Catch COMException As System.Runtime.InteropServices.COMException
-            ' Exceptions end the loop and are neither rethrown nor raised as GotException, so
-            ' callers cannot tell whether the send got through.
+            ' Exceptions end the loop and are raised as GotException, not rethrown.
             g_blnBreak = True
+            RaiseEvent GotException(COMException)
         Catch e As Exception
             g_blnBreak = True
+            RaiseEvent GotException(e)
         End Try
 
     End Sub
