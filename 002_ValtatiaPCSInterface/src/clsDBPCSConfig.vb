@@ -73,11 +73,12 @@ Public Class clsDBPCSConfig
 
         Dim objCommand As New SqlCommand(strSQL, cnn)
         objCommand.Parameters.AddWithValue("@fldConfigKey", strKey).Value = strKey
-        Dim objReader As SqlDataReader = objCommand.ExecuteReader()
-        While objReader.Read()
-            strValue = CStr(objReader("fldConfigValue"))
-        End While
-        objReader.Close()
+        Using objReader As SqlDataReader = objCommand.ExecuteReader()
+            While objReader.Read()
+                strValue = objReader("fldConfigValue").ToString()
+            End While
+            objReader.Close()
+        End Using
 
         Return strValue
     End Function
@@ -94,7 +95,7 @@ Public Class clsDBPCSConfig
             objCommand.Parameters.AddWithValue("@fldConfigKey", strKey).Value = strKey
             Dim objReader As SqlDataReader = objCommand.ExecuteReader()
             While objReader.Read()
-                strValue = CStr(objReader("fldConfigValue"))
+                strValue = objReader("fldConfigValue").ToString()
             End While
             objReader.Close()
             cnn.Close()
