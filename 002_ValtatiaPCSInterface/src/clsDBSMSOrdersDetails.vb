@@ -200,13 +200,16 @@ Public Class clsDBSMSOrdersDetails
 
         ' If several rows match, the last one read supplies the values. A DBNull in any of these
         ' columns makes the conversion throw.
-        While reader.Read()
-            intQuantity = reader("ItemQuantity")
-            intOrderQuantity = reader("OrderItemQuantity")
-            intWeight = reader("OrderItemWeight")
-            strItemType = reader("OrderItemType")
-        End While
-        reader.Close()
+        Try
+            While reader.Read()
+                intQuantity = reader("ItemQuantity")
+                intOrderQuantity = reader("OrderItemQuantity")
+                intWeight = reader("OrderItemWeight")
+                strItemType = reader("OrderItemType")
+            End While
+        Finally
+            reader.Close()
+        End Try
 
         ' "kg" and "kilo" lines, in any case, compare ItemQuantity with OrderItemWeight. All
         ' others compare it with OrderItemQuantity. For example, 2.5 against 2.6 counts as picked,
