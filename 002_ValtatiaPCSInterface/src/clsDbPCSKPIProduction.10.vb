@@ -675,11 +675,16 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
         ' Nothing and an empty string both pass this check but leave a bare "ORDER BY", which the
-        ' server rejects. The pattern allows only word characters, whitespace, brackets, commas
-        ' and dots. "[ProductCode] DESC, CreatedDate" passes; anything with quotes, semicolons,
+        ' server rejects. The pattern allows only a comma-separated list of column names, each
+        ' plain or bracketed, optionally dotted, and optionally followed by COLLATE and ASC or
+        ' DESC. "[ProductCode] DESC, CreatedDate" passes; anything with quotes, semicolons,
         ' dashes or parentheses (e.g. "LEN(ProductCode)") throws.
+        Dim strName As String = "(?:\[[\w\s]+\]|\w+)"
+        Dim strItem As String = strName & "(?:\s*\.\s*" & strName & ")*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?"
         If strOrderBy IsNot Nothing AndAlso _
-                Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+                Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, _
+                    "^\s*(?:" & strItem & "(?:\s*,\s*" & strItem & ")*)?\s*$", _
+                    System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' The text is returned unchanged and goes straight into the SQL. Column names in it are
