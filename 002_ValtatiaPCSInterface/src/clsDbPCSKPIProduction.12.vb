@@ -517,7 +517,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
                 " WHERE [KPIProduction].TransactionPC IN (" & TransactionPCParamList(lstTransactionPC) & ")" &
                 " AND [KPIProduction].ReasonID <> 8" &
                 " AND  [KPIProduction].CreatedDate BETWEEN @DateStart AND @DateEnd" &
-                " AND [KPIProduction].ProductCode=@ProductCode" &
+                If(strProductCode.Trim.Length > 0, " AND [KPIProduction].ProductCode=@ProductCode", "") &
                 " GROUP BY [Product].fldProductCode"
 
             strSQL = strSQL & " ) AS t"
