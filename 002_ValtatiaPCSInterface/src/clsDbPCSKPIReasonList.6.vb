@@ -452,8 +452,8 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
             Next
 
             If lstWhere.Count > 0 Then strSelect &= " WHERE " & String.Join(" AND ", lstWhere.ToArray)
-            ' The check runs before concatenation, so only text that matches the allowed pattern,
-            ' or an empty value, is appended.
+            ' The check runs before concatenation, so only text that matches the allowed pattern
+            ' is appended.
             CheckOrderByClause(strOrderBy)
             strSelect &= " ORDER BY " & strOrderBy
 
@@ -765,14 +765,14 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
 
     'Only column names, brackets, dots, commas and whitespace are allowed in an ORDER BY clause
     Private Shared Sub CheckOrderByClause(ByVal strOrderBy As String)
-        ' A null or empty clause returns here without any check. Every other value must match the
+        ' A null or empty clause is rejected. Every other value must match the
         ' pattern below.
-        If String.IsNullOrEmpty(strOrderBy) Then Exit Sub
-        ' The pattern allows only word characters, whitespace, square brackets, dots and commas.
-        ' "[ReasonDescription] DESC, ReasonID" passes, but any clause with quotes, semicolons,
+        If String.IsNullOrEmpty(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: clause is empty")
+        ' The pattern allows only a comma-separated list of column names, each optionally
+        ' followed by ASC or DESC. "[ReasonDescription] DESC, ReasonID" passes, but any clause with quotes, semicolons,
         ' parentheses or dashes throws. The text that passes is inserted into the SQL as written,
         ' so it must name real KPIReasonList columns.
-        If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\]\.,]+$") Then
+        If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?)*\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
     End Sub
