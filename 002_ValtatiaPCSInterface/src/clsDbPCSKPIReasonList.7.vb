@@ -7,14 +7,14 @@ Imports Microsoft.ApplicationBlocks.Data
 Partial Friend NotInheritable Class clsDbPCSKPIReasonList
 
     ''' <summary>
-    ''' The sort clause is pasted into the SQL text, so it is checked here. Only letters, digits,
-    ''' underscore, brackets, dots, commas and spaces pass. For example, "[ReasonDescription] DESC,
+    ''' The sort clause is pasted into the SQL text, so it is checked here. Only a comma-separated
+    ''' list of column names, each optionally followed by ASC or DESC, passes. For example, "[ReasonDescription] DESC,
     ''' ReasonID" is accepted, while anything with a quote, semicolon, dash or parenthesis throws.
     ''' Nothing or an empty string skips the check and is returned unchanged.
     ''' </summary>
     Private Shared Function CheckOrderBy(strOrderBy As String) As String
         'Allow only column names, brackets, dots, commas and spaces in the sort clause
-        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[A-Za-z0-9_\[\]\., ]+$") Then
+        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?)*\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
             ' This is thrown inside the callers' Try blocks, so it reaches the caller wrapped in a
             ' further ApplicationException.
             Throw New ApplicationException("Invalid sort clause: " & strOrderBy)
@@ -67,7 +67,9 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
             End If
 
             'Add Order By clause
-            qsQuery &= " ORDER BY " & CheckOrderBy(strOrderBy)
+            If Not String.IsNullOrEmpty(strOrderBy) Then
+                qsQuery &= " ORDER BY " & CheckOrderBy(strOrderBy)
+            End If
 
             'Fill table
             Using cmCommand As New SqlClient.SqlCommand(qsQuery, scConnection)
