@@ -21,13 +21,13 @@ Public Class clsDbPCSProductProduction
                     ' table supplies for them.
                     strInsert = "INSERT INTO ProductProduction (fldProductCode,fldProductProductionMachine,fldProductProductionPackets,fldProductProductionPackedQTY,fldProductProductionPackedWeight,fldProductProductionTargetQTY) VALUES('" & Replace(strProductCode, "'", "''") & "','" & Replace(strMachineName, "'", "''") & "'," & intPackets & ",0,0,0)"
                     SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strInsert)
-
-                    Dim strUpdate As String = ""
-                    strUpdate = "UPDATE ProductProduction SET fldProductProductionPackets = " & intPackets & " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") & "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
-                    SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strUpdate)
                 Catch ex As Exception
 
                 End Try
+
+                Dim strUpdate As String = ""
+                strUpdate = "UPDATE ProductProduction SET fldProductProductionPackets = " & intPackets & " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") & "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
+                SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strUpdate)
             Else
                 Dim strUpdate As String = ""
                 strUpdate = "UPDATE ProductProduction SET fldProductProductionPackets = " & intPackets & " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") & "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
@@ -336,6 +336,7 @@ Public Class clsDbPCSProductProduction
                     objProductProductionEntity.ProductionTraySizeID = clsMethods.ParseInteger(.Item("fldProductProductionTraySizeID"), 0)
                     objProductProductionEntity.ProductionCodeConfigID = clsMethods.ParseInteger(.Item("fldProductProductionConfigCodeID"), 0)
                     objProductProductionEntity.ProductionPalletID = clsMethods.ParseLong(.Item("fldProductProductionPalletID"), 0L)
+                    objProductProductionEntity.ProductionCartonID = clsMethods.ParseLong(.Item("fldProductProductionCartonID"), 0L)
                     objProductProductionEntity.ProductionPackage = .Item("fldProductProductionPackage") & ""
                     objProductProductionEntity.ProductionItemPerPack = clsMethods.ParseInteger(.Item("fldProductProductionItemPerPack"), 0)
                     objProductProductionEntity.ProductionOffset = clsMethods.ParseInteger(.Item("fldProductProductionOffset"), 0)
