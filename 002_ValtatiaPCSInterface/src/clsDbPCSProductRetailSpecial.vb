@@ -141,9 +141,9 @@ Public Class clsDbPCSProductRetailSpecial
 
                 ' The time part is forced to 00:00:00 for the start and 23:59:59 for the end, so
                 ' an offer runs from the start of its first day to the end of its last day. The
-                ' formatted text is converted back to Date using the current culture.
-                dtmStartDate = Format(drw("fldProductRetailSpecialStartDate"), "dd/MM yyyy 00:00:00")
-                dtmEndDate = Format(drw("fldProductRetailSpecialEndDate"), "dd/MM yyyy 23:59:59")
+                ' stored dates are used directly, with only their time part replaced.
+                dtmStartDate = CDate(drw("fldProductRetailSpecialStartDate")).Date
+                dtmEndDate = CDate(drw("fldProductRetailSpecialEndDate")).Date.Add(New TimeSpan(23, 59, 59))
 
                 ' Today in between the range ??
                 If (Date.Compare(dtmStartDate, Now) <= 0 And Date.Compare(dtmEndDate, Now) > 0 _
