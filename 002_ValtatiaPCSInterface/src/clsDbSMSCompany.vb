@@ -80,8 +80,8 @@ Public Class clsDbSMSCompany
                 SQL = SQL & " INNER JOIN  [Orders] as o ON c.CompanyID = o.CompanyID"
                 SQL = SQL & " INNER JOIN  [OrdersDetails] as od ON o.OrderID = od.OrderID"
                 SQL = SQL & " WHERE c.CompanyInactive=0 AND o.OrderInactive=0 AND c.CompanyName Like @CompanyName "
-                ' Run "0" means every run, so no run filter is added.
-                If strRunNo <> "0" Then
+                ' Run "0" or an empty run number means every run, so no run filter is added.
+                If strRunNo <> "0" AndAlso Not String.IsNullOrEmpty(strRunNo) Then
                     SQL = SQL & " AND (c.CompanyTruckRunNo = @RunNo) "
                 End If
 
