@@ -10,13 +10,13 @@ Public Class clsDbSMSOrders
     ''' </summary>
     Public Shared Function GetOrders(ByVal blnBoningRoomSMSOrderSeeDay As Boolean, ByVal strRun As String, ByVal strCompanyFilter As String, ByVal strLocationFilter As String, ByVal strSubGroupFilter As String, ByVal dtStartDate As Date, ByVal dtEndDate As Date, ByVal strOrderBySQL As String) As DataTable
         Try
-            ' Under SQL Server's default null handling, a NULL OrderInstructions makes the whole
-            ' COMPANY value NULL.
-            Dim strCompanySQL As String = "Company.CompanyName + ' (' + Orders.OrderInstructions + ')' AS COMPANY"
+            ' A NULL OrderInstructions is read as an empty string, so the COMPANY value keeps the
+            ' company name.
+            Dim strCompanySQL As String = "Company.CompanyName + ' (' + ISNULL(Orders.OrderInstructions, '') + ')' AS COMPANY"
             If blnBoningRoomSMSOrderSeeDay Then
                 ' Prefixes the three-letter weekday of the checkout date in upper case, giving for
                 ' example "MON - " before the company name.
-                strCompanySQL = "UPPER(LEFT(DATENAME(dw ,Orders.OrderCheckoutDate )," & 3 & ")) + ' - ' + Company.CompanyName + ' (' + Orders.OrderInstructions + ')' AS COMPANY"
+                strCompanySQL = "UPPER(LEFT(DATENAME(dw ,Orders.OrderCheckoutDate )," & 3 & ")) + ' - ' + Company.CompanyName + ' (' + ISNULL(Orders.OrderInstructions, '') + ')' AS COMPANY"
             End If
 
             Dim strSQL As String
@@ -482,7 +482,7 @@ Public Class clsDbSMSOrders
                 ' the same increment and the same note.
                 str = " UPDATE OrdersDetails " & _
                       " SET  " & _
-                      " OrderItemWeight = OrderItemWeight + " & decWeight & " " & _
+                      " OrderItemWeight = OrderItemWeight + " & decWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & _
                       " ,OrderItemQuantity = OrderItemQuantity + " & intQTY & " " & _
                       " ,OrderItemNote = @OrderItemNote " & _
                       " WHERE (OrderID = " & lngOrderID & ") " & _
