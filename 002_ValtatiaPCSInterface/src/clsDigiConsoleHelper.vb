@@ -76,7 +76,7 @@ Public Class clsDigiConsoleHelper
         strReturnXML &= "</FIELDS>"
         strReturnXML &= "</METADATA>"
         strReturnXML &= "<ROWDATA>"
-        strReturnXML &= "<ROW PLUnumber=""9999999"" /> "
+        strReturnXML &= "<ROW PLUnumber=""" & strPLUNumber & """ /> "
         strReturnXML &= "</ROWDATA>"
         strReturnXML &= "</DATAPACKET>"
         strReturnXML &= "</Write>"
@@ -85,7 +85,8 @@ Public Class clsDigiConsoleHelper
 
     Public Shared Function GetAddPLUXML(ByVal strPLUNumber As String) As String
         Dim xmlTemplate As XmlDocument = New XmlDocument
-        xmlTemplate.Load("Templates\Nutrifact_Write.xml")
+        xmlTemplate.Load("Templates\NewPlu_Write.xml")
+        clsXML.SetInnerTextSingleNode(xmlTemplate.DocumentElement, "./DATAPACKET/ROWDATA/ROW/@PLUnumber", strPLUNumber)
         Return xmlTemplate.InnerXml
     End Function
 
