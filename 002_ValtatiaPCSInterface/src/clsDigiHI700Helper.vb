@@ -68,9 +68,9 @@ Public Class clsDigiHI700Helper
     End Function
 
     ''' <summary>
-    ''' Returns the root element's error attribute. If the reply has no such attribute or cannot be
-    ''' parsed, the exception skips the assignment and "OK" is returned. A reply that is not XML
-    ''' therefore reads as success.
+    ''' Returns the root element's error attribute. If the reply has no such attribute, the
+    ''' exception skips the assignment and "OK" is returned. A reply that cannot be parsed
+    ''' returns the parser's message instead.
     ''' </summary>
     Public Shared Function GetPLUResponseStatus(strXML As String) As String
         Dim strRet As String = "OK"
@@ -79,6 +79,8 @@ Public Class clsDigiHI700Helper
         Try
             xml.LoadXml(strXML)
             strRet = xml.DocumentElement.SelectSingleNode("./@error").Value
+        Catch ex As Xml.XmlException
+            strRet = ex.Message
         Catch ex As Exception
 
         End Try
@@ -98,7 +100,7 @@ Public Class clsDigiHI700Helper
         strRet += "</FIELDS>"
         strRet += "</METADATA>"
         strRet += "<ROWDATA>"
-        strRet += "<ROW PLUnumber=""9999999"" /> "
+        strRet += "<ROW PLUnumber=""" & strPLUNumber & """ /> "
         strRet += "</ROWDATA>"
         strRet += "</DATAPACKET>"
         strRet += "</Write>"
@@ -112,7 +114,8 @@ Public Class clsDigiHI700Helper
         Dim xmlTemplate As New Xml.XmlDocument
         ' This relative path resolves against the process working directory, not the executable's
         ' folder.
-        xmlTemplate.Load("Templates\Nutrifact_Write.xml")
+        xmlTemplate.Load("Templates\NewPlu_Write.xml")
+        clsXML.SetInnerTextSingleNode(xmlTemplate.DocumentElement, "./DATAPACKET/ROWDATA/ROW/@PLUnumber", strPLUNumber)
         strRet = xmlTemplate.InnerXml
 
         Return strRet
@@ -142,6 +145,8 @@ Public Class clsDigiHI700Helper
         Try
             xml.LoadXml(strXML)
             strRet = xml.DocumentElement.SelectSingleNode("./@error").Value
+        Catch ex As Xml.XmlException
+            strRet = ex.Message
         Catch ex As Exception
 
         End Try
