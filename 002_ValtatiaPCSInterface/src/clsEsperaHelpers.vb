@@ -67,7 +67,7 @@ Public Class clsEsperaHelpers
         Dim strLines As String = ""
 
         ' A non-numeric pre-PID throws here. When called from DownloadProductSingleToEspera that
-        ' error is swallowed, and the call-up file goes out with only its header.
+        ' error is passed to the caller, and no file is written or copied.
         Dim lngAufrufNr As Long = CLng(objProduct.CurrentEsperaPrePID)
 
         ' Indexes 0 to 2 are read below, so the split must return at least three rows.
@@ -387,22 +387,24 @@ Public Class clsEsperaHelpers
         strEsperaZutatentextCSV = CreateEsperaIngredientsHeaderCSVLine()
         strEsperaWerbetextCSV = CreateEsperaNutritionHeaderCSVLine()
 
-        ' Each value builder's exception is swallowed separately. A failed part still goes out as
-        ' a header-only file, and the other files are still sent.
+        ' Any value builder's exception is passed to the caller before any file is written, so
+        ' no header-only file is sent.
         Try
             strEsperaZutatentextCSV += CreateEsperaIngredientsValueCSVLines(objProduct)
         Catch ex As Exception
+            Throw
         End Try
 
         Try
             strEsperaWerbetextCSV += CreateEsperaNutritionValueCSVLines(objProduct)
         Catch ex As Exception
+            Throw
         End Try
 
         Try
             strEsperaAufrufCSV += CreateEsperaProductValueCSVLines(objProduct)
         Catch ex As Exception
-
+            Throw
         End Try
 
         strEsperaZutatentextTargetFilePath = "\\" & g_strEsperaIPAddress & "\Espera\Import\Slave\SD_Zutatentext.CSV"
