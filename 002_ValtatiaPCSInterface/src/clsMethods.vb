@@ -112,10 +112,10 @@ Public Class clsMethods
 
     ''' <summary>
     ''' Fills up the cents so the last digit becomes 9, e.g. 4.53 has last digit 3, so 0.06 is added
-    ''' to give 4.59. The last character of the value's text is read as a digit.
+    ''' to give 4.59. The cents digit of the value is read.
     ''' </summary>
     Friend Shared Function RoundTo9Cent(decValue As Decimal) As Decimal
-        Dim strLastDigit As String = Right(decValue.ToString, 1)
+        Dim strLastDigit As String = (Decimal.Truncate(decValue * 100) Mod 10).ToString
         Dim intFirstDigitAfter As Integer = strLastDigit
 
         Dim intDifference As Integer
@@ -148,8 +148,8 @@ Public Class clsMethods
 #Region "File / Folder"
     Public Shared Sub CreateCSVFile(strCSVContent As String, strDestinationFilePath As String, blnAppend As Boolean)
         Try
-            ' File.CreateText replaces any existing file at this path.
-            Using writer As StreamWriter = File.CreateText(strDestinationFilePath)
+            ' An existing file at this path is replaced unless blnAppend is True.
+            Using writer As StreamWriter = New StreamWriter(strDestinationFilePath, blnAppend)
                 writer.Write(strCSVContent)
                 writer.Flush()
                 writer.Dispose()
@@ -242,10 +242,17 @@ Public Class clsMethods
 
         For Each row As DataRow In dt.Rows
             ' Values are trimmed, and DBNull becomes an empty field.
-            sb.AppendLine(String.Join(strDelimiter, row.ItemArray.Select(Function(rw) If(blnUseDoubleQuotes, String.Format("""{0}""", rw.ToString().Trim()), rw.ToString().Trim()))))
+            sb.AppendLine(String.Join(strDelimiter, row.ItemArray.Select(Function(rw) FormatCSVField(rw.ToString().Trim(), blnUseDoubleQuotes))))
         Next
 
         Return sb.ToString()
+    End Function
+
+    Private Shared Function FormatCSVField(strValue As String, blnUseDoubleQuotes As Boolean) As String
+        If blnUseDoubleQuotes OrElse strValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & strValue.Replace("""", """""") & """"
+        End If
+        Return strValue
     End Function
 #End Region
 
@@ -296,9 +303,9 @@ Public Class clsMethods
         ' Remove invisible format characters from the find string
         strFind = Regex.Replace(strFind, "\p{Cf}", "")
 
-        ' Only the whole-word pattern is escaped. Otherwise strFind is used as a raw regex, so "."
-        ' matches any character. strReplace is always a regex replacement, so "$1" is substituted.
-        Dim strPattern = If(blnMatchWholeWord, String.Format("\b{0}\b", Regex.Escape(strFind)), strFind)
+        ' The find text is always escaped, so "." matches only a dot. strReplace is always a regex
+        ' replacement, so "$1" is substituted.
+        Dim strPattern = If(blnMatchWholeWord, String.Format("\b{0}\b", Regex.Escape(strFind)), Regex.Escape(strFind))
         If blnIgnoreCase Then
             strOutput = Regex.Replace(strInput, strPattern, strReplace, RegexOptions.IgnoreCase)
         Else
