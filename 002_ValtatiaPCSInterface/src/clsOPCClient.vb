@@ -33,6 +33,7 @@ Public Class clsOPCClient
                 m_Session.Connect(DiscoveryURL, SecuritySelection.None)
                 RaiseEvent ClientConnected(True)
             Catch ex As Exception
+                m_Session = Nothing
                 RaiseEvent GotException(ex)
             End Try
         End If
@@ -42,6 +43,8 @@ Public Class clsOPCClient
         Try
 
             m_Session.Disconnect(SubscriptionCleanupPolicy.Delete)
+            m_Session = Nothing
+            m_Subscription = Nothing
             RaiseEvent ClientConnected(False)
         Catch ex As Exception
             RaiseEvent GotException(ex)
@@ -58,6 +61,10 @@ Public Class clsOPCClient
         If m_Session IsNot Nothing AndAlso m_Session.ConnectionStatus = ServerConnectionStatus.Connected Then
 
             If blnStartMonitoring = True Then
+                If m_Subscription IsNot Nothing Then
+                    RemoveHandler m_Subscription.DataChanged, AddressOf Subscription_DataChanged
+                    m_Subscription.Delete()
+                End If
                 m_Subscription = New UnifiedAutomation.UaClient.Subscription(m_Session)
                 m_Subscription.PublishingEnabled = PublishingEnabled
                 m_Subscription.PublishingInterval = PublishingInterval
@@ -66,9 +73,11 @@ Public Class clsOPCClient
 
                 AddHandler m_Subscription.DataChanged, AddressOf Subscription_DataChanged
             Else
-                RemoveHandler m_Subscription.DataChanged, AddressOf Subscription_DataChanged
-                m_Subscription.Delete()
-                m_Subscription = Nothing
+                If m_Subscription IsNot Nothing Then
+                    RemoveHandler m_Subscription.DataChanged, AddressOf Subscription_DataChanged
+                    m_Subscription.Delete()
+                    m_Subscription = Nothing
+                End If
 
             End If
         End If
@@ -78,7 +87,7 @@ Public Class clsOPCClient
         Dim Status As New List(Of StatusCode)
 
         Try
-            m_Session.Write(lstNodestoWrite)
+            Status = m_Session.Write(lstNodestoWrite)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -91,7 +100,7 @@ Public Class clsOPCClient
         Dim lstWriteValue As New List(Of WriteValue)
         Try
             lstWriteValue.Add(objWriteValue)
-            m_Session.Write(lstWriteValue)
+            Status = m_Session.Write(lstWriteValue)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
