@@ -94,9 +94,9 @@ Public Class clsScannerOPOS
                 If scannerDeviceInfo.ServiceObjectName = m_strScannerOPOSName Then
                     Try
                         counter = counter + 1
-                        m_sScanner = m_peExplorer.CreateInstance(scannerDeviceInfo)
-
                         DeactivateScanner()
+
+                        m_sScanner = m_peExplorer.CreateInstance(scannerDeviceInfo)
 
                         m_sScanner.Open()
                         m_sScanner.Claim(intClaimTimer)
