@@ -385,8 +385,8 @@ Imports System.Xml.Serialization
     ''' Saves the settings.
     ''' </summary>
     Public Sub SaveSettings()
-        ' Any error, such as an access denial or a serialization failure, is swallowed by the
-        ' empty Catch. Callers get no sign of whether the file was written.
+        ' Any error, such as an access denial or a serialization failure, is passed on to the
+        ' caller, so a failed write is not mistaken for a saved file.
         Try
             Dim objInfo As New FileInfo(SettingsFile)
             ' Creates the target folder first, so FileStream does not throw when the folder is
@@ -401,6 +401,7 @@ Imports System.Xml.Serialization
                 objStream.Close()
             End Using
         Catch
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -420,11 +421,12 @@ Imports System.Xml.Serialization
                 objStream.Close()
             End Using
         Catch
+            Throw
         End Try
     End Sub
     ''' <summary>
     ''' Writes to a caller-chosen path instead of SettingsFile. The folder creation, truncation and
-    ''' silent error handling are the same as above.
+    ''' error handling are the same as above.
     ''' </summary>
     Public Sub SaveSettings(ByVal strPath As String)
         Try
@@ -437,10 +439,11 @@ Imports System.Xml.Serialization
                 objStream.Close()
             End Using
         Catch
+            Throw
         End Try
     End Sub
     ''' <summary>
-    ''' Saves the given object to a caller-chosen path. Errors are swallowed in the same way.
+    ''' Saves the given object to a caller-chosen path. Errors are passed on in the same way.
     ''' </summary>
     Public Shared Sub SaveSettings(ByVal objSettings As clsSettings, ByVal strPath As String)
         Try
@@ -453,6 +456,7 @@ Imports System.Xml.Serialization
                 objStream.Close()
             End Using
         Catch
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -472,9 +476,9 @@ Imports System.Xml.Serialization
             ' A missing file yields defaults without writing them back. The file appears only
             ' after a SaveSettings call.
             If objInfo.Exists = True Then
-                ' This FileStream constructor opens with read-write access. A read-only settings
-                ' file or folder therefore throws here and the load falls back to defaults.
-                Using objStream As New FileStream(objInfo.FullName, FileMode.Open)
+                ' The stream is opened for reading only, so a read-only settings file or folder
+                ' can still be loaded.
+                Using objStream As New FileStream(objInfo.FullName, FileMode.Open, FileAccess.Read, FileShare.Read)
                     Dim objSerializer As New XmlSerializer(GetType(clsSettings))
                     ' With DTDs prohibited, a file containing a DOCTYPE throws, and that load also
                     ' ends in defaults. With no resolver, no external resource is fetched while
@@ -508,7 +512,7 @@ Imports System.Xml.Serialization
             Dim objInfo As New FileInfo(strPath)
             If objInfo.Directory.Exists = False Then objInfo.Directory.Create()
             If objInfo.Exists = True Then
-                Using objStream As New FileStream(objInfo.FullName, FileMode.Open)
+                Using objStream As New FileStream(objInfo.FullName, FileMode.Open, FileAccess.Read, FileShare.Read)
                     Dim objSerializer As New XmlSerializer(GetType(clsSettings))
                     ' The same DTD and resolver restrictions apply to files loaded from a
                     ' caller-chosen path.
