@@ -148,6 +148,7 @@ Public Class clsSocketClient
             TcpClient.Close()
 
         Catch ex As Exception
+            If TcpClient IsNot Nothing Then TcpClient.Close()
             Thread.Sleep(10)
             RaiseEvent ThreadException(ex.Message)
 
@@ -178,9 +179,9 @@ Public Class clsWriteLog
 
                 sw.WriteLine("--------------------------------------------")
                 If blnIsSender Then
-                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 Else
-                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 End If
                 sw.WriteLine(strLogDetails)
                 sw.WriteLine("")
@@ -206,9 +207,9 @@ Public Class clsWriteLog
             Using sw As StreamWriter = New StreamWriter(strFilePath, True)
 
                 If blnIsSender Then
-                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 Else
-                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 End If
                 sw.WriteLine("--------------------------------------------")
                 sw.WriteLine(strdata)
