@@ -22,6 +22,7 @@ Public Class clsTCPClient
     ''' </summary>
     Public Sub Connect()
         Try
+            Disconnect()
             m_tcConnection = New TcpClient
             If m_tcConnection.Connected = False Then
                 m_tcConnection.Connect(m_strIPAddress, m_intPort)
@@ -31,6 +32,7 @@ Public Class clsTCPClient
             System.Threading.Thread.Sleep(10)
             RaiseEvent ThreadException("Connect() ThreadAbortException: " & ex.Message)
         Catch ex As Exception
+            Disconnect()
             System.Threading.Thread.Sleep(10)
             RaiseEvent ThreadException(ex.Message)
         End Try
