@@ -92,10 +92,14 @@ Public Class clsWordViewHelper
         Dim objXmlDoc As New System.Xml.XmlDocument
         Try
             objXmlDoc.LoadXml(strXML)
-            ' A missing error attribute makes SelectSingleNode return Nothing and .Value throw;
-            ' that, empty input and malformed XML all fall into the Catch, so they report "OK".
-            strStatus = objXmlDoc.DocumentElement.SelectSingleNode("./@error").Value
+            ' A missing error attribute leaves the status "OK"; empty input and malformed XML
+            ' fall into the Catch and report the parse error message.
+            Dim objErrorNode As System.Xml.XmlNode = objXmlDoc.DocumentElement.SelectSingleNode("./@error")
+            If objErrorNode IsNot Nothing Then
+                strStatus = objErrorNode.Value
+            End If
         Catch ex As Exception
+            strStatus = ex.Message
         End Try
 
         Return strStatus
@@ -115,7 +119,7 @@ Public Class clsWordViewHelper
         strXML = strXML & "</FIELDS>"
         strXML = strXML & "</METADATA>"
         strXML = strXML & "<ROWDATA>"
-        strXML = strXML & "<ROW PLUnumber=""9999999"" /> "
+        strXML = strXML & "<ROW PLUnumber=""" & strPLUNumber & """ /> "
         strXML = strXML & "</ROWDATA>"
         strXML = strXML & "</DATAPACKET>"
         strXML = strXML & "</Write>"
@@ -305,11 +309,11 @@ Public Class clsWordViewHelper
 
                 If g_blnAddPriceToFixedWeightBarcode = True Then
 
-                    ' strCC must be longer than six characters here or Remove throws; the first
-                    ' six are kept and four price digits follow, e.g. CC "1234567890" and price
+                    ' At most the first six characters of strCC are kept and four price digits
+                    ' follow, e.g. CC "1234567890" and price
                     ' 3.50 give "123456" & "0350" = "1234560350". PadLeft never truncates, so a
                     ' price of 100.00 or more gives five digits.
-                    strCC = strCC.Remove(6)
+                    strCC = Microsoft.VisualBasic.Left(strCC, 6)
 
                     ' remove dec point
                     strTemp = Format(objProduct.ProductPriceRetailReady, "0.00")
@@ -627,8 +631,8 @@ Public Class clsWordViewHelper
             strPotassiumPer100g = strPotassiumPer100g & "g"
             strCarbohydratePerServe = strCarbohydratePerServe & "g"
             strCarbohydratePer100g = strCarbohydratePer100g & "g"
-            strSodiumPerServe = strSodiumPerServe & "g"
-            strSodiumPer100g = strSodiumPer100g & "g"
+            strSodiumPerServe = strSodiumPerServe & "mg"
+            strSodiumPer100g = strSodiumPer100g & "mg"
         End If
 
         strXML = strXML & "<?xml version=""1.0"" encoding=""utf-8""?>"
@@ -698,10 +702,14 @@ Public Class clsWordViewHelper
         Dim objXmlDoc As New System.Xml.XmlDocument
         Try
             objXmlDoc.LoadXml(strXML)
-            ' Same rule as the PLU status: no error attribute, empty input or unparsable XML all
-            ' yield "OK".
-            strStatus = objXmlDoc.DocumentElement.SelectSingleNode("./@error").Value
+            ' Same rule as the PLU status: no error attribute yields "OK"; empty input or
+            ' unparsable XML yield the parse error message.
+            Dim objErrorNode As System.Xml.XmlNode = objXmlDoc.DocumentElement.SelectSingleNode("./@error")
+            If objErrorNode IsNot Nothing Then
+                strStatus = objErrorNode.Value
+            End If
         Catch ex As Exception
+            strStatus = ex.Message
         End Try
 
         Return strStatus
