@@ -42,7 +42,7 @@ Public Class clsXML
         If Not xmlParentNode Is Nothing Then
             xmlChildNode = xmlParentNode.SelectSingleNode(strXPathChildNode)
             If Not xmlChildNode Is Nothing Then
-                xmlChildNode.InnerText = EncodeEntry(strInnerTextValue)
+                xmlChildNode.InnerText = strInnerTextValue
                 Return True
             Else
                 Return False
