@@ -35,6 +35,7 @@ Public Class clsXmlStreamReceiver
             m_sStream.BeginRead(m_abytReceiveBuffer, 0, m_abytReceiveBuffer.Length, AddressOf OnReceive, Nothing)
         Catch eException As Exception
             RaiseEvent OnException(Me, New OnExceptionEventArgs(eException))
+            Throw
         End Try
     End Sub
 
@@ -149,13 +150,14 @@ Public Class clsXmlStreamReceiver
         Private m_abytBuffer(BUFFER_INIT_SIZE - 1) As Byte '初始化数组，size 1024
         Private m_intWritePointer As Integer
         Private m_intReadPointer As Integer
+        Private m_strPending As String = ""
 
         ''' <summary>
         ''' Returns whether the read pointer has reached the end of the buffer.
         ''' </summary>
         ReadOnly Property IsAtEnd() As Boolean
             Get
-                Return m_intReadPointer >= m_intWritePointer
+                Return m_intReadPointer >= m_intWritePointer AndAlso m_strPending.Length = 0
             End Get
         End Property
 
@@ -182,6 +184,7 @@ Public Class clsXmlStreamReceiver
         ''' </summary>
         Public Sub ResetRead()
             m_intReadPointer = 0
+            m_strPending = ""
         End Sub
 
         ''' <summary>
@@ -222,6 +225,12 @@ Public Class clsXmlStreamReceiver
         ''' Returns the next full utf-8 character in the buffer.
         ''' </summary>
         Public Function ReadChar() As Char
+            If m_strPending.Length > 0 Then
+                Dim chPending As Char = m_strPending(0)
+                m_strPending = ""
+                Return chPending
+            End If
+
             Dim abytData(3) As Byte
 
             Dim bytFirst As Byte = ReadByte()
@@ -243,7 +252,9 @@ Public Class clsXmlStreamReceiver
                 abytData(i) = ReadByte()
             Next
 
-            Return System.Text.Encoding.UTF8.GetString(abytData, 0, intNumBytes)(0)
+            Dim strDecoded As String = System.Text.Encoding.UTF8.GetString(abytData, 0, intNumBytes)
+            If strDecoded.Length > 1 Then m_strPending = strDecoded.Substring(1)
+            Return strDecoded(0)
         End Function
     End Class
 #End Region
