@@ -142,8 +142,8 @@ Partial Public Class frmMain
 
                                     Dim strLogDetails As String
 
-                                    strLogDetails = "[" & Format(Now, "hh:mm:ss.ff") & "]RX : " & recv & vbCrLf
-                                    strLogDetails &= "[" & Format(Now, "hh:mm:ss.ff") & "]Weight : " & CStr(fltCurrentWeight)
+                                    strLogDetails = "[" & Format(Now, "HH:mm:ss.ff") & "]RX : " & recv & vbCrLf
+                                    strLogDetails &= "[" & Format(Now, "HH:mm:ss.ff") & "]Weight : " & CStr(fltCurrentWeight)
 
                                     clsWriteLog.strLogDetails = strLogDetails
                                     clsWriteLog.blnIsSender = False
@@ -157,6 +157,13 @@ Partial Public Class frmMain
 
                         End If
 
+                        Win32API.Sleep(5)
+                        Application.DoEvents()
+                    Else
+                        If m_myTcpListener IsNot Nothing AndAlso m_myTcpListener.Pending() Then
+                            m_myTCPClientGetWeight.Close()
+                            m_myTCPClientGetWeight = m_myTcpListener.AcceptTcpClient()
+                        End If
                         Win32API.Sleep(5)
                         Application.DoEvents()
                     End If
@@ -205,7 +212,7 @@ Partial Public Class frmMain
             m_ThreadLog = New Thread(AddressOf m_clsWriteLog.WriteLog)
             clsWriteLog.strFilePath = ConfigurationManager.AppSettings("LogFilePath").ToString
 
-            clsWriteLog.strLogDetails = "[" & Format(Now, "hh:mm:ss.ff") & "]TX : " & strSent
+            clsWriteLog.strLogDetails = "[" & Format(Now, "HH:mm:ss.ff") & "]TX : " & strSent
             clsWriteLog.blnIsSender = True
             m_ThreadLog.Start()
 
@@ -221,8 +228,8 @@ Partial Public Class frmMain
             m_ThreadLog = New Thread(AddressOf m_clsWriteLog.WriteLog)
             clsWriteLog.strFilePath = ConfigurationManager.AppSettings("LogFilePath").ToString
 
-            clsWriteLog.strLogDetails = "[" & Format(Now, "hh:mm:ss.ff") & "]RX : " & strRecv
-            clsWriteLog.blnIsSender = True
+            clsWriteLog.strLogDetails = "[" & Format(Now, "HH:mm:ss.ff") & "]RX : " & strRecv
+            clsWriteLog.blnIsSender = False
             m_ThreadLog.Start()
 
         Catch ex As Exception
