@@ -242,6 +242,13 @@ Partial Public Class frmMain
         Catch exp As Exception
 
             Dim intErrNo As Integer = Err.Number
+            MessageBox.Show("Exception Number: " & _
+                Err.Number.ToString & "" & _
+                vbCrLf & vbCrLf & _
+                "Exception Information :" & _
+                exp.ToString(), "Exception", _
+                 MessageBoxButtons.OK, _
+                 MessageBoxIcon.Error)
 
         End Try
     End Sub
@@ -364,10 +371,11 @@ Partial Public Class frmMain
 
                     ' GetProductCode resets g_intCurrentPacksCarton to 0, so the 826/824 frames go
                     ' out only after something sets it to a non-zero value. On this branch the
-                    ' sync timer stays off, because it is only re-enabled in the Else branch.
+                    ' sync timer is switched back on right after the message.
                     If g_intCurrentPacksCarton = 0 Then
                         'not allowed to have zero cases per pack
                         MsgBox("Cartons Per Pack Cannot Be Zero, Please Update Setup Data and Try Again!", MsgBoxStyle.Exclamation, "Cartons Per Pack Error")
+                        m_checkSyncTimer.Enabled = True
 
                     Else
 
@@ -403,10 +411,8 @@ Partial Public Class frmMain
                                 m_ThreadLog = New Threading.Thread(AddressOf m_clsWriteLog.WriteLog)
                                 clsWriteLog.strFilePath = ConfigurationManager.AppSettings("LogFilePath").ToString
                                 ' str3 now holds the 824 frame, so only that frame is logged, not
-                                ' the 826. The hh:mm:ss.ff format uses a 12-hour clock with no
-                                ' AM/PM marker and hundredths of a second: 14:05:09.37 logs as
-                                ' 02:05:09.37.
-                                clsWriteLog.strLogDetails = "[" & Format(Now, "hh:mm:ss.ff") & "]RX : " & str3
+                                ' the 826.
+                                clsWriteLog.strLogDetails = "[" & Format(Now, "HH:mm:ss.ff") & "]RX : " & str3
                                 clsWriteLog.blnIsSender = True
                                 m_ThreadLog.Start()
                             Catch exp As Exception
@@ -566,6 +572,7 @@ Partial Public Class frmMain
                     If g_intCurrentPacksCarton = 0 Then
                         'not allowed to have zero cases per pack
                         MsgBox("Cartons Per Pack Cannot Be Zero, Please Update Setup Data and Try Again!", MsgBoxStyle.Exclamation, "Cartons Per Pack Error")
+                        m_checkSyncTimer.Enabled = True
 
                     Else
 
@@ -594,7 +601,7 @@ Partial Public Class frmMain
                                 'Log the data sending
                                 m_ThreadLog = New Threading.Thread(AddressOf m_clsWriteLog.WriteLog)
                                 clsWriteLog.strFilePath = ConfigurationManager.AppSettings("LogFilePath").ToString
-                                clsWriteLog.strLogDetails = "[" & Format(Now, "hh:mm:ss.ff") & "]RX : " & str3
+                                clsWriteLog.strLogDetails = "[" & Format(Now, "HH:mm:ss.ff") & "]RX : " & str3
                                 clsWriteLog.blnIsSender = True
                                 m_ThreadLog.Start()
                             Catch exp As Exception
@@ -660,6 +667,7 @@ Partial Public Class frmMain
             g_intCurrentItemsPerPacks = 1
 
             Dim frm As New frmKeyboard
+            Try
 
             If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 ' An inactive code blanks g_strKeyboard, so it falls into the invalid-code branch
@@ -686,7 +694,9 @@ Partial Public Class frmMain
             End If
 
 
-            frm.Dispose()
+            Finally
+                frm.Dispose()
+            End Try
 
 
         Catch exp As Exception
