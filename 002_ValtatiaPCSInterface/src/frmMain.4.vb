@@ -55,20 +55,23 @@ Partial Public Class frmMain
                         Dim frmKeyboard As New frmKeyboardNumeric
                         frmKeyboard.lblPrompt.Text = "PACKS/CARTON: "
                         frmKeyboard.ShowDialog()
+                        frmKeyboard.Dispose()
                         ' The keypad result is converted from text to Integer here. An empty or
-                        ' non-numeric entry throws at this line and goes to the Catch, so neither
-                        ' table gets the packs value.
-                        g_intCurrentPacksCarton = g_strKeyboard
+                        ' non-numeric entry leaves the packs at 0, and neither table gets the
+                        ' packs value.
+                        Dim blnPacksEntered As Boolean = Integer.TryParse(g_strKeyboard, g_intCurrentPacksCarton)
                         txtPacksPerCarton.Text = g_intCurrentPacksCarton
-                        Dim strSQLString As String = "UPDATE Product SET fldProductPackets = @Packets" & _
-                                              " WHERE fldProductCode = @ProductCode"
-                        ' The entered packs go to the product record and to this machine's
-                        ' production row, so the prompt only appears while the machine value is
-                        ' zero.
-                        SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQLString, _
-                                                  New SqlParameter("@Packets", g_intCurrentPacksCarton), _
-                                                  New SqlParameter("@ProductCode", If(g_strCurrentProductCode, "")))
-                        clsDbPCSProductProduction.UpdateProductProductionMachinePacket(g_strCurrentProductCode, GetDomainComputer, g_intCurrentPacksCarton)
+                        If blnPacksEntered Then
+                            Dim strSQLString As String = "UPDATE Product SET fldProductPackets = @Packets" & _
+                                                  " WHERE fldProductCode = @ProductCode"
+                            ' The entered packs go to the product record and to this machine's
+                            ' production row, so the prompt only appears while the machine value is
+                            ' zero.
+                            SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQLString, _
+                                                      New SqlParameter("@Packets", g_intCurrentPacksCarton), _
+                                                      New SqlParameter("@ProductCode", If(g_strCurrentProductCode, "")))
+                            clsDbPCSProductProduction.UpdateProductProductionMachinePacket(g_strCurrentProductCode, GetDomainComputer, g_intCurrentPacksCarton)
+                        End If
                     End If
                     ' Reload the product data after any packs update so the screen shows the saved
                     ' values.
@@ -142,20 +145,23 @@ Partial Public Class frmMain
                         Dim frmKeyboard As New frmKeyboardNumeric
                         frmKeyboard.lblPrompt.Text = "PACKS/CARTON: "
                         frmKeyboard.ShowDialog()
+                        frmKeyboard.Dispose()
                         ' The keypad result is converted from text to Integer here. An empty or
-                        ' non-numeric entry throws at this line and goes to the Catch, so neither
-                        ' table gets the packs value.
-                        g_intCurrentPacksCarton = g_strKeyboard
+                        ' non-numeric entry leaves the packs at 0, and neither table gets the
+                        ' packs value.
+                        Dim blnPacksEntered As Boolean = Integer.TryParse(g_strKeyboard, g_intCurrentPacksCarton)
                         txtPacksPerCarton.Text = g_intCurrentPacksCarton
-                        Dim strSQLString As String = "UPDATE Product SET fldProductPackets = @Packets" & _
-                                              " WHERE fldProductCode = @ProductCode"
-                        ' The entered packs go to the product record and to this machine's
-                        ' production row, so the prompt only appears while the machine value is
-                        ' zero.
-                        SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQLString, _
-                                                  New SqlParameter("@Packets", g_intCurrentPacksCarton), _
-                                                  New SqlParameter("@ProductCode", If(g_strCurrentProductCode, "")))
-                        clsDbPCSProductProduction.UpdateProductProductionMachinePacket(g_strCurrentProductCode, GetDomainComputer, g_intCurrentPacksCarton)
+                        If blnPacksEntered Then
+                            Dim strSQLString As String = "UPDATE Product SET fldProductPackets = @Packets" & _
+                                                  " WHERE fldProductCode = @ProductCode"
+                            ' The entered packs go to the product record and to this machine's
+                            ' production row, so the prompt only appears while the machine value is
+                            ' zero.
+                            SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQLString, _
+                                                      New SqlParameter("@Packets", g_intCurrentPacksCarton), _
+                                                      New SqlParameter("@ProductCode", If(g_strCurrentProductCode, "")))
+                            clsDbPCSProductProduction.UpdateProductProductionMachinePacket(g_strCurrentProductCode, GetDomainComputer, g_intCurrentPacksCarton)
+                        End If
                     End If
                     ' Reload the product data after any packs update so the screen shows the saved
                     ' values.
@@ -204,17 +210,20 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The tare is zeroed before the dialog. On cancel it stays 0, but the tare box and description
-    ''' keep their old text.
+    ''' The tare is zeroed before the dialog. On cancel the previous tare is restored, so it matches
+    ''' the tare box and description, which keep their old text.
     ''' </summary>
     Private Sub SelectTare()
         Try
             g_strKeyboard = ""
+            Dim sngPreviousTare As Single = g_sngCurrentTareWeight
             g_sngCurrentTareWeight = 0
             Dim frmKeyboard As New frmSelectTareWeight
             If frmKeyboard.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 txtPackTare.Text = g_sngCurrentTareWeight
                 lblTareDescription.Text = g_strCurrentTareDescription
+            Else
+                g_sngCurrentTareWeight = sngPreviousTare
             End If
             frmKeyboard.Dispose()
         Catch ex As Exception
@@ -497,6 +506,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             Dim ex_code As Integer
             ex_code = Err.Number
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & _
+                     "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         g_blnGridRefreshOn = False
     End Sub
