@@ -29,9 +29,10 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-            ' Every exception in the block ends here, database failures included, and all of them
-            ' show the same no-row message.
-            MsgBox("Please Select a Row First. No Row Selected.", MsgBoxStyle.Exclamation, "Row Selection Error")
+            ' Every exception in the block ends here, database failures included, and the actual
+            ' error is shown.
+            Dim i As Integer = Err.Number
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
@@ -81,7 +82,8 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-            MsgBox("Please Select a Row First. No Row Selected.", MsgBoxStyle.Exclamation, "Row Selection Error")
+            Dim i As Integer = Err.Number
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
@@ -224,14 +226,14 @@ Partial Public Class frmMain
                 Dim tempForm As New frmKeyboardNumeric
                 tempForm.lblPrompt.Text = "PACKS/CARTON: "
                 tempForm.ShowDialog()
-                ' The box is filled before conversion. An empty or non-numeric entry therefore
-                ' blanks it and then makes CInt throw; the catch reports it, neither table is
-                ' updated, and g_intCurrentPacksCarton keeps its old value.
-                txtPacksPerCarton.Text = g_strKeyboard
+                ' The entry is converted before the box is filled. An empty or non-numeric entry
+                ' makes CInt throw; the catch reports it, the box and neither table are updated,
+                ' and g_intCurrentPacksCarton keeps its old value.
 
                 'We have the value thats inserted. So now lets get it into the current product which is used to 
                 'print the cartons. Using the variable and making sure that the database is also updated
-                g_intCurrentPacksCarton = CInt(txtPacksPerCarton.Text)
+                g_intCurrentPacksCarton = CInt(g_strKeyboard)
+                txtPacksPerCarton.Text = g_intCurrentPacksCarton.ToString
                 Dim strSQL As String
 
                 'Now here we have a problem
@@ -425,7 +427,8 @@ Partial Public Class frmMain
                 MsgBox("Please Select a Row First. No Row Selected.", MsgBoxStyle.Exclamation, "Row Selection Error")
             End If
         Catch ex As Exception
-            MsgBox("Please Select a Row First. No Row Selected.", MsgBoxStyle.Exclamation, "Row Selection Error")
+            Dim i As Integer = Err.Number
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
