@@ -74,6 +74,7 @@ Partial Public Class frmMain
             lblPriceLevel.Text = ""
             Dim fSelectCustomerSMSRetail As New frmSelectCustomerSMSRetail
             Dim dialogResult As DialogResult = fSelectCustomerSMSRetail.ShowDialog(Me)
+            fSelectCustomerSMSRetail.Dispose()
 
             If dialogResult = DialogResult.OK Then
                 ' A customer ID of 0 or less, or a cancelled dialog, clears the customer and the
@@ -326,8 +327,8 @@ Partial Public Class frmMain
         ' with the stored offset.
         If g_blnOffsetDisable Then
             txtPackageOffset.Text = "0"
-            txtPackageOffset.Enabled = g_blnOffsetDisable
         End If
+        txtPackageOffset.Enabled = Not g_blnOffsetDisable
 
     End Sub
 
@@ -426,6 +427,7 @@ Partial Public Class frmMain
             fKeyboardNumeric = New frmKeyboardNumeric()
             fKeyboardNumeric.lblPrompt.Text = "Target Count:"
             fKeyboardNumeric.ShowDialog()
+            fKeyboardNumeric.Dispose()
             ' A cancelled keypad leaves g_strKeyboard empty. CInt then throws, so nothing is
             ' written and the catch shows the exception.
             intTargetPicked = CInt(g_strKeyboard)
@@ -580,6 +582,7 @@ Partial Public Class frmMain
                 fKeyboardNumeric = New frmKeyboardNumeric()
                 fKeyboardNumeric.lblPrompt.Text = "OFFSET: "
                 fKeyboardNumeric.ShowDialog()
+                fKeyboardNumeric.Dispose()
 
                 ' The raw keypad text is stored without parsing, so a cancelled keypad leaves the
                 ' offset empty.
