@@ -32,7 +32,7 @@ Partial Public Class frmMain
             tmrSchedule.Enabled = False
             If g_blnSyncSchedule = True Then
                 Dim dateNow = DateTime.Now.ToString("hh:mm tt")
-                Dim dateLastSync As DateTime = DateTime.Parse(g_AppSettings.LastSynced)
+                Dim dateLastSync As DateTime = DateTime.ParseExact(g_AppSettings.LastSynced, "dd/MM/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.CurrentCulture)
 
                 If dateNow = g_strScheduleTime And
                  DateTime.Now.ToString("dd/MM/yyyy") <> dateLastSync.ToString("dd/MM/yyyy") Then
@@ -50,7 +50,7 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError("Scheduled sync failed: " & ex.ToString())
         Finally
             tmrSchedule.Enabled = True
         End Try
