@@ -79,13 +79,16 @@ Partial Public Class frmMain_V2
                 End If
                 'Textbox
                 Me.lblPrice.Text = Format(decPrice, "$0.00")
-                ' A zero price leaves the Send buttons in whatever state they already had. Only a
-                ' non-zero price enables them here.
+                ' A zero price disables the Send buttons when a default customer keeps the mode on.
+                ' Only a non-zero price enables them here.
                 If decPrice = 0 Then
                     SetLabelPrompText("Product Does Not Have Retail Ready Pricing, Please Contact Supervisor!")
 
                     If g_lngDefaultRetailReadyCustomerID <= 0 Then
                         btnRetailReady_Click(Nothing, Nothing)
+                    Else
+                        btnSend.Enabled = False
+                        btnSendUpdate.Enabled = False
                     End If
                     Return
                 Else
@@ -441,7 +444,7 @@ Partial Public Class frmMain_V2
                 ' In Z-total mode, product data is re-sent to the labeller after every packet,
                 ' except in overrun mode.
                 If g_blnEsperaEnableZTotal = True And Not m_blnEnableOverRunMode Then
-                    SendDataToLabellerMachine()
+                    Me.Invoke(Sub() SendDataToLabellerMachine())
                 End If
                 cnn.Close()
             End Using
