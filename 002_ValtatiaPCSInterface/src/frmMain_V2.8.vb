@@ -94,7 +94,7 @@ Partial Public Class frmMain_V2
             Dim intMCurrentProductPacked As Integer = dgProducts.ActiveRow.Cells("fldProductProductionPackedQTY").Value
             Dim decMCurrentProductPackedWeight As Decimal = dgProducts.ActiveRow.Cells("fldProductProductionPackedWeight").Value
             SelectProductCode(strMCurrentProductCode)
-            If (m_ProductEntity IsNot Nothing) Then
+            If (m_ProductEntity IsNot Nothing AndAlso m_ProductEntity.ProductProduction IsNot Nothing) Then
                 If (m_ProductEntity.ProductProduction.ProductionItemPerPack > 0) Then
                     m_ProductEntity.CurrentItemPersPack = m_ProductEntity.ProductProduction.ProductionItemPerPack
                     txtItemsPerPack.Text = m_ProductEntity.CurrentItemPersPack
@@ -137,9 +137,6 @@ Partial Public Class frmMain_V2
                         clsDbPCSProduct.UpdateProductLevelCount(clsMethods.AddleadingZeros(m_ProductEntity.ProductCode, 4), decMCurrentProductPackedWeight, 1)
                     End If
 
-                    If (m_ProductEntity.CurrentItemPersPack > 1) Then
-                        intMCurrentProductPacked = intMCurrentProductPacked * m_ProductEntity.CurrentItemPersPack
-                    End If
                     Log.LogInfo("InsertTransaction...")
                     m_ProductEntity.CurrentProductTrayPacked = intMCurrentProductPacked
                     clsDbPCSTransaction.InsertTransaction(m_ProductEntity, decMCurrentProductPackedWeight, decMCurrentProductPackedWeight,
