@@ -74,6 +74,10 @@ Public Class frmPalletBuild
     End Sub
 
     Private Sub BarcodeDecodedDatamaxPlus(strCode As String, intLength As Integer, strIPaddress As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String, Integer, String)(AddressOf BarcodeDecodedDatamaxPlus), strCode, intLength, strIPaddress)
+            Exit Sub
+        End If
         Try
             m_blnIsScanned = True
             ProcessBarcode(strCode, True)
@@ -435,6 +439,7 @@ Public Class frmPalletBuild
                     myTrans.Rollback()
                 Catch ex2 As Exception
                 End Try
+                Throw
             End Try
         End If
     End Sub
@@ -724,7 +729,7 @@ Public Class frmPalletBuild
     Private Sub txtCartonsPerPallet_Click(sender As Object, e As EventArgs) Handles txtCartonsPerPallet.Click
         If m_ProductEntity IsNot Nothing Then
             Using frmKP As New frmKeypadNumeric("ENTER NUM OF CARTONS PER PALLET:", "", "", False, False)
-                If frmKP.ShowDialog = DialogResult.OK AndAlso CDbl(frmKP.Value) > 0 Then
+                If frmKP.ShowDialog = DialogResult.OK AndAlso CInt(frmKP.Value) > 0 Then
                     Dim intNumOfCartonsPerPallet As Integer = CInt(frmKP.Value)
                     m_ProductEntity.ProductShelfSize = intNumOfCartonsPerPallet
                     clsDbPCSProduct.Update(m_ProductEntity.ProductCode, New SqlParameter("@fldProductShelfSize", intNumOfCartonsPerPallet))
