@@ -10,7 +10,7 @@ Partial Public Class frmPickOrder
             Dim del As New LoadOrderDetailsDelegate(AddressOf LoadOrderDetails)
             ' Grids and combos must be touched on the UI thread, so an off-thread call is re-run
             ' there through Invoke, which waits for it to finish.
-            Me.Invoke(del, New Object() {m_lngCurrentSMSOrderID, m_lngCurrentSMSProductID})
+            Me.Invoke(del, New Object() {lngSMSOrderID, lngSelectedProductID})
         Else
             Try
 
