@@ -408,6 +408,10 @@ Partial Public Class frmPickOrder
                     m_ThreadDibalReceiveData = Nothing
                     m_blnLabellerMachineConnected = False
                 Catch objException As Exception
+                    If m_clsDibalClient IsNot Nothing Then m_clsDibalClient.CancelMonitoringRegister = True
+                    m_ThreadDibalReceiveData = Nothing
+                    m_blnLabellerMachineConnected = False
+                    Throw
                 End Try
             End If
         Catch objException As Exception
