@@ -186,7 +186,7 @@ Partial Public Class frmPickOrderAtria
         ' Grids must be touched only on the thread that created them, so calls from other threads
         ' are marshalled to the form's thread.
         If InvokeRequired Then
-            Invoke(New LoadOrderDetailsDelegate(AddressOf LoadOrderDetails), m_lngCurrentSMSOrderID, m_lngCurrentSMSProductID)
+            Invoke(New LoadOrderDetailsDelegate(AddressOf LoadOrderDetails), lngSMSOrderID, lngSelectedProductID)
         Else
 
             Try
