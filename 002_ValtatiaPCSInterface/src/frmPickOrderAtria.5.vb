@@ -14,7 +14,7 @@ Partial Public Class frmPickOrderAtria
         If Me.InvokeRequired Then
             Me.Invoke(
                 New LoadOrderDetailsPickByProductDelegate(AddressOf LoadOrderDetailsPickByProduct),
-                    New Object() {lngProductID, strOrderItemType})
+                    New Object() {lngProductID, strOrderItemType, lngSelectedSMSOrderID})
         Else
             Try
                 Dim strRunID As String = cmbRun.Text.Trim
@@ -223,6 +223,7 @@ Partial Public Class frmPickOrderAtria
                 ' Order note "ORDER NOTE: X" and product note "Y" combine to "ORDER NOTE: X -
                 ' PRODUCT NOTE: Y". The dash is added only when both notes are present.
                 strOrderNotes = m_strOrderNotes & strOrderNotes
+                lblOrderNote.Text = strOrderNotes
                 txtProductCode.Text = strProductCode
                 SelectProductCode(strProductCode, blnCheckEnableRetailReady)
             End If
@@ -243,8 +244,11 @@ Partial Public Class frmPickOrderAtria
                 m_blnOffsetDisabled = False
                 ' The stored flag is frozen, so fresh is its inverse.
                 m_blnCurrentFresh = Not m_ProductEntity.ProductFrozen
+                Dim blnPricingAllowsSend As Boolean = True
                 If blnCheckEnableRetailReady = True Then
                     If g_blnRetailReadyEnabled = True And g_blnDefaultRetailReadyModeEnabled = True Then
+                        btnSend.Enabled = True
+                        btnGetWeight.Enabled = True
                         ' A disabled retail ready button is driven through its click handler.
                         ' Otherwise offset and price are recomputed directly.
                         If btnRetailReady.Text = "DISABLED" Then
@@ -253,6 +257,7 @@ Partial Public Class frmPickOrderAtria
                             UpdatePackageOffset()
                             UpdateRetailReadyProductInfo()
                         End If
+                        blnPricingAllowsSend = btnSend.Enabled
                     End If
                 End If
                 ' A product with no production record for this machine gets one with all values
@@ -304,8 +309,8 @@ Partial Public Class frmPickOrderAtria
 
                 ' Runs after the tare text is set, because DetectEsperaProduct reads txtPackTare.
                 DetectEsperaProduct()
-                btnSend.Enabled = True
-                btnGetWeight.Enabled = True
+                btnSend.Enabled = blnPricingAllowsSend
+                btnGetWeight.Enabled = blnPricingAllowsSend
 
             Else
                 ' An unknown product code blocks sending and weighing.
