@@ -54,9 +54,8 @@ Partial Public Class frmPickOrderAtria
                 Using kpWgt As New frmKeypadNumeric("WGT PICKED: ", , , True, False)
 
                     If kpWgt.ShowDialog() = DialogResult.OK Then
-                        ' CInt rounds halves to the even integer, so 2.5 becomes 2 and 3.5 becomes
-                        ' 4.
-                        Dim WGT As Integer = CInt(ParseDecimal(kpWgt.Value, 0, -1))
+                        ' The weight keeps its fractional part, so 2.5 stays 2.5.
+                        Dim WGT As Decimal = ParseDecimal(kpWgt.Value, 0, -1)
                         UpdateOrderProductPickedWeight_SMS(lngOrderID, lngProductID, WGT)
                         LoadOrderDetailsPickByProduct(lngProductID, strOrderItemType, lngOrderID)
                     End If
