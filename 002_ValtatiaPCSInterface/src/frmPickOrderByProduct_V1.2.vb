@@ -142,7 +142,8 @@ Partial Public Class frmPickOrderByProduct_V1
 
     ''' <summary>
     ''' Returns the other machine's name while its lock is live, otherwise an empty string,
-    ''' including when no detail row exists.
+    ''' including when no detail row exists. When the check itself fails, a non-empty value is
+    ''' returned so callers treat the line as held.
     ''' </summary>
     Public Function GetOrderDetailLockedBy(ByVal lngOrderID As Long, lngProductID As Long) As String
 
@@ -188,6 +189,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
         Catch ex As Exception
             MessageBox.Show("Exception Number: " & Err.Number.ToString & vbNewLine & vbNewLine & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            GetOrderDetailLockedBy = "UNKNOWN"
 
         End Try
 
