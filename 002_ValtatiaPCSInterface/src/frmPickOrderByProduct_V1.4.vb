@@ -156,9 +156,11 @@ Partial Public Class frmPickOrderByProduct_V1
                 If m_dsOrders.Tables(0).Rows.Count > 0 Then
                     lblProductCount.Text = m_dsOrders.Tables(0).Rows.Count
                     Try
-                        ' ActiveRow can be Nothing right after binding. The empty Catch then
-                        ' leaves the product globals at their previous values, and the EAN below
-                        ' is read for whatever code was already current.
+                        ' ActiveRow can be Nothing right after binding, so the first row is made
+                        ' active before the product globals are read from it.
+                        If grdPendingProductOrders.ActiveRow Is Nothing Then
+                            grdPendingProductOrders.ActiveRow = grdPendingProductOrders.Rows(0)
+                        End If
                         g_lngCurrentProductID = grdPendingProductOrders.ActiveRow.Cells(0).Value
                         g_strCurrentProductCode = grdPendingProductOrders.ActiveRow.Cells(1).Value
                     Catch ex As Exception
