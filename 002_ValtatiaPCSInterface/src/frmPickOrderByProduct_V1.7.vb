@@ -106,19 +106,17 @@ Partial Public Class frmPickOrderByProduct_V1
                 frmNumericKeyboard.lblPrompt.Text = "QTY PICKED:"
                 frmNumericKeyboard.ShowDialog()
                 If g_strKeyboard <> "" Then
-                    ' An empty entry leaves the quantity at 0. The update below still runs and
-                    ' records 0 picked. The weight button, by contrast, skips the update on an
-                    ' empty entry.
+                    ' An empty entry skips the update below, as the weight button does.
                     sngCurrentWeight = g_strKeyboard
+                    UpdateOrderProductPicked_SMS(lngOrderDetailID, g_lngCurrentProductID, sngCurrentWeight)
+                    lblPrompt.Text = g_strCurrentProductDescription & " @ " & sngCurrentWeight & " Picked."
+                    lblPrompt.BackColor = Control.DefaultBackColor
+                    lblPrompt.ForeColor = Color.Green
+                    ' DoEvents lets the prompt repaint before the grid refresh, which may take a
+                    ' while.
+                    Application.DoEvents()
+                    RefreshOrdersDetailsGrid()
                 End If
-                UpdateOrderProductPicked_SMS(lngOrderDetailID, g_lngCurrentProductID, sngCurrentWeight)
-                lblPrompt.Text = g_strCurrentProductDescription & " @ " & sngCurrentWeight & " Picked."
-                lblPrompt.BackColor = Control.DefaultBackColor
-                lblPrompt.ForeColor = Color.Green
-                ' DoEvents lets the prompt repaint before the grid refresh, which may take a
-                ' while.
-                Application.DoEvents()
-                RefreshOrdersDetailsGrid()
 
             Else
                 MsgBox("PCS and SMS Do not Match Product Information for Product" + vbNewLine _
@@ -259,10 +257,10 @@ Partial Public Class frmPickOrderByProduct_V1
             tmrMain.Start()
 
         Catch ex As Exception
-            ' Any exception during connect is swallowed with no message. The buttons and timers
-            ' then stay as they were before the click.
+            ' Any exception during connect is shown to the user.
             Dim lngErrorNumber As Long
             lngErrorNumber = Err.Number
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbNewLine & vbNewLine & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -471,8 +469,8 @@ Partial Public Class frmPickOrderByProduct_V1
         ' In OFF mode the offset box is forced to 0.
         If g_blnOffsetDisable Then
             txtPackageOffset.Text = "0"
-            txtPackageOffset.Enabled = g_blnOffsetDisable
         End If
+        txtPackageOffset.Enabled = Not g_blnOffsetDisable
     End Sub
 
     Private Sub txtPackTare_Click(sender As Object, e As EventArgs) Handles txtPackTare.Click
