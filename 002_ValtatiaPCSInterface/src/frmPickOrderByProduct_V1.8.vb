@@ -42,7 +42,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
 
         Catch ex As Exception
-            MsgBox("Please Select a Row First. No Row Selected.", MsgBoxStyle.Exclamation, "Row Selection Error")
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbNewLine & vbNewLine & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -294,7 +294,7 @@ Partial Public Class frmPickOrderByProduct_V1
         Try
             ' The timer is stopped while the tick runs so a slow DownloadProductToEspera cannot
             ' start a second tick. The Finally block turns it back on even if parsing or the sync
-            ' fails, and any exception here is swallowed.
+            ' fails, and any exception here is written to the trace log.
             tmrSchedule.Enabled = False
             If g_blnSyncSchedule Then
 
@@ -303,7 +303,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
 
                 strCurrentTime = Date.Now.ToString("hh:mm tt")
-                datLastSynced = Date.Parse(g_AppSettings.LastSynced)
+                datLastSynced = DateTime.ParseExact(g_AppSettings.LastSynced, "dd/MM/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.CurrentCulture)
 
 
                 ' The sync runs only during the one minute whose 12-hour text equals
@@ -323,6 +323,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
             End If
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("Scheduled sync failed: " & ex.ToString())
         Finally
             tmrSchedule.Enabled = True
         End Try
@@ -493,7 +494,7 @@ Partial Public Class frmPickOrderByProduct_V1
                         clsWriteLog.strFilePath = ConfigurationManager.AppSettings("LogFilePath").ToString()
                         ' The shared fields are set before Start so the new thread reads this
                         ' message.
-                        clsWriteLog.strLogDetails = "[" & Format(Now, "hh:mm:ss.ff") & "]" & "RX : " & strData
+                        clsWriteLog.strLogDetails = "[" & Format(Now, "HH:mm:ss.ff") & "]" & "RX : " & strData
                         clsWriteLog.blnIsSender = True
                         m_ThreadLog.Start()
 
