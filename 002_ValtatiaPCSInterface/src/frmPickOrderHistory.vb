@@ -134,8 +134,8 @@ Public Class frmPickOrderHistory
       If m_blnIsOrderLocked = False Then
 
         Dim strCODE As String = CStr(selectedRow.Cells("CODE").Value)
-        ' A DBNull note makes CStr throw, and the error is shown by the handler below.
-        Dim strOrderItemNote As String = CStr(selectedRow.Cells("OrderItemNote").Value)
+        ' Appending "" turns a DBNull note into an empty string.
+        Dim strOrderItemNote As String = selectedRow.Cells("OrderItemNote").Value & ""
         ' Drops everything from "SERIAL NO" onward. For example, "Keep cold SERIAL NO 12" becomes
         ' "Keep cold ".
         Dim intPosition As Integer = strOrderItemNote.IndexOf("SERIAL NO")
@@ -342,7 +342,7 @@ Public Class frmPickOrderHistory
         m_intCurrentCustomerID = CInt(dgPendingOrderDetails.ActiveRow.Cells("CompanyID").Value)
         m_strCurrentCustomerName = CStr(dgPendingOrderDetails.ActiveRow.Cells("Company").Value)
 
-        ' Appending "" turns a DBNull note into an empty string before CStr.
+        ' Appending "" turns a DBNull note into an empty string.
         m_strOrderNotes = CStr(dgPendingOrderDetails.ActiveRow.Cells("OrderNote").Value & "")
 
         m_strCurrentCustomerCustomText2 = CStr(dgPendingOrderDetails.ActiveRow.Cells("CompanyCustomText2").Value & "")
@@ -385,17 +385,16 @@ Public Class frmPickOrderHistory
             Dim strCustomerID As String = "0"
             Dim strOrderItemType As String = ""
             Dim blnProductExternID As Boolean = True
-            Dim blnPickDirection As Boolean = True
-            ' Uses the non-inactive order query, with the product matched by code and the pick
-            ' direction set.
-            Dim dt As DataTable = clsDbSMSOrders.GetOrdersPickByProduct(strCustomerID, strOrderItemType, m_dtDateFrom, m_dtDateTo, m_strCurrentSMSProductCode, blnProductExternID, blnPickDirection)
+            ' Uses the query the list was loaded with, over active and inactive orders, with the
+            ' product matched by code.
+            Dim dt As DataTable = clsDbSMSOrders.GetInactiveOrdersPickByProduct(strCustomerID, strOrderItemType, m_dtDateFrom, m_dtDateTo, m_strCurrentSMSProductCode, blnProductExternID, False)
 
             ' Only the first returned row is used for the product's totals.
             If dt.Rows.Count > 0 Then
 
               Dim intPick As Integer = clsMethods.ParseInteger(dt.Rows(0)("PICKED"), 0)
               Dim decWGT As Decimal = clsMethods.ParseDecimal(dt.Rows(0)("WGT"), Decimal.Zero, -1)
-              Dim intSTOCK As Integer = clsMethods.ParseInteger(GetProductLevel(m_ProductEntity.ProductCode), 0)
+              Dim intSTOCK As Integer = clsMethods.ParseInteger(GetProductLevel(m_strCurrentSMSProductCode), 0)
               Dim intORD As Integer = clsMethods.ParseInteger(dt.Rows(0)("ORD"), 0)
 
               dgPendingOrders.ActiveRow.Cells("ORD").Value = intORD
@@ -422,9 +421,8 @@ Public Class frmPickOrderHistory
       dgPendingOrderDetails.DisplayLayout.Override.CellClickAction = CellClickAction.RowSelect
 
       txtDateFrom.Text = Date.Now.ToString("dd/MM/yyyy")
-      ' CDate parses with the current culture, so this round trip depends on that culture reading
-      ' dd/MM/yyyy.
-      m_dtDateFrom = CDate(txtDateFrom.Text)
+      ' The start date is taken directly from today's date, not parsed back from the text.
+      m_dtDateFrom = Date.Today
 
       ' Covers the whole selected day. For example, 01/03/2024 00:00:00 + 1 day - 1 second =
       ' 01/03/2024 23:59:59.
@@ -569,7 +567,7 @@ Public Class frmPickOrderHistory
           m_lngCurrentSMSOrderID = CLng(row.Cells("OrderID").Value)
           m_intCurrentCustomerID = CInt(row.Cells("CompanyID").Value)
           m_strCurrentCustomerName = CStr(row.Cells("Company").Value)
-          m_strCurrentCustomerCustomText2 = CStr(row.Cells("CompanyCustomText2").Value)
+          m_strCurrentCustomerCustomText2 = row.Cells("CompanyCustomText2").Value & ""
 
           m_strOrderNotes = CStr(row.Cells("OrderNote").Value & "")
         End If
