@@ -42,9 +42,9 @@ Public Class frmPickOrderTrayHistory
     End Property
 
     Private Sub LoadData()
-        ' CDate parses with the current culture, while this box is only ever filled as dd/MM/yyyy,
-        ' so the parse needs a day-first culture or day and month will swap or fail.
-        Dim dtmStartDateTime As DateTime = CDate(txtDateFrom.Text)
+        ' This box is only ever filled as dd/MM/yyyy, so it is parsed with that exact format
+        ' whatever the culture's day and month order.
+        Dim dtmStartDateTime As DateTime = DateTime.ParseExact(txtDateFrom.Text, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture)
         ' The range covers the whole chosen day: a start of 00:00:00 gives an end of 23:59:59 on
         ' the same day.
         Dim dtmEndDateTime As DateTime = dtmStartDateTime.AddDays(1).AddSeconds(-1)
@@ -54,7 +54,7 @@ Public Class frmPickOrderTrayHistory
         Dim lngCompanyID As Long = -1
         ' The "All Customers" row carries CompanyID -1, so choosing it also yields -1 through
         ' SelectedValue.
-        If Not cboCompany.Text = "All" Then lngCompanyID = clsMethods.ParseLong(cboCompany.SelectedValue, -1)
+        If Not cboCompany.Text = "All" AndAlso Not m_blnReloadCompanyList Then lngCompanyID = clsMethods.ParseLong(cboCompany.SelectedValue, -1)
 
         Dim dt As DataTable
         If g_blnEnableTransactionTrayRecord Then
