@@ -137,6 +137,7 @@ Public Class frmProductLineEfficiency
         Try
             m_ProductEntity = clsDbPCSProduct.GetCurrentProductEntity(strProductCode)
         Catch ex As Exception
+            m_ProductEntity = Nothing
             clsMethods.ShowMessage(ex.Message, "Error", False, Nothing)
         End Try
     End Sub
@@ -701,6 +702,7 @@ Public Class frmProductLineEfficiency
                 StartStopLine(False)
                 tmrCheckProductiveTime.Enabled = False
                 tmrCheckNonProductiveTime.Enabled = False
+                m_blnStarted = False
 
                 Using objForm As New frmOperatorLoginV2()
                     objForm.ShowDialog()
@@ -1198,6 +1200,7 @@ Public Class frmProductLineEfficiency
     End Sub
 
     Private Sub tmrCaculateKPIFigures_Tick(sender As Object, e As EventArgs) Handles tmrCaculateKPIFigures.Tick
+        If m_ProductEntity Is Nothing Then Exit Sub
         CalculateKPIFigures()
     End Sub
 
