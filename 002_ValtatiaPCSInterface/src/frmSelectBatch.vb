@@ -23,7 +23,7 @@ Public Class frmSelectBatch
 
 
         ' These names must match the column names in the batch table, because btnSelect_Click
-        ' reads "ID" and "No" by name.
+        ' reads "ID", "No" and "Description" by name.
         grdData.TableStyles(0).GridColumnStyles(0).MappingName = "ID"
         grdData.TableStyles(0).GridColumnStyles(0).Width = 50
 
@@ -48,7 +48,7 @@ Public Class frmSelectBatch
 
     Private Sub frmSelectBatch_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            mclDate.SelectionStart = Format(System.DateTime.Now, "dd/MM/yyyy")
+            mclDate.SelectionStart = System.DateTime.Today
             PopulateGrid()
         Catch ex As Exception
             ' If loading fails, m_dtData keeps its previous or empty table, so Select shows the
@@ -95,6 +95,7 @@ Public Class frmSelectBatch
         ' rows in table order.
         BatchID = m_dtData.Rows(iRowSelected)("ID")
         BatchNo = m_dtData.Rows(iRowSelected)("No")
+        BatchDescription = m_dtData.Rows(iRowSelected)("Description").ToString()
 
         Me.DialogResult = Windows.Forms.DialogResult.OK
 
