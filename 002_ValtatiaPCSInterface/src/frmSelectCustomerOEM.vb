@@ -64,6 +64,8 @@ Public Class frmSelectCustomerOEM
 
     Private Sub btnSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelect.Click
 
+        ' Nothing to select when the grid has no rows.
+        If grdData.DataSource Is Nothing OrElse CType(grdData.DataSource, DataTable).Rows.Count = 0 Then Exit Sub
         ' Get current data grid screen focus.
         grdData.Select()
         ' Set public variable value with the code of the selected record in the data grid component.
