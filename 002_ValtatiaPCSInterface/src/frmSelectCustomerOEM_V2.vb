@@ -38,7 +38,7 @@ Partial Public Class frmSelectCustomerOEM_V2
 
     Private Sub btnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
         ' An empty result has no current row to read, so the selection is refused.
-        If m_dtData.Rows.Count > 0 Then
+        If m_dtData IsNot Nothing AndAlso m_dtData.Rows.Count > 0 Then
             grdData.Select()
             ' Column 0 holds ID and column 1 Customer only while the DataTable is named
             ' "CustomerOEM", matching the table style. The ID must convert to Long.
