@@ -41,7 +41,7 @@ Public Class frmSelectCustomerSMSRetail
         grdData.Select()
         ' Item reads by column-style position, so 0, 1 and 2 are the ID, name and price level only
         ' while RefreshGrid maps them in that order.
-        If Not IsDBNull(grdData.Item(grdData.CurrentCell.RowNumber, 1)) Then
+        If ds IsNot Nothing AndAlso grdData.CurrentCell.RowNumber < ds.Tables(0).Rows.Count AndAlso Not IsDBNull(grdData.Item(grdData.CurrentCell.RowNumber, 1)) Then
             g_lngCurrentCustomerSMSID = CLng(grdData.Item(grdData.CurrentCell.RowNumber, 0))
             g_strCurrentCustomerSMS = CType(grdData.Item(grdData.CurrentCell.RowNumber, 1), String)
             g_intCurrentCustomerPriceLevel = CType(grdData.Item(grdData.CurrentCell.RowNumber, 2), Integer)
