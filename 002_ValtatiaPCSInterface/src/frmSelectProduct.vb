@@ -117,6 +117,8 @@ Public Class frmSelectProduct
 
     Private Sub btnSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelect.Click
         Me.grdData.Select()
+        Dim tblProducts As DataTable = TryCast(Me.grdData.DataSource, DataTable)
+        If tblProducts Is Nothing OrElse tblProducts.Rows.Count = 0 Then Exit Sub
         ' Column 0 is the Product column, so the stored value is the product code of the current
         ' row.
         g_strTableDataSelected = grdData(grdData.CurrentCell.RowNumber, 0)
@@ -267,12 +269,14 @@ Public Class frmSelectProduct
         ' take over the product type and clear the buttons. A lower ID only refreshes the grid.
         If IsNumeric(cmbProductType.SelectedValue) Then
             If cmbProductType.SelectedValue > 5 Then
-                g_intCurrentProductTypeID = cmbProductType.SelectedValue
+                Dim intTypeID As Integer = CInt(cmbProductType.SelectedValue)
                 Me.rbtProductType1.Checked = False
                 Me.rbtProductType2.Checked = False
                 Me.rbtProductType3.Checked = False
                 Me.rbtProductType4.Checked = False
                 Me.rbtProductType5.Checked = False
+                g_intCurrentProductTypeID = intTypeID
+                If CInt(cmbProductType.SelectedValue) <> intTypeID Then cmbProductType.SelectedValue = intTypeID
             End If
         End If
         RefreshGrid()
@@ -284,12 +288,14 @@ Public Class frmSelectProduct
     Private Sub cmbProductType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbProductType.SelectedIndexChanged
         If IsNumeric(cmbProductType.SelectedValue) Then
             If cmbProductType.SelectedValue > 5 Then
-                g_intCurrentProductTypeID = cmbProductType.SelectedValue
+                Dim intTypeID As Integer = CInt(cmbProductType.SelectedValue)
                 Me.rbtProductType1.Checked = False
                 Me.rbtProductType2.Checked = False
                 Me.rbtProductType3.Checked = False
                 Me.rbtProductType4.Checked = False
                 Me.rbtProductType5.Checked = False
+                g_intCurrentProductTypeID = intTypeID
+                If CInt(cmbProductType.SelectedValue) <> intTypeID Then cmbProductType.SelectedValue = intTypeID
             End If
         End If
         RefreshGrid()
