@@ -245,7 +245,7 @@ Public Class frmSelectProduct_V2
                 Try
                     Dim rbtTmp As RadioButton = gbxProductType.Controls("rbtProductType" & intIndex)
                     ' Highlights the button whose Tag matches the chosen type and clears the rest.
-                    If rbtTmp.Tag = m_intCurrentProductTypeID Then
+                    If rbtTmp.Tag IsNot Nothing AndAlso rbtTmp.Tag = m_intCurrentProductTypeID Then
                         rbtTmp.BackColor = Color.Beige
                     Else
                         rbtTmp.BackColor = Control.DefaultBackColor
@@ -271,6 +271,7 @@ Public Class frmSelectProduct_V2
             Using frmKey As New frmKeypadAlpha("ENTER PRODUCT CODE/DESC:", txtFilter.Text.Trim, False, False)
                 If frmKey.ShowDialog = Windows.Forms.DialogResult.OK Then
                     Dim strFilterValue As String = frmKey.Value.ToString
+                    txtFilter.Text = strFilterValue
                     LoadData(strFilterValue)
                 End If
             End Using
