@@ -41,21 +41,23 @@ Public Class frmSelectTareWeight
         'The user has selected a new Tare Weight to apply at theindivduak RF unit
 
         grdData.Select()
-        ' The row number is used directly as a table index, which assumes the grid shows rows in
-        ' table order.
+        ' The row number indexes the table's default view, which holds the rows in the order the
+        ' grid shows them.
         Dim intChoice As Integer = grdData.CurrentCell.RowNumber
+        If intChoice >= ds.Tables(0).DefaultView.Count OrElse ds.Tables(0).DefaultView(intChoice).IsNew Then Exit Sub
+        Dim rowChoice As DataRow = ds.Tables(0).DefaultView(intChoice).Row
 
         ' The comparison uses the trimmed text, so the manual entry's config key must be the
         ' prefix followed by exactly "! MANUAL TARE !".
-        If ds.Tables(0).Rows(intChoice).Item(0) = "! MANUAL TARE !" Then
+        If rowChoice.Item(0) = "! MANUAL TARE !" Then
             Dim myKeyBoard3 As New frmKeyboardNumeric
             myKeyBoard3.lblPrompt.Text = "TARE:"
             myKeyBoard3.ShowDialog()
             g_sngCurrentTareWeight = g_strKeyboard
             g_strCurrentTareDescription = "! MANUAL TARE !"
         Else
-            g_sngCurrentTareWeight = ds.Tables(0).Rows(intChoice).Item(1)
-            g_strCurrentTareDescription = ds.Tables(0).Rows(intChoice).Item(0)
+            g_sngCurrentTareWeight = rowChoice.Item(1)
+            g_strCurrentTareDescription = rowChoice.Item(0)
         End If
 
         Me.Close()
