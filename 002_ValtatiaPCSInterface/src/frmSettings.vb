@@ -151,9 +151,13 @@ Public Class frmSettings
             Dim KeyValue As String = gvConfig.Rows(e.RowIndex).Cells(1).Value & ""
             Dim fieldInfo As System.Reflection.FieldInfo = GetType(clsSettings).GetField(KeyName)
             If fieldInfo IsNot Nothing Then
-                fieldInfo.SetValue(g_AppSettings, Convert.ChangeType(KeyValue, fieldInfo.FieldType))
-                g_AppSettings.SaveSettings()
-                m_blnIsSaved = True  'Saved
+                Try
+                    fieldInfo.SetValue(g_AppSettings, Convert.ChangeType(KeyValue, fieldInfo.FieldType))
+                    g_AppSettings.SaveSettings()
+                    m_blnIsSaved = True  'Saved
+                Catch ex As Exception
+                    clsMethods.ShowMessage(ex.Message, "Error", False, Nothing)
+                End Try
             End If
         End If
     End Sub
@@ -178,8 +182,11 @@ Public Class frmSettings
                     If Wow64DisableWow64FsRedirection(wow64Value) = False Then
                         Exit For
                     End If
-                    m_proOnscreenKeyboard = System.Diagnostics.Process.Start(strePath)
-                    Wow64EnableWow64FsRedirection(wow64Value)
+                    Try
+                        m_proOnscreenKeyboard = System.Diagnostics.Process.Start(strePath)
+                    Finally
+                        Wow64EnableWow64FsRedirection(wow64Value)
+                    End Try
                     Exit Sub
                 Else
                     m_proOnscreenKeyboard = System.Diagnostics.Process.Start(strePath)
@@ -198,15 +205,19 @@ Public Class frmSettings
             End If
         Next
         For index As Integer = 1 To 10
-
+            Dim blnOskRunning As Boolean = False
             For Each ps As System.Diagnostics.Process In System.Diagnostics.Process.GetProcesses()
                 If [String].Compare(ps.ProcessName, "osk", True) = 0 Then
-                    System.Threading.Thread.Sleep(1000)
-                Else
-                    m_proOnscreenKeyboard = Nothing
+                    blnOskRunning = True
                     Exit For
                 End If
             Next
+            If blnOskRunning Then
+                System.Threading.Thread.Sleep(1000)
+            Else
+                m_proOnscreenKeyboard = Nothing
+                Exit For
+            End If
         Next
     End Sub
 End Class
