@@ -81,10 +81,11 @@ Module mdlGeneralLabel
 
             dtRunnigProcess = GetActiveProcesses()
             For Each objRunnigProcess In dtRunnigProcess.Rows
-                ' Only the first nine characters of the caption are compared, so any caption that
-                ' starts with "BarTender" counts as running.
-                Select Case Mid(CStr(objRunnigProcess("WindowCaption")), 1, 9)
-                    Case "BarTender", "ExLabel"
+                ' Only the start of the caption is compared, so any caption that starts with
+                ' "BarTender" or "ExLabel" counts as running.
+                strApplicationCaption = CStr(objRunnigProcess("WindowCaption"))
+                Select Case True
+                    Case strApplicationCaption.StartsWith("BarTender", StringComparison.Ordinal), strApplicationCaption.StartsWith("ExLabel", StringComparison.Ordinal)
                         Return True
                 End Select
 
