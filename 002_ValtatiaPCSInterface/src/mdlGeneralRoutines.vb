@@ -116,7 +116,8 @@ Module mdlGeneralRoutines
                        xmlNode.Attributes.GetNamedItem("fileName").Value Then
                         'Replace value in XmlDocument
                         xmlNode.Attributes.GetNamedItem("fileName").Value = Path.GetDirectoryName(appAssembly.Location) & "\" & "PlantControlSystemErrorLog.txt"
-                        ConfigurationManager.AppSettings.Item("ErrorLogFile") = Path.GetDirectoryName(appAssembly.Location) & "\" & "PlantControlSystemErrorLog.txt"
+                        Dim settingNode As System.Xml.XmlNode = xmlDoc.SelectSingleNode("configuration/appSettings/add[@key='ErrorLogFile']")
+                        If settingNode IsNot Nothing Then settingNode.Attributes.GetNamedItem("value").Value = Path.GetDirectoryName(appAssembly.Location) & "\" & "PlantControlSystemErrorLog.txt"
                     End If
                 End If
             Next
@@ -594,41 +595,42 @@ Module mdlGeneralRoutines
         End If
 
         ' create a text file
-        Dim sw As TextWriter = File.CreateText((strFileName))
+        Using sw As TextWriter = File.CreateText((strFileName))
 
-        If blnHeadings Then
-            For Each columnn As DataColumn In dt.Columns
+            If blnHeadings Then
+                For Each columnn As DataColumn In dt.Columns
 
-                Line = Line & """" & columnn.ColumnName & ""","
+                    Line = Line & """" & columnn.ColumnName & ""","
+
+                Next
+                Line = Line.Substring(0, Line.Length - 1)
+
+            End If
+
+            For Each o As DataRow In dt.Rows
+                Dim row() As Object = o.ItemArray
+
+                For i As Integer = 0 To row.Length - 1
+                    If Not (row(i).GetType Is GetType(System.String)) Then
+                        HLine = HLine & row(i).ToString & ","
+                    Else
+                        HLine = HLine & """" & row(i).ToString & ""","
+                    End If
+                Next
+
+                AllData = AllData & HLine.Substring(0, HLine.Length - 1) & vbNewLine
+                HLine = ""
 
             Next
-            Line = Line.Substring(0, Line.Length - 1)
 
-        End If
+            If blnHeadings Then
+                sw.Write(Line & vbNewLine & AllData)
+            Else
+                sw.Write(AllData)
+            End If
 
-        For Each o As DataRow In dt.Rows
-            Dim row() As Object = o.ItemArray
-
-            For i As Integer = 0 To row.Length - 1
-                If Not (row(i).GetType Is GetType(System.String)) Then
-                    HLine = HLine & row(i).ToString & ","
-                Else
-                    HLine = HLine & """" & row(i).ToString & ""","
-                End If
-            Next
-
-            AllData = AllData & HLine.Substring(0, HLine.Length - 1) & vbNewLine
-            HLine = ""
-
-        Next
-
-        If blnHeadings Then
-            sw.Write(Line & vbNewLine & AllData)
-        Else
-            sw.Write(AllData)
-        End If
-
-        sw.Close()
+            sw.Close()
+        End Using
 
     End Function
 
@@ -662,22 +664,25 @@ Module mdlGeneralRoutines
         Try
             Dim Connection As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName & ";Extended Properties=Excel 8.0;"
 
-            Dim objConn As New OleDb.OleDbConnection(Connection)
-            objConn.Open()
+            Using objConn As New OleDb.OleDbConnection(Connection)
+                objConn.Open()
 
-            ' The below will query a named range from the spreadsheet
-            ' But you can also use the worksheet name as shown below
-            ' e.g. FROM [Sheet1$]
+                ' The below will query a named range from the spreadsheet
+                ' But you can also use the worksheet name as shown below
+                ' e.g. FROM [Sheet1$]
 
-            Dim cmd As New OleDb.OleDbCommand("SELECT * FROM " & RangeName, objConn)
-            Dim da As New OleDb.OleDbDataAdapter()
-            da.SelectCommand = cmd
-            Dim ds As New DataSet()
-            da.Fill(ds)
-            objConn.Close()
+                Dim cmd As New OleDb.OleDbCommand("SELECT * FROM " & RangeName, objConn)
+                Dim da As New OleDb.OleDbDataAdapter()
+                da.SelectCommand = cmd
+                Dim ds As New DataSet()
+                da.Fill(ds)
+                objConn.Close()
 
-            Return ds
-        Catch
+                Return ds
+            End Using
+        Catch ex As Exception
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & _
+                        "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End Try
     End Function
@@ -716,7 +721,7 @@ Module mdlGeneralRoutines
         Dim dtDate As Date
 
         Try
-            dtDate = Mid(CStr(strDate), 7, 2) & "-" & Mid(CStr(strDate), 5, 2) & "-" & Mid(CStr(strDate), 1, 4)
+            dtDate = New Date(CInt(Mid(CStr(strDate), 1, 4)), CInt(Mid(CStr(strDate), 5, 2)), CInt(Mid(CStr(strDate), 7, 2)))
         Catch ex As Exception
             Dim intError As Integer = Err.Number
             MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & _
@@ -791,7 +796,7 @@ Module mdlGeneralRoutines
         For Each strFile In Directory.GetDirectories(Environment.GetEnvironmentVariable("TEMP"))
             Try
                 If InStr(strFile, "rpt") > 0 Then
-                    Directory.Delete(strFile)
+                    Directory.Delete(strFile, True)
                 End If
             Catch
             End Try
@@ -837,7 +842,8 @@ Module mdlGeneralRoutines
                 objvarReturnValue = 0
             End If
         Catch ex As Exception
-
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & _
+                        "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Return objvarReturnValue
     End Function
@@ -860,7 +866,8 @@ Module mdlGeneralRoutines
             End Using
 
         Catch ex As Exception
-
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & _
+                        "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -874,11 +881,13 @@ Module mdlGeneralRoutines
             Try
                 If LogonUser(g_strEsperaGuestUser, g_strEsperaIPAddress, g_strEsperaGuestPass,
                             LOGON32_LOGON_NEW_CREDENTIALS, LOGON32_PROVIDER_DEFAULT, token) Then
-                    Using impersonatedUser As WindowsImpersonationContext = New WindowsIdentity(token).Impersonate()
-                        File.Copy(strSrcFilePath, strDestFilePah, True)
-                    End Using
-
-                    CloseHandle(token)
+                    Try
+                        Using impersonatedUser As WindowsImpersonationContext = New WindowsIdentity(token).Impersonate()
+                            File.Copy(strSrcFilePath, strDestFilePah, True)
+                        End Using
+                    Finally
+                        CloseHandle(token)
+                    End Try
                 Else
                     Throw New Exception("Unable to login into " & g_strEsperaIPAddress & " Shared Folder")
                 End If
