@@ -52,7 +52,7 @@ Partial Module mdlMain
             strSortOrder = ""
             strEAN14 = ""
 
-            strLogString = "[" & Format(Now, "hh:mm:ss.ff") & "] Start sending..." & vbCrLf
+            strLogString = "[" & Format(Now, "HH:mm:ss.ff") & "] Start sending..." & vbCrLf
 
             'Process Weight Base Products
             intPricePerPacksLabelFormat = GetEsperaDefaultLabelFormat(g_lngCurrentCustomerOEMID)
@@ -163,7 +163,13 @@ Partial Module mdlMain
                             ' The unit price label is pack price divided by fixed weight, e.g.
                             ' 3.00 / 0.750 gives "4.00". Unlike the fixed-weight field, it is not
                             ' converted to a comma separator.
-                            strItemPriceLabel = Format(g_sngCurrentProductPriceRetailReady / CSng(GetFieldFromTable("fldProductRetailReadyFixWeight", "PRODUCT", "fldProductCode = '" & Replace(g_strCurrentProductCode, "'", "''") & "'")), "0.00")
+                            ' With no fixed weight, the label price falls back to the pack price.
+                            Dim sngRetailReadyFixWeight As Single = CSng(GetFieldFromTable("fldProductRetailReadyFixWeight", "PRODUCT", "fldProductCode = '" & Replace(g_strCurrentProductCode, "'", "''") & "'"))
+                            If sngRetailReadyFixWeight > 0 Then
+                                strItemPriceLabel = Format(g_sngCurrentProductPriceRetailReady / sngRetailReadyFixWeight, "0.00")
+                            Else
+                                strItemPriceLabel = Format(g_sngCurrentProductPriceRetailReady, "0.00")
+                            End If
 
 
                         End If
@@ -509,25 +515,23 @@ Partial Module mdlMain
                 strRingArtikelCommand &= """" & strToCMD & """" & vbCrLf
             End If
 
-            strLogString &= "[" & Format(Now, "hh:mm:ss.ff") & "] Start saving CSV File to C:\..." & vbCrLf
+            strLogString &= "[" & Format(Now, "HH:mm:ss.ff") & "] Start saving CSV File to C:\..." & vbCrLf
 
             Dim strCSVFile = "C:\SD_AufrufDaten.CSV"
             WriteToFile(strRingArtikelCommand, strCSVFile)
             ' strLogString1 carries the entries so far. The next line rebuilds strLogString from
             ' it, so earlier entries are kept.
-            strLogString1 = strLogString & "[" & Format(Now, "hh:mm:ss.ff") & "] Finished saving CSV File to C:\..." & vbCrLf
+            strLogString1 = strLogString & "[" & Format(Now, "HH:mm:ss.ff") & "] Finished saving CSV File to C:\..." & vbCrLf
 
             System.Threading.Thread.Sleep(1000)
 
 
             ' The share path is built from the clnIPAddress app setting in the configuration file.
             strDestinationFolderPath = "\\" + System.Configuration.ConfigurationManager.AppSettings("clnIPAddress") + "\Espera\Import\Slave\" & "SD_AufrufDaten.CSV"
-            strLogString = strLogString1 & "[" & Format(Now, "hh:mm:ss.ff") & "] Start coyping CSV File to Espera machine..." & vbCrLf
+            strLogString = strLogString1 & "[" & Format(Now, "HH:mm:ss.ff") & "] Start coyping CSV File to Espera machine..." & vbCrLf
             CopyFileToEspera(strCSVFile, strDestinationFolderPath)
 
-            ' "hh" is a 12-hour clock without AM/PM, so morning and afternoon entries show the
-            ' same times.
-            clsWriteLog2.strLogDetails = strLogString & "[" & Format(Now, "hh:mm:ss.ff") & "] Finished coyping CSV File to Espera machine..." & vbCrLf
+            clsWriteLog2.strLogDetails = strLogString & "[" & Format(Now, "HH:mm:ss.ff") & "] Finished coyping CSV File to Espera machine..." & vbCrLf
             m_myLog.WriteLog()
 
 
