@@ -117,7 +117,7 @@ Partial Module mdlMain
             Format(decEnergy, "0") & "kj','" & Format(decProtein, "0") & "g','" & Format(decFatTotal, "0") & "g','" & Format(decFat, "0") & "g','" & Format(decCarbTotal, "0") & "g','" & Format(decSugars, "0") & "g','" & Format(decSodium, "0") & "mg','" & Format(decPotassium, "0") & "mg','" &
             g_strKeepChilledDegText & "','" & "" & "','" &
             Format(CalculateServeNutrition(decEnergy, decSize), "0") & "kj','" & Format(CalculateServeNutrition(decProtein, decSize), "0") & "g','" & Format(CalculateServeNutrition(decFatTotal, decSize), "0") & "g','" & Format(CalculateServeNutrition(decFat, decSize), "0") & "g','" & Format(CalculateServeNutrition(decCarbTotal, decSize), "0") & "g','" & Format(CalculateServeNutrition(decSugars, decSize), "0") & "g','" & Format(CalculateServeNutrition(decSodium, decSize), "0") & "mg','" & Format(CalculateServeNutrition(decPotassium, decSize), "0") & "mg','" &
-            Convert.ToInt32(decSize) & "g','" & Convert.ToInt32(decServes) & "','" & "'U/I'" & vbCrLf
+            Convert.ToInt32(decSize) & "g','" & Convert.ToInt32(decServes) & "','" & "U/I'" & vbCrLf
 
     End Function
 
@@ -187,6 +187,10 @@ Partial Module mdlMain
 
                 intRow = intRow + 1
 
+                If intRow > RowsArray.Length - 1 Then
+                    Exit Do
+                End If
+
                 ' Cuts after the break position. This also runs after the whole remainder was
                 ' taken, and then leaves strData empty.
                 strData = Mid(strData, intMaxLen + 1)
@@ -243,7 +247,7 @@ Partial Module mdlMain
             MessageBox.Show("Exception Number: " & Err.Number.ToString() & ControlChars.NewLine & ControlChars.NewLine & "Exception Information :" & ex.ToString(), "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Runs whether or not a row was found. The caller keeps a row of a disposed DataSet.
-            dsProduct.Dispose()
+            If dsProduct IsNot Nothing Then dsProduct.Dispose()
         End Try
 
     End Function
@@ -522,7 +526,7 @@ Partial Module mdlMain
 
             MessageBox.Show("Exception Number: " & Err.Number.ToString() & ControlChars.NewLine & ControlChars.NewLine & "Exception Information :" & ex.ToString(), "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            dsProduct.Dispose()
+            If dsProduct IsNot Nothing Then dsProduct.Dispose()
         End Try
     End Function
 
@@ -544,7 +548,7 @@ Partial Module mdlMain
 
             MessageBox.Show("Exception Number: " & Err.Number.ToString() & ControlChars.NewLine & ControlChars.NewLine & "Exception Information :" & ex.ToString(), "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            dsProduct.Dispose()
+            If dsProduct IsNot Nothing Then dsProduct.Dispose()
         End Try
     End Function
 
