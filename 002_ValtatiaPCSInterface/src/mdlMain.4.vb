@@ -152,7 +152,7 @@ Partial Module mdlMain
                            strExpiryDate & Chr(34) & ", " & Chr(34) &
                            intPieces & Chr(34) & ", " & Chr(34) &
                            Format(sngWeight, "0.000") & Chr(34) & ", " & Chr(34) &
-                           Format(sngWeight * 2.2, "0.000") & Chr(34) & ", " & Chr(34) &
+                           Format(sngWeight * 2.20462, "0.000") & Chr(34) & ", " & Chr(34) &
                            IIf(blnExport = False, "DOMESTIC", "") & Chr(34) & ", " & Chr(34) &
                            IIf(blnFresh = True, g_strKeepChilledDegText, "KEEP FROZEN") & Chr(34) & ", " & Chr(34) &
                            intOperator & Chr(34) & ", " & Chr(34) &
@@ -164,6 +164,7 @@ Partial Module mdlMain
         ofileBoninLabels.Write(strBarcode)
         ofileBoninLabels.Flush()
       End Using
+      SaveBoninglRoomLabelsDataTxt = True
     Catch ex As Exception
       Dim ErrNumber As Integer = Err.Number
       MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -320,18 +321,18 @@ Partial Module mdlMain
         'Create Product Production record if new product is found on this machine 
         Try
           ' A new row starts with the given quantity. If the insert fails, the update below is
-          ' skipped and nothing is reported.
-          strCommand = "INSERT INTO ProductProduction (fldProductCode,fldProductProductionMachine,fldProductProductionPackets,fldProductProductionPackedQTY,fldProductProductionPackedWeight) VALUES('" & Replace(strProductCode, "'", "''") & "','" & Replace(strMachineName, "'", "''") & "',0," & sngQTY & ",0)"
+          ' skipped and the error is shown.
+          strCommand = "INSERT INTO ProductProduction (fldProductCode,fldProductProductionMachine,fldProductProductionPackets,fldProductProductionPackedQTY,fldProductProductionPackedWeight) VALUES('" & Replace(strProductCode, "'", "''") & "','" & Replace(strMachineName, "'", "''") & "',0," & sngQTY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",0)"
           SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strCommand)
-          strCommand = "UPDATE ProductProduction SET fldProductProductionPackedQTY = " & sngQTY & " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") & "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
+          strCommand = "UPDATE ProductProduction SET fldProductProductionPackedQTY = " & sngQTY.ToString(System.Globalization.CultureInfo.InvariantCulture) & " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") & "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
           SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strCommand)
         Catch ex As Exception
-          'Ignore failures creating the record
+          MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
       Else
         ' This sets the count outright rather than adding to it, so callers must pass the running
         ' total for this product and machine.
-        strCommand = "UPDATE ProductProduction SET fldProductProductionPackedQTY = " & sngQTY & " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") & "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
+        strCommand = "UPDATE ProductProduction SET fldProductProductionPackedQTY = " & sngQTY.ToString(System.Globalization.CultureInfo.InvariantCulture) & " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") & "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
         SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strCommand)
       End If
     Catch ex As Exception
