@@ -35,31 +35,32 @@ Partial Module mdlMain
                                       "fldProductCode = '" & strSQLProductCode & "' AND fldProductProductionMachine = '" &
                                       strSQLMachineName & "'" & "")) = strProductCode Then
 
-                Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionPackedWeight = " & sngWeight &
+                Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionPackedWeight = " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                                        " WHERE fldProductCode = '" & strSQLProductCode &
                                        "' AND fldProductProductionMachine = '" & strSQLMachineName & "'"
                 SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
 
             Else
 
-                ' Errors from the insert and the follow-up update stop here, so they never reach
-                ' the message box of the outer handler.
+                ' Errors from the insert and the follow-up update are passed on to the message box
+                ' of the outer handler.
                 Try
 
                     ' A new row starts with packets and packed quantity at zero and carries the
                     ' weight in the same statement.
                     Dim strSQL As String = "INSERT INTO ProductProduction " &
                                            "(fldProductCode,fldProductProductionMachine,fldProductProductionPackets,fldProductProductionPackedQTY,fldProductProductionPackedWeight) " &
-                                           "VALUES('" & strSQLProductCode & "','" & strSQLMachineName & "',0,0," & sngWeight &
+                                           "VALUES('" & strSQLProductCode & "','" & strSQLMachineName & "',0,0," & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                                            ")"
                     SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
 
-                    strSQL = "UPDATE ProductProduction SET fldProductProductionPackedWeight = " & sngWeight &
+                    strSQL = "UPDATE ProductProduction SET fldProductProductionPackedWeight = " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                              " WHERE fldProductCode = '" & strSQLProductCode &
                              "' AND fldProductProductionMachine = '" & strSQLMachineName & "'"
                     SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
 
                 Catch ex As Exception
+                    Throw
                 End Try
 
             End If
@@ -92,7 +93,7 @@ Partial Module mdlMain
                                       "fldProductCode = '" & strSQLProductCode & "' AND fldProductProductionMachine = '" &
                                       strSQLMachineName & "'" & "")) = strProductCode Then
 
-                Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionTargetQTY = " & sngQTY &
+                Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionTargetQTY = " & sngQTY.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                                        " WHERE fldProductCode = '" & strSQLProductCode &
                                        "' AND fldProductProductionMachine = '" & strSQLMachineName & "'"
                 SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
@@ -105,16 +106,17 @@ Partial Module mdlMain
                     ' target quantity is non-zero.
                     Dim strSQL As String = "INSERT INTO ProductProduction " &
                                            "(fldProductCode,fldProductProductionMachine,fldProductProductionPackets,fldProductProductionPackedQTY,fldProductProductionPackedWeight,fldProductProductionTargetQTY) " &
-                                           "VALUES('" & strSQLProductCode & "','" & strSQLMachineName & "',0,0,0," & sngQTY &
+                                           "VALUES('" & strSQLProductCode & "','" & strSQLMachineName & "',0,0,0," & sngQTY.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                                            ")"
                     SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
 
-                    strSQL = "UPDATE ProductProduction SET fldProductProductionTargetQTY = " & sngQTY &
+                    strSQL = "UPDATE ProductProduction SET fldProductProductionTargetQTY = " & sngQTY.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                              " WHERE fldProductCode = '" & strSQLProductCode &
                              "' AND fldProductProductionMachine = '" & strSQLMachineName & "'"
                     SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
 
                 Catch ex As Exception
+                    Throw
                 End Try
 
             End If
@@ -145,7 +147,7 @@ Partial Module mdlMain
                                       "fldProductCode = '" & strSQLProductCode & "' AND fldProductProductionMachine = '" &
                                       strSQLMachineName & "'" & "")) = strProductCode Then
 
-                Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionTargetWGT = " & sngWeight &
+                Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionTargetWGT = " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                                        " WHERE fldProductCode = '" & strSQLProductCode &
                                        "' AND fldProductProductionMachine = '" & strSQLMachineName & "'"
                 SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
@@ -161,12 +163,13 @@ Partial Module mdlMain
                                            sngWeight & ")"
                     SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
 
-                    strSQL = "UPDATE ProductProduction SET fldProductProductionTargetWGT = " & sngWeight &
+                    strSQL = "UPDATE ProductProduction SET fldProductProductionTargetWGT = " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                              " WHERE fldProductCode = '" & strSQLProductCode &
                              "' AND fldProductProductionMachine = '" & strSQLMachineName & "'"
                     SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
 
                 Catch ex As Exception
+                    Throw
                 End Try
 
             End If
@@ -192,7 +195,7 @@ Partial Module mdlMain
 
             ' Update only: with no row for this product and machine, nothing changes and no error
             ' is raised.
-            Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionPicked = " & sngPicked &
+            Dim strSQL As String = "UPDATE ProductProduction SET fldProductProductionPicked = " & sngPicked.ToString(System.Globalization.CultureInfo.InvariantCulture) &
                                    " WHERE fldProductCode = '" & Replace(strProductCode, "'", "''") &
                                    "' AND fldProductProductionMachine = '" & Replace(strMachineName, "'", "''") & "'"
             SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL)
@@ -273,7 +276,7 @@ Partial Module mdlMain
 
         Finally
 
-            SQLDataSet.Dispose()
+            If SQLDataSet IsNot Nothing Then SQLDataSet.Dispose()
 
         End Try
 
