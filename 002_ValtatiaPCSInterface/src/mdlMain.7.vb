@@ -301,7 +301,7 @@ Partial Module mdlMain
             ' as a failed logon here.
             If LogonUser(g_strEsperaGuestUser, g_strEsperaIPAddress, g_strEsperaGuestPass, 9, 0, userHandle) Then
                 ' use the identity to impersonate'
-                Using New WindowsIdentity(userHandle).Impersonate()
+                Using identity As New WindowsIdentity(userHandle), impersonation As WindowsImpersonationContext = identity.Impersonate()
 
                     ' The impersonation lasts only inside the Using block, so both returns go back
                     ' to the original identity.
@@ -321,6 +321,10 @@ Partial Module mdlMain
 
         Catch ex As Exception
             Throw ex
+        Finally
+            If userHandle <> IntPtr.Zero Then
+                CloseHandle(userHandle)
+            End If
         End Try
 
     End Function
