@@ -342,6 +342,7 @@ Partial Module mdlMain
         Dim strLocalFileNameAufrufdaten As String
         Dim strLocalFileNameWerbetext As String
         Dim strLocalFileNameZutaten As String
+        Dim objProgress As frmProgress = Nothing
 
         Try
 
@@ -363,7 +364,7 @@ Partial Module mdlMain
             intProgress = 0
             dstAllProduct = ReturnSQLDatabaseTableDataset("SELECT * FROM PRODUCT WHERE (fldProductActive = 1)")
 
-            Dim objProgress As New frmProgress()
+            objProgress = New frmProgress()
             objProgress.Show()
             objProgress.lblPrompt.Text = "Please wait downloading products to Espera Machine ..."
             objProgress.pbrMain.Minimum = 0
@@ -488,6 +489,7 @@ Partial Module mdlMain
 
             End If
 
+            objProgress.pbrMain.Maximum = 100
             objProgress.pbrMain.Value = 100
             objProgress.lblPrompt.Text = "Completed!"
             System.Windows.Forms.Application.DoEvents()
@@ -498,6 +500,9 @@ Partial Module mdlMain
 
 
         Catch ex As Exception
+
+            If objProgress IsNot Nothing Then objProgress.Close()
+            MessageBox.Show("Exception Number: " & Err.Number.ToString & vbCrLf & vbCrLf & "Exception Information :" & ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
