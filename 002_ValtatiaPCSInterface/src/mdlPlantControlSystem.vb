@@ -204,7 +204,7 @@ Module mdlPlantControlSystem
                 SendEmailSmartHostChilkat2(GetConfigItem("SMTPServer"), GetConfigItem("SMTPUserNoProduct"),
                                   GetConfigItem("SMTPPasswordNoProduct"), "",
                                   GetConfigItem_SMS("SMTPEmailFROMNoProduct"), GetConfigItem_SMS("SMTPEmailToNoProduct"),
-                                  Replace(Replace(strEmail, vbTab, " "), vbNewLine, vbTab), strEmail)
+                                  Replace(Replace(strEmail, vbTab, " "), vbNewLine, vbTab), "<pre>" & System.Net.WebUtility.HtmlEncode(strEmail) & "</pre>")
 
             End If
 
@@ -248,8 +248,7 @@ Module mdlPlantControlSystem
 
 
         Try
-            Dim smtp As New SmtpClient(g_strSMTPServer)
-            Using mailMessage = New MailMessage()
+            Using smtp As New SmtpClient(g_strSMTPServer), mailMessage As New MailMessage()
                 mailMessage.From = New MailAddress(strFrom)
                 mailMessage.[To].Add(strTo)
                 mailMessage.Subject = strSubject
