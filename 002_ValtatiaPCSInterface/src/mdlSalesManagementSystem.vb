@@ -97,7 +97,7 @@ Module mdlSalesManagementSystem
     ''' The arguments are joined into the SQL text as given, so callers must quote and escape any
     ''' values in strCriteria. The function returns the last non-null value of the first column
     ''' across all rows. It returns Nothing when there is no row, every value is NULL, or any error
-    ''' occurs. Errors here are swallowed with no message.
+    ''' occurs. Errors are shown in a message box.
     ''' </summary>
     Public Function GetFieldFromTable_SMS(strFieldName As String, strTable As String, strCriteria As String) As Object
         Dim mySqlCommand As System.Data.SqlClient.SqlCommand
@@ -126,7 +126,7 @@ Module mdlSalesManagementSystem
                 mySqlConnection.Close()
             End Using
         Catch ex As Exception
-
+            MessageBox.Show("Exception Number: " & Err().Number.ToString() & ControlChars.NewLine & ControlChars.NewLine & "Exception Information :" & ex.ToString(), "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Return objField
@@ -265,7 +265,7 @@ Module mdlSalesManagementSystem
 
         Try
             'UPDATE SQL FIELD
-            SQLQuery = "UPDATE OrdersDetails SET OrderItemWeight =  " & sngWeight & "  WHERE (OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")"
+            SQLQuery = "UPDATE OrdersDetails SET OrderItemWeight =  " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & "  WHERE (OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")"
             SqlHelper.ExecuteNonQuery(g_strConnectionStringSMS, CommandType.Text, SQLQuery)
 
             'TEST TO SEE IF THE ITEM IS NOW FULLY PICKED
@@ -510,7 +510,9 @@ Module mdlSalesManagementSystem
 
         Try
             'Check If Order Is Already Existing For That Date For That Company
-            AddItemToNewOrder_SMS = CreateNewOrderBasedOnExisting_SMS(dteOrderDate, lngOrderID)
+            Dim lngNewOrderID As Long = CreateNewOrderBasedOnExisting_SMS(dteOrderDate, lngOrderID)
+            If lngNewOrderID = 0 Then Exit Try
+            AddItemToNewOrder_SMS = lngNewOrderID
 
             AddItemToExistingOrder_SMS(AddItemToNewOrder_SMS, lngOrderID, lngProductID)
 
@@ -562,6 +564,11 @@ Module mdlSalesManagementSystem
                     cnnMySQL.Open()
                     dadDestination.Fill(dstDestination)
 
+                    Dim cmdInsert As SqlCommand = cmbDestination.GetInsertCommand().Clone()
+                    cmdInsert.CommandText = cmdInsert.CommandText & "; SELECT SCOPE_IDENTITY() AS OrderID"
+                    cmdInsert.UpdatedRowSource = UpdateRowSource.FirstReturnedRecord
+                    dadDestination.InsertCommand = cmdInsert
+
                     'ADD EVERY FIELD WITHOUT KEY
                     intDestination = 0
                     For Each dtrSourceRow In dstSMS.Tables(0).Rows
@@ -600,6 +607,8 @@ Module mdlSalesManagementSystem
                                     dtrNewRow(intDestination) = 0
                                 Case Is = "OrderHalfPackaged"
                                     dtrNewRow(intDestination) = 0
+                                Case Is = "OrderPackaged"
+                                    dtrNewRow(intDestination) = 0
                                 Case Is = "OrderDelivery"
                                     dtrNewRow(intDestination) = 0
                                 Case Is = "OrderAccountID"
@@ -627,16 +636,18 @@ Module mdlSalesManagementSystem
                     'WRITE RECORD TO DATABASE
                     dadDestination.Update(dstDestination)
                     dstDestination.AcceptChanges()
-                End If
 
-                'RETURN THE NEW ORDER ID
-                CreateNewOrderBasedOnExisting_SMS = GetLastOrderID_SMS()
+                    'RETURN THE NEW ORDER ID
+                    CreateNewOrderBasedOnExisting_SMS = dtrNewRow("OrderID")
+                End If
             End If
 
         Catch ex As Exception
 
             MessageBox.Show("Exception Number: " & Err().Number.ToString() & ControlChars.NewLine & ControlChars.NewLine & "Exception Information :" & ex.ToString(), "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+        Finally
+            If cnnMySQL IsNot Nothing Then cnnMySQL.Dispose()
         End Try
     End Function
 
@@ -754,6 +765,8 @@ Module mdlSalesManagementSystem
 
             MessageBox.Show("Exception Number: " & Err().Number.ToString() & ControlChars.NewLine & ControlChars.NewLine & "Exception Information :" & ex.ToString(), "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+        Finally
+            If cnnMySQL IsNot Nothing Then cnnMySQL.Dispose()
         End Try
     End Sub
 
@@ -863,7 +876,10 @@ Module mdlSalesManagementSystem
 
                     'OKAY TO CONTINUE
                     'ADD SERIAL NUMBER TO ORDER NOTE
-                    NewOrderItemNote = GetFieldFromTable_SMS("OrderItemNote", "OrdersDetails", "(OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")")
+                    Using cmdNote As New SqlCommand("SELECT OrderItemNote FROM OrdersDetails WHERE (OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")", cnnMySQL)
+                        Dim objNote As Object = cmdNote.ExecuteScalar()
+                        If objNote IsNot Nothing AndAlso Not IsDBNull(objNote) Then NewOrderItemNote = objNote
+                    End Using
                     ' A transaction ID above zero takes precedence, and strSerial is then ignored.
                     ' Serials build up as "SERIAL NO: 5, 9", and substitute serials get an S
                     ' prefix, e.g. "SERIAL NO: S77". ResetOrderProductPick_SMS cuts the note at
@@ -904,9 +920,9 @@ Module mdlSalesManagementSystem
                         ' Weight and quantity are added to the stored totals rather than
                         ' overwritten, so repeated scans accumulate. Example: stored 2 and 1.5 kg,
                         ' plus intQTY 1 and sngWeight 0.7, gives 3 and 2.2 kg.
-                        SQLQuery = "UPDATE OrdersDetails SET OrderItemWeight = OrderItemWeight + " & sngWeight & ", OrderItemQuantity = OrderItemQuantity + " & intQTY & " , OrderItemNote = '" & Replace(NewOrderItemNote, "'", "''") & "' WHERE (OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")"
+                        SQLQuery = "UPDATE OrdersDetails SET OrderItemWeight = OrderItemWeight + " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", OrderItemQuantity = OrderItemQuantity + " & intQTY & " , OrderItemNote = '" & Replace(NewOrderItemNote, "'", "''") & "' WHERE (OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")"
                     Else
-                        SQLQuery = "UPDATE OrdersDetails SET OrderItemWeight = OrderItemWeight + " & sngWeight & ", OrderItemQuantity = OrderItemQuantity + " & intQTY & " , OrderItemNote = '" & Replace(NewOrderItemNote, "'", "''") & "' WHERE (OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")"
+                        SQLQuery = "UPDATE OrdersDetails SET OrderItemWeight = OrderItemWeight + " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", OrderItemQuantity = OrderItemQuantity + " & intQTY & " , OrderItemNote = '" & Replace(NewOrderItemNote, "'", "''") & "' WHERE (OrderID = " & lngOrderID & ") AND (ProductID = " & lngProductID & ")"
                     End If
 
                     'UPDATE SQL FIELD
