@@ -102,7 +102,7 @@ Public Class ucKPISecondary
 
     End Sub
 
-    Private Sub lblActual_TextChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub lblActual_TextChanged(sender As System.Object, e As System.EventArgs) Handles lblActual.TextChanged
         RaiseEvent ActualValueChanged()
     End Sub
 
