@@ -20,9 +20,9 @@ Public Class clsWriteLog3
 
                 sw.WriteLine("--------------------------------------------")
                 If blnIsSender Then
-                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 Else
-                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 End If
                 sw.WriteLine(strLogDetails)
                 sw.WriteLine("")
@@ -46,9 +46,9 @@ Public Class clsWriteLog3
             Using sw As StreamWriter = New StreamWriter(strFilePath, True)
 
                 If blnIsSender Then
-                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Sending Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 Else
-                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy hh:mm:ss.ff"))
+                    sw.WriteLine("Receiving Data ---" & Format(Now, "dd/MM/yyyy HH:mm:ss.ff"))
                 End If
                 sw.WriteLine("--------------------------------------------")
                 sw.WriteLine(strdata)

@@ -164,7 +164,7 @@ Partial Public Class frmPickOrderByProduct_V1
                         ' before Start; only the second packet is logged.
                         m_ThreadLog = New Thread(AddressOf m_clsWriteLogThread.WriteLog)
                         clsWriteLog.strFilePath = ConfigurationManager.AppSettings("LogFilePath").ToString
-                        clsWriteLog.strLogDetails = "[" & Format(Now, "hh:mm:ss.ff") & "]" & "RX : " & strDataERM
+                        clsWriteLog.strLogDetails = "[" & Format(Now, "HH:mm:ss.ff") & "]" & "RX : " & strDataERM
                         clsWriteLog.blnIsSender = True
                         m_ThreadLog.Start()
                     Catch exp As Exception
