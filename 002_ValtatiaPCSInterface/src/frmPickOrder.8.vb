@@ -305,7 +305,7 @@ Partial Public Class frmPickOrder
             tmrSchedule.Enabled = False
             If g_blnSyncSchedule Then
                 Dim strNowTime As String = Now.ToString("hh:mm tt")
-                Dim lastSynced As DateTime = Date.Parse(g_AppSettings.LastSynced)
+                Dim lastSynced As DateTime = DateTime.ParseExact(g_AppSettings.LastSynced, "dd/MM/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.CurrentCulture)
                 ' The time must match g_strScheduleTime to the minute in "hh:mm tt" form, so the
                 ' timer interval has to be under a minute or the matching minute can be skipped.
                 ' The date test stops repeat runs: at "06:00 AM" the first tick syncs and writes
@@ -319,7 +319,7 @@ Partial Public Class frmPickOrder
                 End If
             End If
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError("Scheduled sync failed: " & ex.ToString())
         Finally
             tmrSchedule.Enabled = True
         End Try
