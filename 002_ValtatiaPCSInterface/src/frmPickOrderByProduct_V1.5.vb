@@ -24,7 +24,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
     Public Sub UpdateProductPackedWeight(ByVal strCurrentProductCode As String, ByVal sngWeight As Single)
         Try
-            Dim strSQL As String = "UPDATE Product SET fldProductPackedWeight = " & sngWeight & " WHERE fldProductCode = @ProductCode"
+            Dim strSQL As String = "UPDATE Product SET fldProductPackedWeight = " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & " WHERE fldProductCode = @ProductCode"
             SqlHelper.ExecuteNonQuery(g_strConnectionString, CommandType.Text, strSQL, New SqlParameter("@ProductCode", If(strCurrentProductCode, "")))
 
             UpdateProductProductionMachinePackedWeight(strCurrentProductCode, GetDomainComputer, sngWeight)
