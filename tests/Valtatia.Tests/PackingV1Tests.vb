@@ -191,6 +191,8 @@ Public Class PackingV1Tests
     <Fact>
     Public Sub DownloadProducts_AfterConfirmingWritesEveryActiveProductToTheMachine()
         LoadSettings("LoadConfiguration", "t_v1_download")
+        TestDatabase.Execute("t_v1_download", "UPDATE PRODUCT SET fldProductNutritionServes = 4, fldProductNutritionSize = 100, fldProductNutritionEnergy = 500, fldProductNutritionProtein = 20, " &
+            "fldProductNutritionFatTotal = 5, fldProductNutritionFat = 2, fldProductNutritionCarbTotal = 1, fldProductNutritionSugars = 0, fldProductNutritionSodium = 60, fldProductNutritionPotassium = 300")
         Dim strMachine As String = ""
         WithLabellingMachine(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()), "",
             Sub(strMachineLog)
@@ -203,6 +205,8 @@ Public Class PackingV1Tests
             End Sub)
         Assert.Contains("FILE SD_Zutatentext.CSV", strMachine)
         Assert.Contains("FILE SD_Werbetext.CSV", strMachine)
+        ' The nutrition line ends in size, serves and its command, each quoted once.
+        Assert.Contains("'100g','4','U/I'", strMachine)
         Assert.Contains("'Beef Rump Steak'", strMachine)
     End Sub
 

@@ -41,6 +41,8 @@ Public Class PackingV2Tests
                     Assert.Equal({"1234", "1", "0.505"}, {frm.dgProducts.ActiveRow.Cells("fldProductCode").Value.ToString(), CInt(frm.dgProducts.ActiveRow.Cells("fldProductProductionPackedQTY").Value).ToString(), CDec(frm.dgProducts.ActiveRow.Cells("fldProductProductionPackedWeight").Value).ToString("F3")})
                     frm.btnStop.PerformClick()
                     Assert.True(frm.gbxProductSelection.Enabled)
+                    ' Three items to a pack: the partial carton's one pack counts three pieces.
+                    TestDatabase.Execute(g_strDatabaseNamePCS, "UPDATE ProductProduction SET fldProductProductionItemPerPack = 3")
                     frm.btnPrintPartialCarton.PerformClick()
                     frm.btnReprintProductCarton.PerformClick()
                     Assert.True(WaitFor(Function() Labels(strOut).Length = 3, 30), "no partial carton label or no reprint")
@@ -61,7 +63,7 @@ Public Class PackingV2Tests
         Assert.Contains("RX 701[0]1|1\", strMachine)
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(strMachine, "RX 824\[0\]1\|").Count)
         ' Tray mode: the full carton and the partial one are booked as cartons, the full one with its label.
-        Assert.Equal("2|1.0100|1 1|0.5050|1", Scalar("SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight, '|', fldTransactionCarton) ORDER BY fldTransactionID SEPARATOR ' ') FROM [TRANSACTION]"))
+        Assert.Equal("2|1.0100|1 3|0.5050|1", Scalar("SELECT GROUP_CONCAT(CONCAT(fldTransactionPieces, '|', fldTransactionNetWeight, '|', fldTransactionCarton) ORDER BY fldTransactionID SEPARATOR ' ') FROM [TRANSACTION]"))
         Assert.Equal("0", Scalar("SELECT CAST(fldProductProductionPackedQTY AS INT) FROM ProductProduction"))
         Dim arrLabels = Labels(strOut)
         Assert.Contains("fldLabelNetWeightKg=1.010", arrLabels(0))

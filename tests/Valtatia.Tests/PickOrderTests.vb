@@ -124,6 +124,12 @@ Public Class PickOrderTests
             ClickRow(frm.dgPendingOrderDetails, 0)
             frm.btnResetLinePick.PerformClick()
             Assert.Equal("4|0|0.0000", Scalar("t_pick_history_sms", strLine))
+            ' Lowered on a finished (inactive) order: the product's row shows the new total.
+            TestDatabase.Execute("t_pick_history_sms", "UPDATE Orders SET OrderInactive = 1")
+            ClickRow(frm.dgPendingOrderDetails, 0)
+            Keypad.Enqueue("2")
+            frm.btnAdjustQtyOrder.PerformClick()
+            Assert.Equal("2", frm.dgPendingOrders.ActiveRow.Cells("ORD").Value.ToString())
             frm.Close()
         End Using
     End Sub
