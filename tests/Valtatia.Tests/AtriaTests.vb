@@ -69,6 +69,7 @@ Public Class AtriaTests
     Public Sub PickDetails_SearchKeypadsListsAndOrderLock()
         LoadAtriaOrder("t_atria_details")
         TestDatabase.Execute("t_atria_details", "INSERT INTO PRODUCTEXPIRY VALUES ('1234', 1, 'TRAY', 5), ('1234', 1, 'VAC', 9); INSERT INTO CONFIG VALUES ('BoningRoomTareEspera Tray', '0.025', NULL)")
+        TestDatabase.Execute("t_atria_details_sms", "UPDATE Orders SET OrderNote = 'Call first'")
         g_AppSettings.EnableSearchCustomertButton = True
         Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrderAtria()
             frm.Show()
@@ -77,6 +78,7 @@ Public Class AtriaTests
             Next
             frm.btnSearch.PerformClick()
             ClickRow(frm.dgPendingOrderDetails, 0)
+            Assert.Equal("ORDER NOTE: Call first", frm.lblOrderNote.Text)
             ClickOn(frm.txtPackTare)
             ClickOn(frm.txtPackage)
             ClickOn(frm.txtItemsPerPack)
