@@ -52,6 +52,7 @@ Partial Public Class frmMain
                 Dim tempForm As New frmKeyboardNumeric
                 g_strKeyboard = ""
                 tempForm.ShowDialog()
+                tempForm.Dispose()
                 ' An empty entry means the keyboard was closed without a value, and nothing is
                 ' written. IsNumeric also accepts decimal and negative text, which CSng keeps as
                 ' entered, so "12.5" is stored as 12.5.
@@ -226,6 +227,7 @@ Partial Public Class frmMain
                 Dim tempForm As New frmKeyboardNumeric
                 tempForm.lblPrompt.Text = "PACKS/CARTON: "
                 tempForm.ShowDialog()
+                tempForm.Dispose()
                 ' The entry is converted before the box is filled. An empty or non-numeric entry
                 ' makes CInt throw; the catch reports it, the box and neither table are updated,
                 ' and g_intCurrentPacksCarton keeps its old value.
@@ -283,6 +285,7 @@ Partial Public Class frmMain
             Dim tempForm As New frmKeyboardNumeric
             tempForm.lblPrompt.Text = "ITEMS/PACK: "
             tempForm.ShowDialog()
+            tempForm.Dispose()
             ' CInt throws on an empty entry, leaving the previous value. It rounds halves to even,
             ' so "2.5" becomes 2 and "3.5" becomes 4.
             g_intCurrentItemsPerPacks = CInt(g_strKeyboard)
@@ -402,6 +405,7 @@ Partial Public Class frmMain
                 Dim tempForm As New frmKeyboardNumeric
                 g_strKeyboard = ""
                 tempForm.ShowDialog()
+                tempForm.Dispose()
 
                 If g_strKeyboard <> "" And IsNumeric(g_strKeyboard) Then
 

@@ -51,6 +51,7 @@ Partial Public Class frmPickOrderByProduct_V1
                 Dim frmNumericKeyboard = New frmKeyboardNumeric()
                 frmNumericKeyboard.lblPrompt.Text = "WGT PICKED:"
                 frmNumericKeyboard.ShowDialog()
+                frmNumericKeyboard.Dispose()
                 If g_strKeyboard <> "" Then
                     ' The keyboard text is converted implicitly. A non-numeric entry throws here,
                     ' before anything is saved, and goes to the handler below.
@@ -105,6 +106,7 @@ Partial Public Class frmPickOrderByProduct_V1
                 Dim frmNumericKeyboard = New frmKeyboardNumeric()
                 frmNumericKeyboard.lblPrompt.Text = "QTY PICKED:"
                 frmNumericKeyboard.ShowDialog()
+                frmNumericKeyboard.Dispose()
                 If g_strKeyboard <> "" Then
                     ' An empty entry skips the update below, as the weight button does.
                     sngCurrentWeight = g_strKeyboard
@@ -361,6 +363,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
                 frmNumericKeyboard.lblPrompt.Text = "PACKS/CARTON: "
                 frmNumericKeyboard.ShowDialog()
+                frmNumericKeyboard.Dispose()
                 ' The keyboard text goes straight into the box, and then into the global and the
                 ' database without further checks.
                 txtPacksPerCarton.Text = g_strKeyboard
@@ -408,6 +411,7 @@ Partial Public Class frmPickOrderByProduct_V1
 
                 frmNumericKeyboard.lblPrompt.Text = "OFFSET: "
                 frmNumericKeyboard.ShowDialog()
+                frmNumericKeyboard.Dispose()
                 txtPackageOffset.Text = g_strKeyboard
             Else
                 MsgBox("PLease Select Product First.", vbExclamation, "Product Selection Error")
@@ -509,6 +513,7 @@ Partial Public Class frmPickOrderByProduct_V1
             Dim frmNumericKeyboard = New frmKeyboardNumeric()
             frmNumericKeyboard.lblPrompt.Text = "ITEMS/PACK: "
             frmNumericKeyboard.ShowDialog()
+            frmNumericKeyboard.Dispose()
             g_intCurrentItemsPerPacks = g_strKeyboard
             txtItemsPerPack.Text = g_intCurrentItemsPerPacks.ToString
             UpdateScreenRetailReadyProductInfo()
