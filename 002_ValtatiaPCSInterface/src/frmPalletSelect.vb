@@ -9,10 +9,10 @@ Public Class frmPalletSelect
     ''' </summary>
     Private Sub LoadData()
 
-        ' CDate reads this text in the current culture, so the dd/MM/yyyy text set on this form
-        ' only parses as intended where that culture reads the day first.
-        Dim dteDateFrom As Date = CDate(txtDateFrom.Text)
-        Dim dteDateTo As Date = CDate(txtDateTo.Text)
+        ' These boxes are only ever filled as dd/MM/yyyy, so they are parsed with that exact
+        ' format whatever the culture's day and month order.
+        Dim dteDateFrom As Date = DateTime.ParseExact(txtDateFrom.Text, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture)
+        Dim dteDateTo As Date = DateTime.ParseExact(txtDateTo.Text, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture)
         Dim dt As DataTable = clsDbPCSPallet.GetPallets(txtPalletNo.Text.Trim, dteDateFrom, dteDateTo)
 
         dgPallet.DataSource = dt
