@@ -236,8 +236,8 @@ Partial Public Class frmPickOrder
                 Dim lngOrderID As Long = dgPendingOrderDetails.ActiveRow.Cells("OrderID").Value
                 Using frmKeypad As New frmKeypadNumeric("WGT PICKED: ", "", "", True, False)
                     If frmKeypad.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                        Dim intNewPickedWGT As Decimal = ParseDecimal(frmKeypad.Value, 0D, -1)
-                        UpdateOrderProductPickedWeight_SMS(lngOrderID, CLng(strProductID), intNewPickedWGT)
+                        Dim decNewPickedWGT As Decimal = ParseDecimal(frmKeypad.Value, 0D, -1)
+                        UpdateOrderProductPickedWeight_SMS(lngOrderID, CLng(strProductID), decNewPickedWGT)
                         LoadOrderDetailsPickByProduct(CLng(strProductID), strProductType, lngOrderID)
                     End If
                 End Using

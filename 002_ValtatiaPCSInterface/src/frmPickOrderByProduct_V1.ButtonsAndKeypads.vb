@@ -100,8 +100,8 @@ Partial Public Class frmPickOrderByProduct_V1
             m_sngCurrentWeight = 0
 
             If g_lngCurrentProductID > 0 Then
-                Dim sngCurrentWeight As Int32
-                sngCurrentWeight = 0
+                Dim intCurrentQty As Int32
+                intCurrentQty = 0
                 g_strKeyboard = ""
                 Dim frmNumericKeyboard = New frmKeyboardNumeric()
                 frmNumericKeyboard.lblPrompt.Text = "QTY PICKED:"
@@ -109,9 +109,9 @@ Partial Public Class frmPickOrderByProduct_V1
                 frmNumericKeyboard.Dispose()
                 If g_strKeyboard <> "" Then
                     ' An empty entry skips the update below, as the weight button does.
-                    sngCurrentWeight = g_strKeyboard
-                    UpdateOrderProductPicked_SMS(lngOrderDetailID, g_lngCurrentProductID, sngCurrentWeight)
-                    lblPrompt.Text = g_strCurrentProductDescription & " @ " & sngCurrentWeight & " Picked."
+                    intCurrentQty = g_strKeyboard
+                    UpdateOrderProductPicked_SMS(lngOrderDetailID, g_lngCurrentProductID, intCurrentQty)
+                    lblPrompt.Text = g_strCurrentProductDescription & " @ " & intCurrentQty & " Picked."
                     lblPrompt.BackColor = Control.DefaultBackColor
                     lblPrompt.ForeColor = Color.Green
                     ' DoEvents lets the prompt repaint before the grid refresh, which may take a
