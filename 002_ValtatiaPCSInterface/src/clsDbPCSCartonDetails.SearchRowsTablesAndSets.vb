@@ -1065,7 +1065,7 @@ Partial Friend NotInheritable Class clsDbPCSCartonDetails
         ' Only column names, each optionally followed by ASC or DESC, separated by commas pass, so
         ' "[CartonDate] DESC, ProductCode" or "CartonDetails.CartonDate ASC" is accepted,
         ' while any quote, semicolon, hyphen or parenthesis rejects the whole clause.
-        If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?)*\s*$", RegexOptions.IgnoreCase) Then
+        If Not IsOrderByColumnList(strOrderBy) Then
             Throw New ArgumentException(
                 "Invalid characters in sort clause.", "strOrderBy")
         End If

@@ -679,12 +679,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
         ' plain or bracketed, optionally dotted, and optionally followed by COLLATE and ASC or
         ' DESC. "[ProductCode] DESC, CreatedDate" passes; anything with quotes, semicolons,
         ' dashes or parentheses (e.g. "LEN(ProductCode)") throws.
-        Dim strName As String = "(?:\[[\w\s]+\]|\w+)"
-        Dim strItem As String = strName & "(?:\s*\.\s*" & strName & ")*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?"
-        If strOrderBy IsNot Nothing AndAlso _
-                Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, _
-                    "^\s*(?:" & strItem & "(?:\s*,\s*" & strItem & ")*)?\s*$", _
-                    System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+        If Not String.IsNullOrWhiteSpace(strOrderBy) AndAlso Not IsOrderByColumnList(strOrderBy) Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' The text is returned unchanged and goes straight into the SQL. Column names in it are

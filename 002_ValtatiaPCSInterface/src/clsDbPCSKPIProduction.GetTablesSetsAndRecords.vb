@@ -894,7 +894,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIProduction
             Next
             ' The words must be column names, each followed at most by ASC or DESC, so no second
             ' statement gets through.
-            If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?)*\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then Throw New ApplicationException("Invalid ORDER BY expression: " & strOrderBy)
+            If Not IsOrderByColumnList(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY expression: " & strOrderBy)
         End If
         ' The expression is returned as given, not rewritten, so column names and ASC/DESC reach
         ' the server exactly as the caller wrote them.

@@ -14,7 +14,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
     ''' </summary>
     Private Shared Function CheckOrderBy(strOrderBy As String) As String
         'Allow only column names, brackets, dots, commas and spaces in the sort clause
-        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?)*\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not IsOrderByColumnList(strOrderBy) Then
             ' This is thrown inside the callers' Try blocks, so it reaches the caller wrapped in a
             ' further ApplicationException.
             Throw New ApplicationException("Invalid sort clause: " & strOrderBy)

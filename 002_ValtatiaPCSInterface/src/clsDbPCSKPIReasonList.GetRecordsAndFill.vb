@@ -772,7 +772,7 @@ Partial Friend NotInheritable Class clsDbPCSKPIReasonList
         ' followed by ASC or DESC. "[ReasonDescription] DESC, ReasonID" passes, but any clause with quotes, semicolons,
         ' parentheses or dashes throws. The text that passes is inserted into the SQL as written,
         ' so it must name real KPIReasonList columns.
-        If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\s*\.\s*(?:\[[\w\s]+\]|\w+))*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?)*\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+        If Not IsOrderByColumnList(strOrderBy) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
     End Sub

@@ -294,6 +294,17 @@ Public Class clsMethods
         Return strNewPacket
     End Function
 
+    ''' <summary>
+    ''' True when the text is a comma-separated list of column names, each plain or bracketed,
+    ''' optionally dotted, and optionally followed by COLLATE and ASC or DESC, so it can follow
+    ''' ORDER BY with no second statement after it. "[ProductCode] DESC, CreatedDate" passes.
+    ''' </summary>
+    Friend Shared Function IsOrderByColumnList(strOrderBy As String) As Boolean
+        Dim strName As String = "(?:\[[\w\s]+\]|\w+)"
+        Dim strItem As String = strName & "(?:\s*\.\s*" & strName & ")*(?:\s+COLLATE\s+\w+)?(?:\s+(?:ASC|DESC))?"
+        Return Regex.IsMatch(strOrderBy, "^\s*" & strItem & "(?:\s*,\s*" & strItem & ")*\s*$", RegexOptions.IgnoreCase)
+    End Function
+
     Public Shared Function ReplaceString(ByVal strInput As String,
                                          ByVal strFind As String,
                                          ByVal strReplace As String,
