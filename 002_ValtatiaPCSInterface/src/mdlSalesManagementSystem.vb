@@ -651,24 +651,6 @@ Module mdlSalesManagementSystem
         End Try
     End Function
 
-    Public Function GetLastOrderID_SMS() As Long
-        Dim dstSMS As DataSet
-        Try
-            'RETURNS THE ID OF THE LAST ORDER CREATED
-            GetLastOrderID_SMS = 0
-
-            dstSMS = ReturnSQLDatabaseTableDataset_SMS("SELECT MAX(OrderID) AS MaxID FROM dbo.Orders")
-            If dstSMS.Tables(0).Rows.Count > 0 Then
-                GetLastOrderID_SMS = dstSMS.Tables(0).Rows(0)("MaxID")
-            End If
-
-        Catch ex As Exception
-
-            MessageBox.Show("Exception Number: " & Err().Number.ToString() & ControlChars.NewLine & ControlChars.NewLine & "Exception Information :" & ex.ToString(), "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-        End Try
-    End Function
-
     ''' <summary>
     ''' Appends a copy of line lngProductID from order lngOrderID onto order strOrderID. The copy
     ''' carries only the unpicked remainder, and its picking fields are zeroed. Nothing is added
