@@ -97,7 +97,9 @@ Public Class clsBizerbaListener
             ' Handshake
             Log("Waiting for " & abytHandshake.Length & " bytes of handshake")
             Do Until intTotal >= abytHandshake.Length
-                intTotal += m_nsStream.Read(abytHandshake, intTotal, abytHandshake.Length - intTotal)
+                Dim intRead As Integer = m_nsStream.Read(abytHandshake, intTotal, abytHandshake.Length - intTotal)
+                If intRead = 0 Then Throw New IO.EndOfStreamException("The scale closed the connection during the handshake.")
+                intTotal += intRead
                 Log("Read handshake byte " & intTotal)
             Loop
 
@@ -115,8 +117,8 @@ Public Class clsBizerbaListener
                 m_nsStream.Dispose()
             End If
             If Not m_tcSocket Is Nothing Then m_tcSocket.Close()
-            If Not m_tlListener Is Nothing Then m_tlListener.Stop()
-            If Not m_tlListener Is Nothing Then RaiseEvent ThreadException("Exception in OnConnection: " & ex.GetType.Name & ": " & ex.Message)
+            If Not m_tlListener Is Nothing AndAlso m_tlListener Is tlListener Then m_tlListener.Stop()
+            If Not m_tlListener Is Nothing AndAlso m_tlListener Is tlListener Then RaiseEvent ThreadException("Exception in OnConnection: " & ex.GetType.Name & ": " & ex.Message)
         End Try
     End Sub
 
@@ -176,7 +178,7 @@ Public Class clsBizerbaListener
             Select Case command
                 Case Asc("T")                                                           ' Logon message #1
                     Log("Logon message #1 received. " & m_bbBuffer.Length & " bytes remain.")
-                    If m_bbBuffer.Length < 9 OrElse m_bbBuffer.Length < (CInt(m_bbBuffer(7)) << 8 Or (m_bbBuffer(7) + 8)) Then Exit Sub
+                    If m_bbBuffer.Length < 9 OrElse m_bbBuffer.Length < 8 + ((CInt(m_bbBuffer(6)) << 8) Or CInt(m_bbBuffer(7))) Then Exit Sub
                     If m_bbBuffer.Length < 8 + ((CInt(m_bbBuffer(6)) << 8) Or CInt(m_bbBuffer(7))) Then Exit Sub
                     Log("We have enough data. " & m_bbBuffer.Length & " bytes remain.")
                     m_bbBuffer.Discard(6)
@@ -211,7 +213,7 @@ Public Class clsBizerbaListener
 
                     Select Case command                                                      ' ScaleMessageType
                         Case Asc("6")                                                   ' Weight message
-                            If m_bbBuffer.Length < 8 Then Exit Sub
+                            If m_bbBuffer.Length < 8 OrElse m_bbBuffer.Length < 8 + ((CInt(m_bbBuffer(6)) << 8) Or CInt(m_bbBuffer(7))) Then Exit Sub
                             m_bbBuffer.Discard(6)
                             Log("Weight message received. " & m_bbBuffer.Length & " bytes remain.")
 

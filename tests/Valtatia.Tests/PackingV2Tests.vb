@@ -199,6 +199,49 @@ Public Class PackingV2Tests
         Assert.Empty(lstErrors)
     End Sub
 
+    ''' <summary>The Bizerba weight listener, started twice, with a scale that logs on and sends a weight in two parts, then one that leaves before its handshake.</summary>
+    <Fact>
+    Public Sub BizerbaListener_LogonAndAWeightInTwoPartsAreAnswered_AScaleLeavingEarlyIsReported()
+        Dim lstErrors As New Concurrent.ConcurrentQueue(Of String)
+        Dim lstWeights As New Concurrent.ConcurrentQueue(Of Decimal)
+        Dim objListener As New clsBizerbaListener(m_intPCPort)
+        AddHandler objListener.ThreadException, Sub(strException) lstErrors.Enqueue(strException)
+        AddHandler objListener.GotWeight, Sub(sender, e) lstWeights.Enqueue(e.Weight)
+        objListener.StartListening()
+        objListener.StartListening()
+        Threading.Thread.Sleep(500)
+        Using tc As New Net.Sockets.TcpClient("127.0.0.1", m_intPCPort)
+            Dim s = tc.GetStream()
+            s.ReadTimeout = 5000
+            Dim Ack = Function()
+                          Dim abyt(9) As Byte, intRead = 0
+                          Do While intRead < 10
+                              intRead += s.Read(abyt, intRead, 10 - intRead)
+                          Loop
+                          Return Text.Encoding.ASCII.GetString(abyt)
+                      End Function
+            Dim Send = Sub(abyt As Byte()) s.Write(abyt, 0, abyt.Length)
+            Send(Text.Encoding.ASCII.GetBytes(New String("S"c, 24)))
+            Assert.Equal("BIZERBA_OK", Ack())
+            ' Logon message #1 with a 5-byte device ID.
+            Send({&HD0, AscW("T"c), 0, 0, 0, 0, 0, 5, 65, 66, 67, 68, 69})
+            Assert.Equal("BIZERBA_OK", Ack())
+            ' Weight message: sequence 1, 0.512 kg, end; split after the sequence item.
+            Send({&HD0, AscW("Q"c), 0, 0, AscW("6"c), 0, 0, 16, &H31, 2, 0, 1})
+            Threading.Thread.Sleep(300)
+            Send({&H33, 4, 0, 4, 0, 0, &H14, 0, &H40, 2, 0, 0})
+            Assert.Equal("BIZERBA_OK", Ack())
+        End Using
+        Assert.True(WaitFor(Function() lstWeights.Count = 1, 5))
+        Assert.Equal(0.512D, lstWeights.First())
+        Threading.Thread.Sleep(500)
+        Assert.Empty(lstErrors)
+        Using tc As New Net.Sockets.TcpClient("127.0.0.1", m_intPCPort)
+        End Using
+        Assert.True(WaitFor(Function() lstErrors.Count > 0, 5), "a scale leaving before its handshake is not reported")
+        objListener.Disconnect()
+    End Sub
+
     <Fact>
     Public Sub TestButtons_TheScaleAnswersTheTestCommand_ZplReachesTheLabelPrinter()
         LoadSettings("LoadConfigurationV2", "t_v2_testbuttons")
