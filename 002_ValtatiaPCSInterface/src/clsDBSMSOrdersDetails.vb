@@ -264,19 +264,19 @@ Public Class clsDBSMSOrdersDetails
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function CheckOrderFullyPicked(ByVal objSQLConnection As SqlConnection, ByVal lngOrderID As Long) As Boolean
-        ' Returns True as soon as any one line has OrderItemQuantity >= ItemQuantity. An order
-        ' with no such line, or no lines at all, gives False.
+        ' Returns False as soon as any one line has OrderItemQuantity < ItemQuantity. An order
+        ' with no such line, or no lines at all, gives True.
         Try
             Dim strSQL As String
 
             strSQL = "SELECT COUNT(OrderID) " _
                    & " FROM OrdersDetails " _
                    & " WHERE (OrderID = " & lngOrderID & ") " _
-                   & "AND (OrderItemQuantity >= ItemQuantity)"
+                   & "AND (OrderItemQuantity < ItemQuantity)"
             If CInt(clsDBMethods.ExecuteScalar(objSQLConnection, strSQL)) > 0 Then
-                Return True
-            Else
                 Return False
+            Else
+                Return True
             End If
 
         Catch ex As Exception

@@ -7,6 +7,7 @@ Partial Public Class frmPickOrder
 	Private Sub SelectProductCode(ByVal strProductCode As String, Optional blnCheckEnableRetailReady As Boolean = True)
 		Try
 			m_ProductEntity = clsDbPCSProduct.GetCurrentProductEntity(strProductCode)
+			m_blnSendBlockedByPrice = False
 			If Not m_ProductEntity Is Nothing Then
 				m_blnOffsetDisabled = False
 				m_blnCurrentFresh = Not m_ProductEntity.ProductFrozen
@@ -110,8 +111,9 @@ Partial Public Class frmPickOrder
 
                 PrepareProductData()
 
-                ' The send buttons are only ever enabled here, never disabled.
-                If m_blnLabellerMachineConnected Then
+                ' The send buttons are only ever enabled here, never disabled, and not when the
+                ' retail-ready pricing above has blocked sending.
+                If m_blnLabellerMachineConnected And Not m_blnSendBlockedByPrice Then
                     btnSend.Enabled = True
                     btnSendUpdate.Enabled = True
                 End If
@@ -269,6 +271,7 @@ Partial Public Class frmPickOrder
 						' A zero price blocks sending and turns retail-ready mode off.
 						If decPrice = 0 Then
 							SetLabelPrompText("Product Does Not Have Retail Ready Pricing, Contact Supervisor! Send To Espera Disabled!")
+							m_blnSendBlockedByPrice = True
 							btnSend.Enabled = False
 							btnSendUpdate.Enabled = False
 							btnRetailReady.Text = "DISABLED"
@@ -343,6 +346,7 @@ Partial Public Class frmPickOrder
 				' This is reached only when the regular price is also 0.
 				If decCurrentRetailReadyPriceToBeUsed = 0 Then
 					SetLabelPrompText("Product Does Not Have Valid Pricing, Contact Supervisor! Send To Espera Disabled!")
+					m_blnSendBlockedByPrice = True
 					btnSend.Enabled = False
 					btnSendUpdate.Enabled = False
 					btnRetailReady.Text = "DISABLED"
@@ -428,6 +432,7 @@ Partial Public Class frmPickOrder
 
 
 			Dim strEsperaFilePath As String = "\\" & g_strEsperaIPAddress & "\" & "Espera" & "\" & "Import" & "\" & "Slave" & "\"
+			Dim dtmWaitUntil As DateTime
 			tmrKeepEsperaConnectionAlive.Enabled = False
 			SetLabelPrompText(m_constSTOPPING_CONVEYOR_LABELLER_MACHINE)
 			SendData(clsEsperaListener.Action.Stop_PID, "", "")
@@ -436,11 +441,12 @@ Partial Public Class frmPickOrder
 			If blnUpdateProduct Then
 				SetLabelPrompText(m_constSENDING_DATA_LABELLER_MACHINE)
 				clsEsperaHelpers.DownloadProductSingleToEspera(m_ProductEntity)
-				' This waits with no timeout until DoesEsperaFileExist returns False. Any
-				' exception from the check ends the wait instead of failing the send.
+				' This waits until DoesEsperaFileExist returns False, for at most the device
+				' timeout. Any exception from the check ends the wait instead of failing the send.
+				dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
 				While True
 					Try
-						If DoesEsperaFileExist(strEsperaFilePath) Then
+						If DoesEsperaFileExist(strEsperaFilePath) AndAlso DateTime.Now < dtmWaitUntil Then
 							System.Threading.Thread.Sleep(500)
 						Else
 							Exit While
@@ -457,9 +463,10 @@ Partial Public Class frmPickOrder
 			SetLabelPrompText(m_constSENDING_DATA_LABELLER_MACHINE)
 			clsEsperaHelpers.DownloadProductToEsperaFieldsOverride(CInt(g_lngCurrentCustomerOEMID), m_ProductEntity)
 			SetLabelPrompText(m_constUPDATING_LABELLER_MACHINE)
+			dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
 			While True
 				Try
-					If DoesEsperaFileExist(strEsperaFilePath) Then
+					If DoesEsperaFileExist(strEsperaFilePath) AndAlso DateTime.Now < dtmWaitUntil Then
 						System.Threading.Thread.Sleep(500)
 					Else
 						Exit While
@@ -473,10 +480,10 @@ Partial Public Class frmPickOrder
             ' same way.
             If g_blnEsperaUseFreeText1ForQtyInBarcode Or g_blnEsperaUseFreeText2ForGTINInBarcode Or g_blnEsperaUseFreeText3ForProductCustCode Then
                 clsEsperaHelpers.DownloadProductFreeTextToEsperaOverride(m_ProductEntity)
-
+                dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
                 While True
                     Try
-                        If DoesEsperaFileExist(strEsperaFilePath) Then
+                        If DoesEsperaFileExist(strEsperaFilePath) AndAlso DateTime.Now < dtmWaitUntil Then
                             System.Threading.Thread.Sleep(500)
                         Else
                             Exit While

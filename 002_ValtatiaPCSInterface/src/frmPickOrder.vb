@@ -116,6 +116,8 @@ Partial Public Class frmPickOrder
     Private m_blnLabellerMachineOpenSocketError As Boolean = _
       False
     Private m_blnLabellerMachineConnected As Boolean = False
+    ' Set when the retail-ready pricing of the selected product blocks sending.
+    Private m_blnSendBlockedByPrice As Boolean = False
 #End Region
 
     ''' <summary>

@@ -48,6 +48,8 @@ Public Class PickOrderTests
                     frm.btnConnect.PerformClick()
                     frm.btnSend.PerformClick()
                     Assert.True(WaitFor(Function() frm.dgPendingOrderDetails.Rows.Count = 1, 60), "the line was not picked " & String.Join("|", msg.Messages))
+                    ' One line of two filled: the order is half packaged.
+                    Assert.Equal("0|1", Scalar("t_pick_customer_sms", "SELECT CONCAT(OrderPackaged, '|', OrderHalfPackaged) FROM Orders"))
                     ' The filled line leaves the list and the next line's product is chosen and sent.
                     Assert.True(WaitFor(Function() MachineTook(strMachineLog, "TX 800[0]1|3"), 10))
                     Assert.Equal("1235", frm.txtProductCode.Text)
@@ -71,6 +73,29 @@ Public Class PickOrderTests
         Assert.Contains(arrLabels.Skip(4), Function(l) l.Contains("Corner Butcher"))
         Assert.Contains(arrLabels.Skip(4), Function(l) l.Contains("FROZEN"))
         Assert.Contains(arrLabels.Skip(4), Function(l) l.Contains("fldLabelNetWeightKg=0.734"))
+    End Sub
+
+    <Fact>
+    Public Sub RetailReady_AProductWithoutARetailPriceForTheCustomersLevelIsNotSent()
+        LoadOrder("t_pick_retail")
+        g_blnRetailReadyEnabled = True
+        g_blnDefaultRetailReadyModeEnabled = True
+        TestDatabase.Execute("t_pick_retail", "INSERT INTO ProductRetail VALUES ('1234', 1, 1)")
+        g_intPCControllerPort = 8124
+        WithLabellingMachine(NewOutputFolder(), "0.5",
+            Sub(strMachineLog)
+                Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrder()
+                    frm.Show()
+                    frm.btnRefresh.PerformClick()
+                    frm.btnConnect.PerformClick()
+                    Assert.True(WaitFor(Function() MachineTook(strMachineLog, "RX 820[1]1"), 10))
+                    ClickRow(frm.dgPendingOrderDetails, 0)
+                    Assert.Equal({"1234", "False"}, {frm.txtProductCode.Text, frm.btnSend.Enabled.ToString()})
+                    Assert.Contains("Send To Espera Disabled!", frm.lblPrompt.Text)
+                    frm.btnConnect.PerformClick()
+                    frm.Close()
+                End Using
+            End Sub)
     End Sub
 
     <Fact>
