@@ -558,10 +558,10 @@ Partial Public Class frmPickOrder
         Try
             If Not IsNothing(dgProducts.ActiveRow) Then
                 Dim row As UltraGridRow = dgProducts.ActiveRow
-                Using Cn As New SqlConnection()
+                Using Cn As New SqlConnection(g_strConnectionString)
                     Cn.Open()
                     Dim parames As New List(Of SqlParameter)
-                    Dim productData As New clsProductEntity
+                    Dim productData As clsProductEntity = clsDbPCSProduct.GetCurrentProductEntity(row.Cells(0).Value)
                     Dim packedQty As Integer = 0
                     Dim packedWeight As Decimal = 0
                     Dim strProductCode As String = row.Cells(0).Value

@@ -99,6 +99,22 @@ Public Class PickOrderTests
     End Sub
 
     <Fact>
+    Public Sub PartialCarton_ThePacksPackedAtThisStationAreBookedAsOneCarton()
+        LoadOrder("t_pick_partial")
+        TestDatabase.Execute("t_pick_partial", "INSERT INTO ProductProduction (fldProductCode, fldProductProductionMachine, fldProductProductionPackedQTY, fldProductProductionPackedWeight, fldProductProductionPackets) VALUES ('1234', '" & g_strComputerName & "', 2, 1.01, 3)")
+        Dim strOut = NewOutputFolder()
+        Using msg As New MessageCatcher(), dlg As New DialogDriver(AddressOf Choose), frm As New frmPickOrder()
+            frm.Show()
+            ClickRow(frm.dgProducts, 0)
+            frm.btnPrintPartialCarton.PerformClick()
+            Assert.Empty(msg.Messages)
+            Assert.True(WaitFor(Function() Labels(strOut).Length = 1, 30), "no carton label")
+            frm.Close()
+        End Using
+        Assert.Equal("1234|2|1.0100", Scalar("t_pick_partial", "SELECT CONCAT(fldProductCode, '|', fldTransactionPieces, '|', fldTransactionNetWeight) FROM [TRANSACTION]"))
+    End Sub
+
+    <Fact>
     Public Sub PickByProduct_AdjustButtonsChangeTheLine_ResetClearsItsPick()
         LoadOrder("t_pick_product")
         g_ApplicationMode = ApplicationMode.PickOrderByProduct
