@@ -53,8 +53,8 @@ Public Class clsDBSMSProduct
     ''' used to retreive the product's substitutes
     ''' </remarks>
     Friend Shared Function GetProductCode(ByVal SqlConnection As SqlConnection, ByVal lngProductID As Long) As String
-        ' Returns "" when no product matches. If several rows match, the last one read wins. A
-        ' NULL PLU makes CStr throw.
+        ' Returns "" when no product matches or its PLU is NULL. If several rows match, the last
+        ' one read wins.
         Dim strSql As String
         Dim result As String = ""
 
@@ -67,7 +67,7 @@ Public Class clsDBSMSProduct
 
         Dim reader As SqlDataReader = sqlCommand.ExecuteReader()
         While reader.Read()
-            result = CStr(reader.Item(0))
+            If Not IsDBNull(reader.Item(0)) Then result = CStr(reader.Item(0))
         End While
         reader.Close()
 

@@ -830,6 +830,8 @@ Module mdlSalesManagementSystem
             If clsDBSMSOrdersDetails.CheckProductPicked(cnnMySQL, lngOrderID, lngProductID) = True Then
                 'CHANGE TO SUBSTITUTE
                 dstSMS = clsDBSMSProduct.GetSubstitute(cnnMySQL, lngProductID)
+                ' A product without a PLU has no substitutes and its DataSet no table.
+                If dstSMS.Tables.Count = 0 Then dstSMS.Tables.Add()
                 For Each dtrSMS In dstSMS.Tables(0).Rows
                     'CHECK SUBSTITUTE PRODUCT ID
                     If clsDBSMSOrdersDetails.CheckProductPicked(cnnMySQL, lngOrderID, dtrSMS("ProductID")) = False Then
