@@ -51,6 +51,9 @@ Public Class clsEsperaListener
     ' Bytes data coming from network
     Private m_abytBuffer(2047) As Byte
 
+    ' Keeps the first byte of a character split across two reads for the next one.
+    Private m_dcDecoder As Decoder = Encoding.Unicode.GetDecoder()
+
     ' Helper variable to synchronize with main thread
     Private m_scMarshaller As SynchronizationContext
 
@@ -125,7 +128,8 @@ Public Class clsEsperaListener
                 If lngByteCount > 0 Then
 
                     ' Put the bytes into a string
-                    strBuffer = Encoding.Unicode.GetString(m_abytBuffer, 0, lngByteCount)
+                    Dim achChars(m_dcDecoder.GetCharCount(m_abytBuffer, 0, lngByteCount) - 1) As Char
+                    strBuffer = New String(achChars, 0, m_dcDecoder.GetChars(m_abytBuffer, 0, lngByteCount, achChars, 0))
 
                     ' Add the byte data into the buffer
                     m_sbBuffer.Append(strBuffer)
@@ -239,8 +243,8 @@ Public Class clsEsperaListener
     ''' no client connected, ThreadException is raised instead of throwing.
     ''' </summary>
     Public Sub SendData(ByVal strData As String)
-        ' Send only if a client is connected
-        If Not m_myNetworkStream Is Nothing Then
+        ' Send only if a client is connected and its stream is still open
+        If Not m_myNetworkStream Is Nothing AndAlso m_myNetworkStream.CanWrite Then
 
             ' Convert string to byte array
             Dim myWriteBuffer() As Byte = Encoding.Unicode.GetBytes(strData)

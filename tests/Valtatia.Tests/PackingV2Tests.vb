@@ -242,6 +242,29 @@ Public Class PackingV2Tests
         objListener.Disconnect()
     End Sub
 
+    ''' <summary>The Espera listener with a machine whose packet arrives split inside a character; a send after Disconnect is reported.</summary>
+    <Fact>
+    Public Sub EsperaListener_APacketSplitInsideACharacterArrivesWhole_ASendAfterDisconnectIsReported()
+        Dim lstPackets As New List(Of String), lstErrors As New List(Of String)
+        Using frm As New Form()
+            Dim objListener As New clsEsperaListener With {.MasterPort = m_intPCPort}
+            AddHandler objListener.ThreadClientWeightData, Sub(strPacket) lstPackets.Add(strPacket)
+            AddHandler objListener.ThreadException, Sub(strException) lstErrors.Add(strException)
+            objListener.StartListening()
+            Using tc As New Net.Sockets.TcpClient("127.0.0.1", m_intPCPort)
+                Dim abyt = Text.Encoding.Unicode.GetBytes(ChrW(2) & "1[5]0|0.512\" & ChrW(3))
+                tc.GetStream().Write(abyt, 0, 5)
+                Threading.Thread.Sleep(300)
+                tc.GetStream().Write(abyt, 5, abyt.Length - 5)
+                Assert.True(WaitFor(Function() lstPackets.Count = 1, 5))
+                Assert.Equal("1[5]0|0.512\", lstPackets(0))
+                objListener.Disconnect()
+                objListener.SendData("826[0]1|S\")
+                Assert.Single(lstErrors)
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TestButtons_TheScaleAnswersTheTestCommand_ZplReachesTheLabelPrinter()
         LoadSettings("LoadConfigurationV2", "t_v2_testbuttons")
