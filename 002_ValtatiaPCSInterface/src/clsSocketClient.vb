@@ -120,6 +120,8 @@ Public Class clsSocketClient
                 System.Threading.Thread.Sleep(10)
                 RaiseEvent ThreadClientSentData(strSend)
 
+                ' A closed connection, or no reply within the device timeout, ends the wait as an error.
+                Dim dtmReplyBy As DateTime = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
                 Do While blnReceivedTimeOk = False
                     If NetworkStream.DataAvailable Then
                         ' A VB array size is its upper bound, so this holds ReceiveBufferSize + 1
@@ -132,6 +134,10 @@ Public Class clsSocketClient
                         ' this call.
                         blnReceivedTimeOk = True
                         System.Windows.Forms.Application.DoEvents()
+                    ElseIf (TcpClient.Client.Poll(0, SelectMode.SelectRead) AndAlso TcpClient.Available = 0) OrElse DateTime.Now > dtmReplyBy Then
+                        Throw New IOException("No reply: the connection was closed or the reply timed out.")
+                    Else
+                        Thread.Sleep(10)
                     End If
                 Loop
             ElseIf NetworkStream.CanRead = False Then

@@ -69,15 +69,19 @@ Public Class clsTCPClient
                 'Sending the request
                 m_nsStream.Write(byteRequest, 0, byteRequest.Length)
                 'Receiving the response
+                ' A closed connection, or no reply within the device timeout, ends the wait as an error.
+                Dim dtmReplyBy As DateTime = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
                 Do While Not msgReceived
-                    ' With no timeout, the loop pumps the UI until data arrives, so UI events can
-                    ' run inside this call. The reply is whatever one Read returns.
+                    ' The loop pumps the UI until data arrives, so UI events can run inside this
+                    ' call. The reply is whatever one Read returns.
                     If Not m_nsStream.DataAvailable = False Then
                         Dim readBuffer(m_tcConnection.ReceiveBufferSize) As Byte
                         Dim numBytesRead As Integer = m_nsStream.Read(readBuffer, 0, m_tcConnection.ReceiveBufferSize)
                         retVal = System.Text.Encoding.UTF8.GetString(readBuffer, 0, numBytesRead)
                         msgReceived = True
                         System.Windows.Forms.Application.DoEvents()
+                    ElseIf (m_tcConnection.Client.Poll(0, SelectMode.SelectRead) AndAlso m_tcConnection.Available = 0) OrElse DateTime.Now > dtmReplyBy Then
+                        Throw New IO.IOException("No reply: the connection was closed or the reply timed out.")
                     End If
                     System.Windows.Forms.Application.DoEvents()
                 Loop

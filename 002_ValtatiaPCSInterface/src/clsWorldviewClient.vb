@@ -67,8 +67,9 @@ Public Class clsWorldviewClient
                 Dim myWriteBuffer = Encoding.UTF8.GetBytes(strRequest)
                 m_nsStream.Write(myWriteBuffer, 0, myWriteBuffer.Length)
 
-                ' Polls with no timeout while pumping the UI message loop, so other handlers may
-                ' run during the wait.
+                ' Polls while pumping the UI message loop, so other handlers may run during the
+                ' wait. A closed connection, or no reply within the device timeout, ends it as an error.
+                Dim dtmReplyBy As DateTime = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
                 Do While blnCompleted = False
                     If m_nsStream.DataAvailable = True Then
                         Dim dataBuffer(m_tcConnection.ReceiveBufferSize) As Byte
@@ -76,6 +77,8 @@ Public Class clsWorldviewClient
                         strResp = Encoding.UTF8.GetString(dataBuffer, 0, intBytes)
                         blnCompleted = True
                         Application.DoEvents()
+                    ElseIf (m_tcConnection.Client.Poll(0, SelectMode.SelectRead) AndAlso m_tcConnection.Available = 0) OrElse DateTime.Now > dtmReplyBy Then
+                        Throw New IO.IOException("No reply: the connection was closed or the reply timed out.")
                     End If
                     Application.DoEvents()
                 Loop

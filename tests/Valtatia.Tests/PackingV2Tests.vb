@@ -287,6 +287,11 @@ Public Class PackingV2Tests
                             frm.txtTestData.Text = "^XA^FO50,50^FDTEST 1234^FS^XZ"
                             frm.btnTestZPLCommand.PerformClick()
                             Assert.True(WaitFor(Function() MachineTook(strPrinted, "^FDTEST 1234^FS"), 30), "the printer took no ZPL " & String.Join("|", msg.Messages))
+                            ' No whole document, so the scale does not answer: the wait ends after the device timeout.
+                            g_intDeviceConnectionTimeout = 1
+                            frm.txtTestData.Text = "<command><state>"
+                            frm.btnTest.PerformClick()
+                            Assert.Contains("No reply", String.Join("|", msg.Messages))
                             frm.Close()
                         End Using
                     End Sub)
