@@ -523,12 +523,13 @@ Partial Public Class frmMain
                     strPathName = "\\" & System.Configuration.ConfigurationManager.AppSettings("clnIPAddress") & "\Espera\EST\DatabaseCsvFiles"
 
                     ' Waits in 500 ms steps while the file check on the machine's share still
-                    ' reports a file. The wait ends only when the check returns False or throws,
-                    ' and any exception is treated as done.
+                    ' reports a file. The wait ends when the check returns False or throws, or
+                    ' after the device timeout, and any exception is treated as done.
+                    Dim dtmWaitUntil As DateTime = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
                     Do
                         Try
 
-                            If DoesEsperaFileExist(strPathName) Then
+                            If DoesEsperaFileExist(strPathName) AndAlso DateTime.Now < dtmWaitUntil Then
                                 DelaymSeconds(500)
                             Else
                                 'Exit loop if file not found
@@ -545,10 +546,11 @@ Partial Public Class frmMain
                     DelaymSeconds(2000) 'added to ensure pack fields are not erased by downloading 838 prior to 838 download completion
 
                     DownloadProductToEsperaFieldsOverride(g_lngCurrentEsperaCode)
+                    dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
                     Do
                         Try
 
-                            If DoesEsperaFileExist(strPathName) Then
+                            If DoesEsperaFileExist(strPathName) AndAlso DateTime.Now < dtmWaitUntil Then
                                 DelaymSeconds(500)
                             Else
                                 'Exit loop if file not found

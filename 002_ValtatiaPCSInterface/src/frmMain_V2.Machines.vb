@@ -10,8 +10,9 @@ Partial Public Class frmMain_V2
 
     Private Sub SendDataToEsperaMachine(Optional blnUpdateProduct As Boolean = False)
         ' Slave import folder on the Espera machine's network share, built from the machine IP
-        ' setting. All three waits below poll it.
+        ' setting. All three waits below poll it, each for at most the device timeout.
         Dim strEsperaSlaveDownLoadPath As String = "\\" & g_strEsperaIPAddress & "\Espera\Import\Slave\"
+        Dim dtmWaitUntil As DateTime
         CalculateEsparaZTotal()
         ' Keep-alive stays off from the conveyor stop until after the start command at the end.
         tmrKeepEsperaConnectionAlive.Enabled = False
@@ -22,12 +23,13 @@ Partial Public Class frmMain_V2
         If blnUpdateProduct Then
             SetLabelPrompText(m_constSENDING_DATA_LABELLER_MACHINE)
             clsEsperaHelpers.DownloadProductSingleToEspera(m_ProductEntity)
+            dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
             Do
                 Try
-                    ' Polls every 500 ms for as long as the file exists in the slave folder, with
-                    ' no time limit. If the check throws, the wait ends and the send carries on as
-                    ' if the file were gone.
-                    If DoesEsperaFileExist(strEsperaSlaveDownLoadPath) Then
+                    ' Polls every 500 ms for as long as the file exists in the slave folder, up to
+                    ' the device timeout. If the check throws or the time is up, the wait ends and
+                    ' the send carries on as if the file were gone.
+                    If DoesEsperaFileExist(strEsperaSlaveDownLoadPath) AndAlso DateTime.Now < dtmWaitUntil Then
                         System.Threading.Thread.Sleep(500)
                         Continue Do
                     End If
@@ -46,9 +48,10 @@ Partial Public Class frmMain_V2
         clsEsperaHelpers.DownloadProductToEsperaFieldsOverride(g_lngCurrentCustomerOEMID, m_ProductEntity)
 
         SetLabelPrompText(m_constUPDATING_LABELLER_MACHINE)
+        dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
         Do
             Try
-                If DoesEsperaFileExist(strEsperaSlaveDownLoadPath) Then
+                If DoesEsperaFileExist(strEsperaSlaveDownLoadPath) AndAlso DateTime.Now < dtmWaitUntil Then
                     System.Threading.Thread.Sleep(500)
                     Continue Do
                 End If
@@ -63,9 +66,10 @@ Partial Public Class frmMain_V2
         ' settings is on.
         If (g_blnEsperaUseFreeText1ForQtyInBarcode = True) Or (g_blnEsperaUseFreeText2ForGTINInBarcode = True) Or (g_blnEsperaUseFreeText3ForProductCustCode = True) Then
             clsEsperaHelpers.DownloadProductFreeTextToEsperaOverride(m_ProductEntity)
+            dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
             Do
                 Try
-                    If DoesEsperaFileExist(strEsperaSlaveDownLoadPath) Then
+                    If DoesEsperaFileExist(strEsperaSlaveDownLoadPath) AndAlso DateTime.Now < dtmWaitUntil Then
                         System.Threading.Thread.Sleep(500)
                         Continue Do
                     End If

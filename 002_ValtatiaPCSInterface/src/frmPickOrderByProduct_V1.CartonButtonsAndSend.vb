@@ -445,9 +445,11 @@ Partial Public Class frmPickOrderByProduct_V1
                 Dim strEsperaFilePath As String = "\\" & ConfigurationManager.AppSettings("clnIPAddress") & "\Espera\Import\Slave\"
 
                 Try
-                    ' The loop polls every 500 ms until the import file is gone. An exception from
-                    ' the check ends the wait, and a fixed 3 s pause follows.
-                    Do While DoesEsperaFileExist(strEsperaFilePath)
+                    ' The loop polls every 500 ms until the import file is gone, for at most the
+                    ' device timeout. An exception from the check ends the wait, and a fixed 3 s
+                    ' pause follows.
+                    Dim dtmWaitUntil As DateTime = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
+                    Do While DoesEsperaFileExist(strEsperaFilePath) AndAlso DateTime.Now < dtmWaitUntil
                         mdlGeneralRoutines.DelaymSeconds(500)
                     Loop
                 Catch ex As Exception

@@ -103,10 +103,12 @@ Partial Public Class frmPickOrderByProduct_V1
 
             Dim strDestinationFile As String = "\\" & ConfigurationManager.AppSettings("clnIPAddress") & "\Espera\EST\DatabaseCsvFiles"
             ' Polls every 500 ms while the file exists in the machine's share, and stops when it
-            ' is gone or the check throws. The next download starts only after this one.
+            ' is gone, the check throws or the device timeout is up. The next download starts
+            ' only after this one.
+            Dim dtmWaitUntil As DateTime = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
             Do
                 Try
-                    If DoesEsperaFileExist(strDestinationFile) Then
+                    If DoesEsperaFileExist(strDestinationFile) AndAlso DateTime.Now < dtmWaitUntil Then
                         DelaymSeconds(500)
                     Else
                         Exit Do
@@ -121,9 +123,10 @@ Partial Public Class frmPickOrderByProduct_V1
             DownloadProductToEsperaFieldsOverride(g_lngCurrentEsperaCode)
 
             ' Same wait for the fields-override download before production is started.
+            dtmWaitUntil = DateTime.Now.AddSeconds(g_intDeviceConnectionTimeout)
             Do
                 Try
-                    If DoesEsperaFileExist(strDestinationFile) Then
+                    If DoesEsperaFileExist(strDestinationFile) AndAlso DateTime.Now < dtmWaitUntil Then
                         DelaymSeconds(500)
                     Else
                         Exit Do

@@ -72,6 +72,31 @@ Public Class PackingV2Tests
         Assert.Contains("fldLabelNetWeightKg=0.505", arrLabels(2))
     End Sub
 
+    ''' <summary>A machine that never takes its import file: the send carries on after the device timeout and starts the conveyor.</summary>
+    <Fact>
+    Public Sub Send_TheMachineNeverTakesItsImportFile_TheConveyorStartsAfterTheDeviceTimeout()
+        LoadSettings("LoadConfigurationV2", "t_v2_import")
+        g_intPCControllerPort = m_intPCPort
+        g_intDeviceConnectionTimeout = 1
+        Dim strOut = NewOutputFolder()
+        Try
+            WithDevice(strOut, "espera --port " & Configuration.ConfigurationManager.AppSettings("clnPort") & " --import " & Path.Combine(strOut, "elsewhere") & " --packs 0.5",
+                Sub(strMachineLog)
+                    Using dlg As New DialogDriver(AddressOf Choose), msg As New MessageCatcher(), frm As New frmMain_V2()
+                        frm.Show()
+                        ChooseProductAndConnect(frm)
+                        frm.btnSend.PerformClick()
+                        Assert.True(WaitFor(Function() MachineTook(strMachineLog, "RX 824[0]1|"), 10), "the conveyor was not started")
+                        frm.Close()
+                    End Using
+                End Sub)
+        Finally
+            For Each strFile In Directory.GetFiles("/127.0.0.1/Espera/Import/Slave")
+                File.Delete(strFile)
+            Next
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PackDetails_FromKeypadsAndLists_RetailCustomerAndBypass()
         LoadSettings("LoadConfigurationV2", "t_v2_details")
