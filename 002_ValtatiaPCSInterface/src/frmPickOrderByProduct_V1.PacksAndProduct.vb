@@ -299,6 +299,8 @@ Partial Public Class frmPickOrderByProduct_V1
                         ' lets pending window messages run between reads.
                         Win32API.Sleep(5)
                         Application.DoEvents()
+                    Else
+                        Win32API.Sleep(5)
                     End If
                 Loop
 
