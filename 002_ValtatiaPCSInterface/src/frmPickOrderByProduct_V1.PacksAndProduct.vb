@@ -254,6 +254,8 @@ Partial Public Class frmPickOrderByProduct_V1
             Dim strLineOutput As String = "Waiting...Port: " & m_intMasterPort
 
             Dim packetBuffer As Text.StringBuilder = New Text.StringBuilder
+            ' Keeps the first byte of a character split across two reads for the next one.
+            Dim dcDecoder As Text.Decoder = System.Text.Encoding.Unicode.GetDecoder()
 
             Try
                 'Start listen TCP/IP request
@@ -290,7 +292,8 @@ Partial Public Class frmPickOrderByProduct_V1
 
                             ' Incoming bytes are decoded as UTF-16 (Encoding.Unicode), the same
                             ' encoding used for packets this form writes to the machine.
-                            strDataIn = System.Text.Encoding.Unicode.GetString(arrReceiveData, 0, intNoBytesRead)
+                            Dim achChars(dcDecoder.GetCharCount(arrReceiveData, 0, intNoBytesRead) - 1) As Char
+                            strDataIn = New String(achChars, 0, dcDecoder.GetChars(arrReceiveData, 0, intNoBytesRead, achChars, 0))
                             packetBuffer.Append(strDataIn)
                             Log.LogInfo("Got " & strDataIn.Length & " bytes from Espera")
                         End If
