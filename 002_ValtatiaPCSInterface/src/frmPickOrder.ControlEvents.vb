@@ -572,6 +572,8 @@ Partial Public Class frmPickOrder
                     packedQty = Convert.ToInt32(productData.ProductProduction.ProductionPackedQTY)
                     packedWeight = productData.ProductProduction.ProductionPackedWeight
                     Dim productCartonID As Long = productData.ProductProduction.ProductionCartonID
+                    ' As when an order line is completed, the packs booked here are not counted again.
+                    clsDbPCSProductProduction.ResetProductProductionPacked(Cn, productData.ProductCode, g_strComputerName)
                     ' The packed count serves as both the tray count and the transaction quantity.
                     ' The packed weight is passed for both weight arguments.
                     productData.CurrentProductTrayPacked = packedQty
@@ -587,6 +589,7 @@ Partial Public Class frmPickOrder
                     clsDbPCSCartonDetails.UpdateCartonIDForPackets(productCartonID, CLng(trNo))
                     Cn.Close()
                 End Using
+                LoadProductProduction()
                 row = Nothing
             Else
                 ShowMessage("Please Select a Row First. No Row Selected.", "Row Selection Error", False, Nothing)

@@ -109,6 +109,8 @@ Public Class PickOrderTests
             frm.btnPrintPartialCarton.PerformClick()
             Assert.Empty(msg.Messages)
             Assert.True(WaitFor(Function() Labels(strOut).Length = 1, 30), "no carton label")
+            ' The booked packs leave the station's count.
+            Assert.Equal(0, frm.dgProducts.Rows.Count)
             frm.Close()
         End Using
         Assert.Equal("1234|2|1.0100", Scalar("t_pick_partial", "SELECT CONCAT(fldProductCode, '|', fldTransactionPieces, '|', fldTransactionNetWeight) FROM [TRANSACTION]"))
