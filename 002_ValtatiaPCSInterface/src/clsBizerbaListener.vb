@@ -178,7 +178,7 @@ Public Class clsBizerbaListener
             Select Case command
                 Case Asc("T")                                                           ' Logon message #1
                     Log("Logon message #1 received. " & m_bbBuffer.Length & " bytes remain.")
-                    If m_bbBuffer.Length < 9 OrElse m_bbBuffer.Length < 8 + ((CInt(m_bbBuffer(6)) << 8) Or CInt(m_bbBuffer(7))) Then Exit Sub
+                    If m_bbBuffer.Length < 9 Then Exit Sub
                     If m_bbBuffer.Length < 8 + ((CInt(m_bbBuffer(6)) << 8) Or CInt(m_bbBuffer(7))) Then Exit Sub
                     Log("We have enough data. " & m_bbBuffer.Length & " bytes remain.")
                     m_bbBuffer.Discard(6)
