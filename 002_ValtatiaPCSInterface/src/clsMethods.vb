@@ -363,6 +363,14 @@ Public Class clsMethods
         Return strReturnArray
     End Function
 
+    ''' <summary>
+    ''' True once the peer has closed the connection with nothing left to read, or dtmReplyBy has
+    ''' passed: the end of a wait for a device's reply.
+    ''' </summary>
+    Friend Shared Function IsReplyWaitOver(tcClient As System.Net.Sockets.TcpClient, dtmReplyBy As DateTime) As Boolean
+        Return (tcClient.Client.Poll(0, System.Net.Sockets.SelectMode.SelectRead) AndAlso tcClient.Available = 0) OrElse DateTime.Now > dtmReplyBy
+    End Function
+
     Public Shared Function GetTCPClientState(tcpClient As System.Net.Sockets.TcpClient) As System.Net.NetworkInformation.TcpState
         ' The client is matched by both local and remote endpoint in the machine's active TCP
         ' table. A connection not listed, such as a closed one, reports Unknown.

@@ -134,7 +134,7 @@ Public Class clsSocketClient
                         ' this call.
                         blnReceivedTimeOk = True
                         System.Windows.Forms.Application.DoEvents()
-                    ElseIf (TcpClient.Client.Poll(0, SelectMode.SelectRead) AndAlso TcpClient.Available = 0) OrElse DateTime.Now > dtmReplyBy Then
+                    ElseIf clsMethods.IsReplyWaitOver(TcpClient, dtmReplyBy) Then
                         Throw New IOException("No reply: the connection was closed or the reply timed out.")
                     Else
                         Thread.Sleep(10)

@@ -80,7 +80,7 @@ Public Class clsTCPClient
                         retVal = System.Text.Encoding.UTF8.GetString(readBuffer, 0, numBytesRead)
                         msgReceived = True
                         System.Windows.Forms.Application.DoEvents()
-                    ElseIf (m_tcConnection.Client.Poll(0, SelectMode.SelectRead) AndAlso m_tcConnection.Available = 0) OrElse DateTime.Now > dtmReplyBy Then
+                    ElseIf clsMethods.IsReplyWaitOver(m_tcConnection, dtmReplyBy) Then
                         Throw New IO.IOException("No reply: the connection was closed or the reply timed out.")
                     End If
                     System.Windows.Forms.Application.DoEvents()

@@ -77,7 +77,7 @@ Public Class clsWorldviewClient
                         strResp = Encoding.UTF8.GetString(dataBuffer, 0, intBytes)
                         blnCompleted = True
                         Application.DoEvents()
-                    ElseIf (m_tcConnection.Client.Poll(0, SelectMode.SelectRead) AndAlso m_tcConnection.Available = 0) OrElse DateTime.Now > dtmReplyBy Then
+                    ElseIf clsMethods.IsReplyWaitOver(m_tcConnection, dtmReplyBy) Then
                         Throw New IO.IOException("No reply: the connection was closed or the reply timed out.")
                     End If
                     Application.DoEvents()
